@@ -1,0 +1,2 @@
+Public NotInheritable Class ReservedHelper
+End Class
