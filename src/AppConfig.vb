@@ -22,7 +22,6 @@ Friend Module AppConfig
 
 #Region "Capture"
     Public IsConnected As Boolean
-    Public CurrentSession As Captvty.Functions.Session
     Public LocalPath As String
     Public WindowBounds As Drawing.Rectangle
     Public ConfigStore As ContainerFormatMapper.ContainerFormat
@@ -66,7 +65,8 @@ Friend Module AppConfig
     Public ResolvedAddresses As New Generic.Dictionary(Of String, System.Net.IPAddress)
     Public ReadOnly IsLegacyWindows As Boolean = Environment.OSVersion.Version.Major < 6
     Public ReadOnly FontSize As Integer = If(AppConfig.IsLegacyWindows, 11, 12)
-    Public ReadOnly IsModernWindows As Boolean = Environment.OSVersion.Version >= New Version(StringTable.aug(-352580165))
+    ' The stand-in string table gives no version text here: the comparison runs only when it parses.
+    Public ReadOnly IsModernWindows As Boolean = Version.TryParse(StringTable.aug(-352580165), Nothing) AndAlso Environment.OSVersion.Version >= New Version(StringTable.aug(-352580165))
     Public ReadOnly IsExactWindowsVersion As Boolean = (Environment.OSVersion.Version.ToString(2) = StringTable.aug(-352580191))
 
     Public StartupState As New StartupStateManager

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 
-Public NotInheritable Class NativeListView
+Public Class ListViewBase
     Inherits ListView
 
     Public Structure NMHDR
@@ -44,7 +44,7 @@ Public NotInheritable Class NativeListView
         ' The base call must run first so Handle refers to a created window before the theme is
         ' applied.
         MyBase.CreateHandle()
-        SetWindowTheme(Handle, x.hh(-1155957014), Nothing)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetWindowTheme(Handle, x.hh(-1155957014), Nothing)
         k.ch(Me)
     End Sub
 

@@ -1,0 +1,6 @@
+''' <summary>
+''' The recordings tab's table of recordings.
+''' </summary>
+Public Class ChannelGrid
+    Inherits TableLayoutPanel
+End Class

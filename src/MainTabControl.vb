@@ -1,0 +1,6 @@
+''' <summary>
+''' The main window's tab control.
+''' </summary>
+Public Class MainTabControl
+    Inherits StyledTabControl
+End Class

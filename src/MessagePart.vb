@@ -1,0 +1,5 @@
+''' <summary>
+''' One stream of a StreamGroup.
+''' </summary>
+Public NotInheritable Class MessagePart
+End Class

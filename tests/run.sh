@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds the program and its tests, runs the tests under Mono (inside Xvfb), and ends with the line
+# "N passed, N failed".
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build Tests.vbproj -nologo -v q
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+results=$(mktemp)
+status=0
+MONO_IOMAP=all xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+    bin/Debug/net48/Tests.dll -noshadow -xml "$results" || status=$?
+python3 - "$results" <<'PY'
+import sys, xml.etree.ElementTree as ET
+a = ET.parse(sys.argv[1]).getroot().find('assembly')
+total, failed, skipped = int(a.get('total')), int(a.get('failed')) + int(a.get('errors')), int(a.get('skipped'))
+print(f"{total - failed - skipped} passed, {failed} failed" + (f", {skipped} skipped" if skipped else ""))
+PY
+rm -f "$results"
+exit $status
