@@ -33,4 +33,21 @@ Public NotInheritable Class PlainComboBox
 
     Sub New()
     End Sub
+
+    ''' <summary>
+    ''' Shows these entries, the first one selected, and unlocks the selector.
+    ''' </summary>
+    Public Sub FillItems(entries As String())
+        Items.Clear()
+        Items.AddRange(entries)
+        SelectedIndex = 0
+        Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Selects the current entry again, so that its list is loaded anew.
+    ''' </summary>
+    Public Sub pw()
+        OnSelectedIndexChanged(EventArgs.Empty)
+    End Sub
 End Class
