@@ -32,10 +32,10 @@ Public NotInheritable Class ArrowButton
 
         If MyBase.Focused Then ControlPaint.DrawFocusRectangle(e.Graphics, MyBase.ClientRectangle)
         If Me.GetShowArrow() Then
-            e.Graphics.DrawImage(ImageResources.edv, 0, Math.Ceiling(MyBase.Height / 2 - ImageResources.edv.Height / 2))
+            e.Graphics.DrawImage(ImageResources.edv, 0, CInt(Math.Ceiling(MyBase.Height / 2 - ImageResources.edv.Height / 2)))
             Exit Sub
         End If
-        e.Graphics.DrawImage(ImageResources.edj, 0, Math.Ceiling(MyBase.Height / 2 - ImageResources.edj.Height / 2))
+        e.Graphics.DrawImage(ImageResources.edj, 0, CInt(Math.Ceiling(MyBase.Height / 2 - ImageResources.edj.Height / 2)))
     End Sub
 
     Protected Overrides ReadOnly Property ShowFocusCues() As Boolean

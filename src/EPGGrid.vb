@@ -20,6 +20,9 @@ Public Class EPGGrid
     Friend Function GetSizeText() As String
         Return Functions.ScaleDpi(230) & "x" & Functions.ScaleDpi(129)
     End Function
+    Friend Function GetGrid() As TableLayoutPanel
+        Return grid
+    End Function
 
     Private Sub Form_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' The strips start below the day-button row; their 10-pixel width matches gridScroller's

@@ -147,4 +147,74 @@ Module Functions
 
 #End Region
 
+#Region "guide"
+
+    ''' <summary>
+    ''' The date as the current culture writes it in full, with the time when it is exact.
+    ''' </summary>
+    Public Function FormatDate(value As Date, withTime As Boolean) As String
+        If withTime Then Return value.ToString("D") & " " & value.ToString("t")
+        Return value.ToString("D")
+    End Function
+
+    ''' <summary>
+    ''' A length such as "45 min" or "1 h 30 min".
+    ''' </summary>
+    Public Function FormatDuration(value As TimeSpan) As String
+        If value.TotalHours < 1 Then Return value.Minutes & " min"
+        Return Math.Floor(value.TotalHours) & " h " & value.Minutes.ToString("00") & " min"
+    End Function
+
+    ''' <summary>
+    ''' Pixels given at 96 dpi, scaled to the screen's dpi.
+    ''' </summary>
+    Public Function ScaleDpi(value As Integer) As Integer
+        Return CInt(value * AppConfig.ScreenDpi / 96)
+    End Function
+
+    Public Function ScaleSize(value As Integer) As Integer
+        Return ScaleDpi(value)
+    End Function
+
+    ''' <summary>
+    ''' A channel sold in a package is not recorded from the guide: the user is told so.
+    ''' </summary>
+    Public Sub StartPacketRecording(showNotice As Boolean)
+        If showNotice Then MessageBox.Show("This channel is part of a package: it cannot be recorded from the guide.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    ''' <summary>
+    ''' The time to the minute, as the pickers show it: seconds and smaller parts are dropped.
+    ''' </summary>
+    Public Function cgs(value As Date) As Date
+        Return New Date(value.Year, value.Month, value.Day, value.Hour, value.Minute, 0, value.Kind)
+    End Function
+
+    Private Const IDC_HAND As Integer = 32649
+
+    ''' <summary>
+    ''' LoadCursor's shape: a token for the system cursor asked for (only the hand is known), or 0.
+    ''' </summary>
+    Public Function LoadCursor(instance As Integer, cursorName As Integer) As Integer
+        Return If(cursorName = IDC_HAND, IDC_HAND, 0)
+    End Function
+
+    Public Function cgs(instance As Integer, cursorName As Integer) As Integer
+        Return LoadCursor(instance, cursorName)
+    End Function
+
+    ''' <summary>
+    ''' SetCursor's shape: shows the cursor of a LoadCursor token; returns the token.
+    ''' </summary>
+    Public Function SetCursor(cursorToken As Integer) As Integer
+        If cursorToken = IDC_HAND Then Cursor.Current = Cursors.Hand
+        Return cursorToken
+    End Function
+
+    Public Function cgs(cursorToken As Integer) As Integer
+        Return SetCursor(cursorToken)
+    End Function
+
+#End Region
+
 End Module
