@@ -217,4 +217,44 @@ Module Functions
 
 #End Region
 
+#Region "conv"
+
+    ''' <summary>
+    ''' The format label of a file extension.
+    ''' </summary>
+    Public Function ejf(ByVal extension As String) As Object
+        Return New ContainerFormatMapper().ResolveContainerFormat(extension)
+    End Function
+
+    ''' <summary>
+    ''' Whether the MPEG-2 TS fixing program is on the PATH.
+    ''' </summary>
+    Public Function ejk() As Boolean
+        For Each folder As String In If(Environment.GetEnvironmentVariable("PATH"), String.Empty).Split(Path.PathSeparator)
+            Try
+                If File.Exists(Path.Combine(folder, Mpeg2TsFixer.FixerProgram)) OrElse File.Exists(Path.Combine(folder, Mpeg2TsFixer.FixerProgram & ".exe")) Then Return True
+            Catch ex As ArgumentException
+            End Try
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Opens an address with the system's handler (xdg-open outside Windows).
+    ''' </summary>
+    Public Sub ejn(ByVal url As String)
+        Try
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Process.Start(New ProcessStartInfo(url) With {.UseShellExecute = True})
+            Else
+                Process.Start(New ProcessStartInfo("xdg-open", """" & url & """") With {.UseShellExecute = False})
+            End If
+        Catch ex As ComponentModel.Win32Exception
+        End Try
+    End Sub
+
+    Public ReadOnly cgn As IFormatProvider = Globalization.CultureInfo.CurrentCulture
+
+#End Region
+
 End Module

@@ -14,7 +14,7 @@ Module PrerequisiteChecker
         ' later calls return here at once.
         If AppConfig.IsTrial Then Return True
 
-        Dim componentType As Type = Type.GetTypeFromProgID(StringTable.aug(-352573503))
+        Dim componentType As Type = If(Environment.OSVersion.Platform = PlatformID.Win32NT, Type.GetTypeFromProgID(StringTable.aug(-352573503)), Nothing)
         If componentType IsNot Nothing Then
             Try
                 Dim componentHandle As Object = Activator.CreateInstance(componentType)
