@@ -53,6 +53,9 @@ Friend Module AppConfig
     Public ReadOnly StoreFolderPath9 As String = IO.Path.Combine(StringTable.aug(-352578997), StringTable.aug(-352578846))
     Public ReadOnly StoreFolderPath10 As String = IO.Path.Combine(StringTable.aug(-352578997), StringTable.aug(-352578986))
 
+    Public ReadOnly MediaPlayerPath As String = StoreFolderPath2
+    Public ReadOnly DownloaderPath As String = StoreFolderPath3
+
     Public Function GetProfilePath() As String
         Return AppConfig.ProfilePath
     End Function

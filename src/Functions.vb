@@ -253,7 +253,222 @@ Module Functions
         End Try
     End Sub
 
-    Public ReadOnly cgn As IFormatProvider = Globalization.CultureInfo.CurrentCulture
+#End Region
+
+#Region "prov"
+
+    ''' <summary>
+    ''' The culture of the channels' pages and of the shown dates and numbers.
+    ''' </summary>
+    Public ReadOnly Culture As Globalization.CultureInfo = Globalization.CultureInfo.GetCultureInfo("fr-FR")
+
+    Public ReadOnly Property cgn As IFormatProvider
+        Get
+            Return Culture
+        End Get
+    End Property
+
+    Public ReadOnly Property InvariantCulture As Globalization.CultureInfo
+        Get
+            Return Globalization.CultureInfo.InvariantCulture
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Fetches url and returns the body, or with statusOnly the HTTP status code as text; an empty
+    ''' String on failure. cookies is created when Nothing and receives the response's cookies;
+    ''' headerValue receives the response header headerName (or, with no name, the final address).
+    ''' A postData makes a POST; a userAgent of "HEAD" makes a HEAD request. address, when set, is
+    ''' connected to in place of the host's own address. The role of reserved is not known.
+    ''' </summary>
+    Public Function cgs(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                        followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                        timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Dim response As Net.HttpWebResponse = Nothing
+        Try
+            If forceTls12 Then Net.ServicePointManager.SecurityProtocol = Net.ServicePointManager.SecurityProtocol Or Net.SecurityProtocolType.Tls12
+            Dim uri As New Uri(url)
+            Dim target As Uri = uri
+            If address IsNot Nothing Then
+                target = New UriBuilder(uri) With {.Host = If(address.AddressFamily = Net.Sockets.AddressFamily.InterNetworkV6, "[" & address.ToString() & "]", address.ToString())}.Uri
+            End If
+            Dim request As Net.HttpWebRequest = CType(Net.WebRequest.Create(target), Net.HttpWebRequest)
+            If address IsNot Nothing Then request.Host = uri.Authority
+            If cookies Is Nothing Then cookies = New Net.CookieContainer()
+            request.CookieContainer = cookies
+            request.AllowAutoRedirect = followRedirects
+            request.AutomaticDecompression = Net.DecompressionMethods.GZip Or Net.DecompressionMethods.Deflate
+            If timeout > 0 Then
+                request.Timeout = timeout
+                request.ReadWriteTimeout = timeout
+            End If
+            If String.Equals(userAgent, "HEAD", StringComparison.OrdinalIgnoreCase) Then
+                request.Method = "HEAD"
+                request.UserAgent = AppConfig.DefaultUserAgent
+            Else
+                request.UserAgent = If(userAgent, AppConfig.DefaultUserAgent)
+            End If
+            If referer IsNot Nothing Then request.Referer = referer
+            If headerLines IsNot Nothing Then
+                For Each line As String In headerLines
+                    Dim colon As Integer = line.IndexOf(":"c)
+                    If colon > 0 Then SetHeader(request, line.Substring(0, colon).Trim(), line.Substring(colon + 1).Trim())
+                Next
+            End If
+            If headers IsNot Nothing Then
+                For Each pair As KeyValuePair(Of String, String) In headers
+                    SetHeader(request, pair.Key, pair.Value)
+                Next
+            End If
+            If postData IsNot Nothing Then
+                Dim data As Byte() = If(encoding, Encoding.UTF8).GetBytes(postData)
+                request.Method = "POST"
+                If String.IsNullOrEmpty(request.ContentType) Then request.ContentType = "application/x-www-form-urlencoded"
+                request.ContentLength = data.Length
+                Using stream As IO.Stream = request.GetRequestStream()
+                    stream.Write(data, 0, data.Length)
+                End Using
+            End If
+            Try
+                response = CType(request.GetResponse(), Net.HttpWebResponse)
+            Catch ex As Net.WebException When ex.Response IsNot Nothing AndAlso (statusOnly OrElse Not followRedirects)
+                response = CType(ex.Response, Net.HttpWebResponse)
+            End Try
+            If headerName IsNot Nothing Then
+                headerValue = response.Headers(headerName)
+            Else
+                headerValue = response.ResponseUri.ToString()
+            End If
+            If statusOnly Then Return CInt(response.StatusCode).ToString(Globalization.CultureInfo.InvariantCulture)
+            If request.Method = "HEAD" Then Return String.Empty
+            Dim textEncoding As Encoding = encoding
+            If textEncoding Is Nothing Then
+                Try
+                    textEncoding = If(String.IsNullOrEmpty(response.CharacterSet), Encoding.UTF8, Encoding.GetEncoding(response.CharacterSet))
+                Catch ex As ArgumentException
+                    textEncoding = Encoding.UTF8
+                End Try
+            End If
+            Using reader As New IO.StreamReader(response.GetResponseStream(), textEncoding)
+                Return reader.ReadToEnd()
+            End Using
+        Catch ex As Exception When TypeOf ex Is Net.WebException OrElse TypeOf ex Is UriFormatException OrElse TypeOf ex Is IOException OrElse
+                                   TypeOf ex Is NotSupportedException OrElse TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ArgumentException OrElse
+                                   TypeOf ex Is Security.SecurityException
+            Return String.Empty
+        Finally
+            If response IsNot Nothing Then response.Close()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Sets a request header, through its property where the header is restricted.
+    ''' </summary>
+    Private Sub SetHeader(request As Net.HttpWebRequest, name As String, value As String)
+        Select Case name.ToLowerInvariant()
+            Case "accept" : request.Accept = value
+            Case "content-type" : request.ContentType = value
+            Case "referer" : request.Referer = value
+            Case "user-agent" : request.UserAgent = value
+            Case "host" : request.Host = value
+            Case Else : request.Headers(name) = value
+        End Select
+    End Sub
+
+    Public Function GetSource(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                              followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                              timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    Public Function DownloadString(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                                   followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                                   timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    Public Function GetHTML(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                            followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                            timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    Public Function GetURL(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                           followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                           timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    Public Function GetWebData(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                               followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                               timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    Public Function Download(url As String, ByRef cookies As Net.CookieContainer, postData As String, headerLines As String(), headerName As String, ByRef headerValue As String,
+                             followRedirects As Boolean, referer As String, headers As Dictionary(Of String, String), encoding As Encoding, statusOnly As Boolean,
+                             timeout As Integer, reserved As Boolean, forceTls12 As Boolean, address As Net.IPAddress, userAgent As String) As String
+        Return cgs(url, cookies, postData, headerLines, headerName, headerValue, followRedirects, referer, headers, encoding, statusOnly, timeout, reserved, forceTls12, address, userAgent)
+    End Function
+
+    ''' <summary>
+    ''' Text to append to a tool's arguments: a space, then the text on one line without quotes.
+    ''' </summary>
+    Public Function cgx(text As String) As String
+        If String.IsNullOrEmpty(text) Then Return String.Empty
+        Return " " & text.Replace("""", String.Empty).Replace(vbCr, " ").Replace(vbLf, " ").Replace(vbTab, " ").Trim()
+    End Function
+
+    ''' <summary>
+    ''' A file name without the characters Windows refuses in one (each becomes "_"), trimmed of
+    ''' spaces and trailing dots.
+    ''' </summary>
+    Public Function cgy(name As String) As String
+        If name Is Nothing Then Return String.Empty
+        Dim result As New StringBuilder(name.Length)
+        For Each c As Char In name
+            result.Append(If(c < " "c OrElse "\/:*?""<>|".IndexOf(c) >= 0, "_"c, c))
+        Next
+        Return result.ToString().Trim().TrimEnd("."c)
+    End Function
+
+    ''' <summary>
+    ''' The output file name as it goes into a tool's quoted arguments and into a path: a safe file
+    ''' name, so no quote or backslash can end the argument early.
+    ''' </summary>
+    Public Function cgs(fileName As String) As String
+        Return cgy(fileName)
+    End Function
+
+    ''' <summary>
+    ''' The digest that signs an address: MD5 of the UTF-8 text, as lower-case hexadecimal.
+    ''' </summary>
+    Public Function cgt(text As String) As String
+        Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
+            Dim hash As Byte() = md5.ComputeHash(Encoding.UTF8.GetBytes(text))
+            Return String.Concat(hash.Select(Function(b) b.ToString("x2", Globalization.CultureInfo.InvariantCulture)))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The token of an image address: the same digest as cgt.
+    ''' </summary>
+    Public Function GetToken(text As String) As String
+        Return cgt(text)
+    End Function
+
+    ''' <summary>
+    ''' Writes a duration given in milliseconds as h:mm:ss into buffer, at most capacity - 1
+    ''' characters; returns the length written.
+    ''' </summary>
+    Public Function cgs(milliseconds As Long, buffer As StringBuilder, capacity As Integer) As Integer
+        Dim duration As TimeSpan = TimeSpan.FromMilliseconds(milliseconds)
+        Dim text As String = String.Format(Globalization.CultureInfo.InvariantCulture, "{0}:{1:00}:{2:00}", Math.Floor(duration.TotalHours), duration.Minutes, duration.Seconds)
+        If text.Length > capacity - 1 Then text = text.Substring(0, Math.Max(capacity - 1, 0))
+        buffer.Length = 0
+        buffer.Append(text)
+        Return text.Length
+    End Function
 
 #End Region
 

@@ -1,0 +1,151 @@
+Imports System.Net
+
+''' <summary>
+''' Holds what a stream provider found.
+''' </summary>
+Public Class StreamProviderSelector
+
+    ''' <summary>
+    ''' One stream found on a page: either a command line for an external tool, or a stream the
+    ''' program's own downloaders read (HLS, HDS).
+    ''' </summary>
+    Public Class FoundFileCommandLine
+
+        Private _url As String
+        Private _name As String
+        Private _extension As String
+        Private _kind As DownloadListViewItem.DownloaderKind = DownloadListViewItem.DownloaderKind.External
+        Private _startInfo As ProcessStartInfo
+        Private _pageUrl As String
+        Private _address As IPAddress
+        Private _flag As Boolean
+        Private _cookies As CookieContainer
+        Private _manifestArgument As String
+        Private _isSelected As Boolean
+        Private _quality As String
+        Private _info As String
+        Private _sortKey As String
+        Private _isAlternate As Boolean
+        Private _subtitleName As String
+        Private _hasSub As Boolean
+        Private _uid As String
+        Private _formatDescription As String
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' A stream saved by an external tool.
+        ''' </summary>
+        Public Sub New(url As String, name As String, extension As String, startInfo As ProcessStartInfo, pageUrl As String, address As IPAddress, cookies As CookieContainer)
+            _url = url
+            _name = name
+            _extension = extension
+            _kind = DownloadListViewItem.DownloaderKind.External
+            _startInfo = startInfo
+            _pageUrl = pageUrl
+            _address = address
+            _cookies = cookies
+        End Sub
+
+        ''' <summary>
+        ''' A stream read by one of the program's downloaders.
+        ''' </summary>
+        Public Sub New(url As String, name As String, extension As String, kind As DownloadListViewItem.DownloaderKind, pageUrl As String, address As IPAddress, flag As Boolean, cookies As CookieContainer, manifestArgument As String)
+            _url = url
+            _name = name
+            _extension = extension
+            _kind = kind
+            _pageUrl = pageUrl
+            _address = address
+            _flag = flag
+            _cookies = cookies
+            _manifestArgument = manifestArgument
+        End Sub
+
+        Public Function dtc() As String
+            Return _url
+        End Function
+
+        ''' <summary>
+        ''' Marks the stream as the one to pick first.
+        ''' </summary>
+        Public Sub dtc(selected As Boolean)
+            _isSelected = selected
+        End Sub
+
+        Public Function dtd() As String
+            Return _name
+        End Function
+
+        Public Function dte() As String
+            Return _extension
+        End Function
+
+        Public Function dtf() As String
+            Return _pageUrl
+        End Function
+
+        Public Sub dtg(quality As String)
+            _quality = quality
+        End Sub
+
+        Public Sub dth(info As String)
+            _info = info
+        End Sub
+
+        Public Function dti() As String
+            Return _manifestArgument
+        End Function
+
+        Public Sub dtj(sortKey As String)
+            _sortKey = sortKey
+        End Sub
+
+        Public Function dtj() As String
+            Return _sortKey
+        End Function
+
+        Public Function ele() As ProcessStartInfo
+            Return _startInfo
+        End Function
+
+        Public Function elf() As DownloadListViewItem.DownloaderKind
+            Return _kind
+        End Function
+
+        Public Function elh() As IPAddress
+            Return _address
+        End Function
+
+        Public Function eli() As CookieContainer
+            Return _cookies
+        End Function
+
+        Public Function elk() As Boolean
+            Return _flag
+        End Function
+
+        Public Sub MarkAsAlternate()
+            _isAlternate = True
+        End Sub
+
+        Public Sub applysubname(name As String)
+            _subtitleName = name
+        End Sub
+
+        Public Sub SetHasSub(hasSub As Boolean)
+            _hasSub = hasSub
+        End Sub
+
+        Public Sub SetUid(uid As String)
+            _uid = uid
+        End Sub
+
+        Public Sub SetFormatDescription(description As String)
+            _formatDescription = description
+        End Sub
+
+    End Class
+
+End Class
