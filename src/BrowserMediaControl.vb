@@ -61,8 +61,10 @@ Public NotInheritable Class BrowserMediaControl
 
         ' Both process-wide calls run before InitializeComponent creates the WebBrowser. Their
         ' results are not checked, so construction goes on if either fails.
-        DisableCaching()
-        CoInternetSetFeatureEnabled(21, 2, True)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+            DisableCaching()
+            CoInternetSetFeatureEnabled(21, 2, True)
+        End If
         InitializeComponent()
     End Sub
 #End Region

@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms.VisualStyles
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public NotInheritable Class CaptionForm
     Inherits Form
 

@@ -200,7 +200,7 @@ Public NotInheritable Class CaptionForm
 
     Private Function IsAeroEnabled() As Boolean
         ' DWM exists only from Windows version 6, so dwmapi is not called on earlier systems.
-        If Environment.OSVersion.Version.Major < 6 Then
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse Environment.OSVersion.Version.Major < 6 Then
             IsAeroEnabled = False
         Else
             Dim enabled As Integer = 0

@@ -105,6 +105,7 @@ Public NotInheritable Class DownloadListViewItem
         ManifestFailed
         DRM
         DecipheringFailed
+        Running = Downloading
     End Enum
 
     Public Enum DownloaderKind

@@ -1,5 +1,3 @@
-Imports Microsoft.WindowsAPICodePack.Dialogs
-
 ''' <summary>
 ''' Special ListView for displaying items being downloaded.
 ''' </summary>
@@ -79,7 +77,6 @@ Public NotInheritable Class DownloadsListView
     ''' </summary>
     Public Sub ConfirmRemoveSelected()
         Dim confirmRes As DialogResult
-        Dim noMoreDialogs As TaskDialogResult
         ' At least one item must be selected, because the first selected item's text is read
         ' before the count is checked.
         Dim question = "Are you sure you want to cancel the download of '" & Me.SelectedItems(0).Text & "'?"
@@ -90,29 +87,6 @@ Public NotInheritable Class DownloadsListView
             buttonText = "Cancel their download"
             deleteButtonText = "Cancel and delete the local file"
         End If
-        ' Any exception while building or showing the task dialog falls back to a MessageBox
-        ' offering the same three choices.
-        Try
-            Dim cancelThisOneBtn As New TaskDialogButton("cancelDownloadBtn", buttonText)
-            ' The results map as follows: No cancels and keeps the file, Yes cancels and deletes
-            ' it, and Cancel backs out.
-            AddHandler cancelThisOneBtn.Click, Sub(btn As TaskDialogButton, args As EventArgs) DirectCast(btn.HostingDialog, TaskDialog).Close(TaskDialogResult.No)
-            Dim cancelCancelBtn As New TaskDialogButton("keepDownloadsBtn", deleteButtonText)
-            AddHandler cancelCancelBtn.Click, Sub(btn As TaskDialogButton, args As EventArgs) DirectCast(btn.HostingDialog, TaskDialog).Close(TaskDialogResult.Yes)
-            Dim goBackBtn As New TaskDialogButton("goBackBtn", "No, take me back!") With {.[Default] = True}
-            AddHandler goBackBtn.Click, Sub(btn As TaskDialogButton, args As EventArgs) DirectCast(btn.HostingDialog, TaskDialog).Close(TaskDialogResult.Cancel)
-            Dim confirmationDialog As New TaskDialog With {
-                .OwnerWindowHandle = Me.Handle,
-                .Caption = Application.ProductName,
-                .Icon = TaskDialogStandardIcon.Information,
-                .InstructionText = question,
-                .Text = "This will delete the local file!" & New String(Environment.NewLine, 2) & "This is necessary to correctly cancel your download."}
-            confirmationDialog.Controls.Add(cancelThisOneBtn)
-            confirmationDialog.Controls.Add(cancelCancelBtn)
-            confirmationDialog.Controls.Add(goBackBtn)
-            noMoreDialogs = confirmationDialog.Show()
-            If noMoreDialogs = TaskDialogResult.Cancel Then Exit Sub
-        Catch
             If Me.SelectedItems.Count > 1 Then
                 ' Button3 (Cancel) is the default. Yes deletes the files and No only stops the
                 ' download.
@@ -121,14 +95,12 @@ Public NotInheritable Class DownloadsListView
                 confirmRes = MessageBox.Show("The file '" & Me.SelectedItems(0).Text & "' will be deleted." & New String(Environment.NewLine, 2) & "Are you sure you want to cancel the selected download?" & New String(Environment.NewLine, 2) & "OK to yes, Cancel to Cancel.", Application.ProductName, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button3)
             End If
             If confirmRes = DialogResult.Cancel Then Exit Sub
-        End Try
         For Each si As DownloadListViewItem In Me.SelectedItems
             If si.GetState() = DownloadListViewItem.DownloadState.Running Then
                 ' These kinds are stopped through their downloader; any other kind runs as a
                 ' separate process.
                 If si.GetSourceType() = DownloadListViewItem.DownloaderKind.AdobeHTTPDynamicStreaming OrElse si.GetSourceType() = DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming OrElse si.GetSourceType() = DownloadListViewItem.DownloaderKind.HTTP Then
-                    ' Only one of the two results is set, depending on which dialog was shown.
-                    If noMoreDialogs = TaskDialogResult.Yes OrElse confirmRes = DialogResult.Yes Then
+                    If confirmRes = DialogResult.Yes Then
                         ' Deleting local file
                         si.StopDownloader(True)
                         Try
@@ -161,7 +133,7 @@ Public NotInheritable Class DownloadsListView
                     End Try
                     ' The ID is recorded even when Kill failed.
                     Functions.KilledProcessPIDs.Add(si.GetTotalBytes())
-                    If noMoreDialogs = TaskDialogResult.Yes OrElse confirmRes = DialogResult.Yes Then
+                    If confirmRes = DialogResult.Yes Then
                         ' Waits until GetProcessById throws, meaning the process is gone, before
                         ' its files are deleted.
                         Do

@@ -472,4 +472,223 @@ Module Functions
 
 #End Region
 
+#Region "dl"
+
+    ''' <summary>
+    ''' What a programme request asks for: nothing (0), a download, watching in the program, or
+    ''' watching in an external player.
+    ''' </summary>
+    Public Enum DownloadMode
+        None = 0
+        Download
+        Watch
+        WatchExternal
+    End Enum
+
+    ''' <summary>
+    ''' Counts the downloads running at once: a stream download counts from the start of its worker
+    ''' (Refresh) and an external tool from its start (Add, xm) until it finishes (ItemFinished) or
+    ''' its row is removed (ReloadQueue).
+    ''' </summary>
+    Public NotInheritable Class DownloadCounter
+        Private _running As Integer
+
+        Public Sub Add()
+            Threading.Interlocked.Increment(_running)
+        End Sub
+
+        Public Sub xm()
+            Add()
+        End Sub
+
+        Public Sub Refresh()
+            Add()
+        End Sub
+
+        ''' <summary>
+        ''' stoppedByUser is True for a paused or cancelled download; either way it no longer runs.
+        ''' </summary>
+        Public Sub ItemFinished(stoppedByUser As Boolean)
+            Release()
+        End Sub
+
+        ''' <summary>
+        ''' removed is True when a running row was taken out of the list.
+        ''' </summary>
+        Public Sub ReloadQueue(removed As Boolean)
+            If removed Then Release()
+        End Sub
+
+        Private Sub Release()
+            Dim current As Integer
+            Do
+                current = _running
+                If current = 0 Then Return
+            Loop Until Threading.Interlocked.CompareExchange(_running, current - 1, current) = current
+        End Sub
+    End Class
+
+    Public ReadOnly DownloadQueue As New DownloadCounter
+    Public ReadOnly Playlist As DownloadCounter = DownloadQueue
+    Public ReadOnly NumberOfRunningDownloads As DownloadCounter = DownloadQueue
+    Public ReadOnly cgp As DownloadCounter = DownloadQueue
+
+    ''' <summary>
+    ''' Ids of the external processes the user stopped.
+    ''' </summary>
+    Public ReadOnly KilledProcessPIDs As New List(Of Long)
+
+    ''' <summary>
+    ''' The length of the file in bytes, or 0 when it cannot be read.
+    ''' </summary>
+    Public Function GetFileSize(path As String) As Long
+        Try
+            Return New FileInfo(path).Length
+        Catch
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' A byte count as short text with three significant digits, like StrFormatByteSize:
+    ''' "532 bytes", "1.30 KB", "2.75 MB".
+    ''' </summary>
+    Public Function cgs(size As Long) As String
+        If size < 1024 AndAlso size > -1024 Then Return size.ToString(Globalization.CultureInfo.CurrentCulture) & " bytes"
+        Dim units As String() = {"KB", "MB", "GB", "TB", "PB", "EB"}
+        Dim value As Double = size / 1024.0
+        Dim unit As Integer = 0
+        Do While Math.Abs(value) >= 1024 AndAlso unit < units.Length - 1
+            value /= 1024
+            unit += 1
+        Loop
+        Dim decimals As Integer = If(Math.Abs(value) >= 100, 0, If(Math.Abs(value) >= 10, 1, 2))
+        Dim factor As Double = Math.Pow(10, decimals)
+        value = Math.Truncate(value * factor) / factor
+        Return value.ToString("F" & decimals, Globalization.CultureInfo.CurrentCulture) & " " & units(unit)
+    End Function
+
+    Public Function FormatUFS(size As Long) As String
+        Return cgs(size)
+    End Function
+
+    ''' <summary>
+    ''' The handle of the program's active window, or IntPtr.Zero when another program is in front.
+    ''' </summary>
+    Public Function cgs() As IntPtr
+        Dim active As Form = Form.ActiveForm
+        If active Is Nothing OrElse Not active.IsHandleCreated Then Return IntPtr.Zero
+        Return active.Handle
+    End Function
+
+    ''' <summary>
+    ''' Tells the user that the stream found is protected and cannot be saved from this source.
+    ''' </summary>
+    Public Sub UIShowWrongSourceTip(asError As Boolean)
+        MessageBox.Show(Form.ActiveForm, "This video is protected (DRM) and cannot be downloaded from this source.", Application.ProductName, MessageBoxButtons.OK, If(asError, MessageBoxIcon.Error, MessageBoxIcon.Information))
+    End Sub
+
+    ''' <summary>
+    ''' Tells the user that the server refused the programme (HTTP 401 or 403), as it does for
+    ''' age-restricted programmes outside their hours.
+    ''' </summary>
+    Public Sub ShowAgeRestrictionNotice(asError As Boolean)
+        MessageBox.Show(Form.ActiveForm, "Access to this programme was refused. Age-restricted programmes can only be watched or downloaded during their permitted hours.", Application.ProductName, MessageBoxButtons.OK, If(asError, MessageBoxIcon.Error, MessageBoxIcon.Information))
+    End Sub
+
+#End Region
+
+#Region "main"
+
+    <DllImport("user32.dll", EntryPoint:="SendMessage")>
+    Private Function SendMessage(hWnd As IntPtr, msg As UInteger, wParam As IntPtr, lParam As IntPtr) As IntPtr
+    End Function
+
+    ''' <summary>
+    ''' SendMessage's shape. Outside Windows no control has a native window to send to, and the
+    ''' answer is zero.
+    ''' </summary>
+    Public Function cgs(hWnd As IntPtr, msg As UInteger, wParam As IntPtr, lParam As IntPtr) As IntPtr
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return IntPtr.Zero
+        Return SendMessage(hWnd, msg, wParam, lParam)
+    End Function
+
+    ''' <summary>
+    ''' Writes a setting of the settings file (the Options dialog's name for the INI writer).
+    ''' </summary>
+    Public Function WriteRegistryValue(section As String, key As String, value As String, file As String) As Boolean
+        Return cgs(section, key, value, file)
+    End Function
+
+    Public Function WriteSetting(section As String, key As String, value As String, file As String) As Boolean
+        Return cgs(section, key, value, file)
+    End Function
+
+    ''' <summary>
+    ''' The folder name of a channel, from its label.
+    ''' </summary>
+    Public Function GetChannelFolderName(label As String) As String
+        Return cgy(label)
+    End Function
+
+    Public Function GetProviderName(label As String) As String
+        Return cgy(label)
+    End Function
+
+    Public Function SanitizeFileName(name As String) As String
+        Return cgy(name)
+    End Function
+
+    Public Function ValidFileNamePart(name As String) As String
+        Return cgy(name)
+    End Function
+
+    ''' <summary>
+    ''' Drops from a path the characters no path may hold.
+    ''' </summary>
+    Public Sub RemoveInvalidChars(ByRef path As String)
+        If path Is Nothing Then Return
+        For Each c As Char In IO.Path.GetInvalidPathChars()
+            path = path.Replace(c.ToString(), String.Empty)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Turns a name or path into ASCII: accented letters lose their accents, other characters
+    ''' outside ASCII are dropped.
+    ''' </summary>
+    Public Sub MakeWebSubdirectories(ByRef path As String)
+        If path Is Nothing Then Return
+        Dim result As New StringBuilder(path.Length)
+        For Each c As Char In path.Normalize(NormalizationForm.FormD)
+            If AscW(c) < 128 Then result.Append(c)
+        Next
+        path = result.ToString()
+    End Sub
+
+    ''' <summary>
+    ''' A custom file name format made safe: each part is a safe file name; with allowFolders the
+    ''' parts stay separated by the directory separator, else they are joined.
+    ''' </summary>
+    Public Function SanitizeFilenameFormat(format As String, allowFolders As Boolean) As String
+        If String.IsNullOrEmpty(format) Then Return format
+        Dim parts As String() = format.Split(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar).Select(Function(part) cgy(part)).Where(Function(part) part <> String.Empty).ToArray()
+        Return String.Join(If(allowFolders, IO.Path.DirectorySeparatorChar.ToString(), String.Empty), parts)
+    End Function
+
+    ''' <summary>
+    ''' The addresses typed on the custom-address page, kept in the settings file.
+    ''' </summary>
+    Public NotInheritable Class ProgramHistory
+        Public Shared Sub saveProgramHistorys()
+            Dim items As ComboBox.ObjectCollection = AppHost.GetMainForm().cboUrl.Items
+            cgs("History", Nothing, Nothing, AppConfig.SettingsFilePath)
+            For i As Integer = 0 To items.Count - 1
+                cgs("History", CStr(i), CStr(items(i)), AppConfig.SettingsFilePath)
+            Next
+        End Sub
+    End Class
+
+#End Region
+
 End Module

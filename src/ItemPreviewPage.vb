@@ -106,7 +106,7 @@ Public NotInheritable Class ItemPreviewPage
         Dim padding As Integer = CInt(Font.SizeInPoints / 2)
 
         'load shadow gradient
-        Dim shadowGradient As LinearGradientBrush = New LinearGradientBrush(New Rectangle(thmbLeft, textTop + headerSize.Height + padding, thmbRight - thmbLeft + 1, 100), Color.FromArgb(50, Me.accentColor.R, Me.accentColor.G, Me.accentColor.B), IIf(Application.RenderWithVisualStyles, Color.Transparent, SystemColors.ButtonFace), 90.0F)
+        Dim shadowGradient As LinearGradientBrush = New LinearGradientBrush(New Rectangle(thmbLeft, textTop + headerSize.Height + padding, thmbRight - thmbLeft + 1, 100), Color.FromArgb(50, Me.accentColor.R, Me.accentColor.G, Me.accentColor.B), If(Application.RenderWithVisualStyles, Color.Transparent, SystemColors.ButtonFace), 90.0F)
 
         'create shadow
         Try
@@ -479,13 +479,13 @@ Public NotInheritable Class ItemPreviewPage
             Dim details As ItemDetails = CType(e.Result(1), ItemDetails)
             Dim saveWhenDone As Boolean = CBool(e.Result(2))
             If details.Notes IsNot Nothing Then
-                item.Identifier2(details.Notes)
+                item.Identifier2 = details.Notes
             End If
 
             'write the date to the list view column
             If details.Date <> DateTime.MinValue OrElse item.Length2() = 101 Then
                 Me.itemDate = details.Date
-                item.Created2(details.Date)
+                item.Created2 = details.Date
 
                 Dim finalTime() As Char
                 If details.HasParsedDate Then
@@ -509,13 +509,13 @@ Public NotInheritable Class ItemPreviewPage
 
             If item.Length2() = 48 Then
                 item.SubItems(1).Text = details.Title
-                item.Target2(details.Title)
-                item.Source2(details.Title)
+                item.Target2 = details.Title
+                item.Source2 = details.Title
             End If
 
             item.Text = item.SubItems(1).Text
 
-            item.Flagged2(True)
+            item.Flagged2 = True
             Me.isWaiting = False
             Me.Refresh()
             ' The primary and start buttons are enabled only once the latest details have arrived.
@@ -555,7 +555,7 @@ Public NotInheritable Class ItemPreviewPage
                 If item.Parent2() Is Nothing Then
                     address = item.Identifier2()
                     page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                    item.Identifier2(address)
+                    item.Identifier2 = address
                     If String.IsNullOrEmpty(page) Then Exit Select
 
                     If item.Length2() = 68 Or item.Length2() = 11 Or item.Length2() = 20 Then
@@ -617,7 +617,7 @@ Public NotInheritable Class ItemPreviewPage
                 If selectedIndex = 10 Then
                     address = item.Identifier2()
                     page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, System.Text.Encoding.UTF8, False, 0, False, False, Nothing, Nothing)
-                    item.Identifier2(address)
+                    item.Identifier2 = address
                     If Not String.IsNullOrEmpty(page) Then
                         details.Description = WebUtility.HtmlDecode(Regex.Match(page, StringTable.GetString(-352498028), RegexOptions.IgnoreCase Or RegexOptions.Singleline).Groups(1).Value)
 
@@ -652,7 +652,7 @@ Public NotInheritable Class ItemPreviewPage
             Case 12, 25
                 address = item.Identifier2()
                 page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, System.Text.Encoding.UTF8, False, 0, False, False, Nothing, Nothing)
-                item.Identifier2(address)
+                item.Identifier2 = address
                 If Not String.IsNullOrEmpty(page) Then
                     ' The longer of the two texts is kept in case one of them is cut short.
                     Dim fullText As String = Regex.Match(page, StringTable.GetString(-352499348), RegexOptions.IgnoreCase Or RegexOptions.Singleline).Groups(1).Value.Trim()
@@ -670,7 +670,7 @@ Public NotInheritable Class ItemPreviewPage
             Case 13
                 address = item.Identifier2()
                 page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                item.Identifier2(address)
+                item.Identifier2 = address
                 If Not String.IsNullOrEmpty(page) Then
                     Dim document As HtmlAgilityPack.HtmlDocument = New HtmlAgilityPack.HtmlDocument
                     document.LoadHtml(page)
@@ -697,7 +697,7 @@ Public NotInheritable Class ItemPreviewPage
                 If selectedIndex > 2 Then
                     address = item.Identifier2()
                     page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                    item.Identifier2(address)
+                    item.Identifier2 = address
                     If Not String.IsNullOrEmpty(page) Then
                         'extract date
                         Dim dateString As String = Regex.Match(page, StringTable.GetString(-352499552)).Groups(1).Value
@@ -712,7 +712,7 @@ Public NotInheritable Class ItemPreviewPage
             Case 18
                 address = item.Identifier2()
                 page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                item.Identifier2(address)
+                item.Identifier2 = address
                 If Not String.IsNullOrEmpty(page) Then
                     Dim durationMatch As Match = Regex.Match(page, StringTable.GetString(-352499503), RegexOptions.IgnoreCase Or RegexOptions.ExplicitCapture Or RegexOptions.Singleline)
                     Try
@@ -729,7 +729,7 @@ Public NotInheritable Class ItemPreviewPage
             Case 24
                 address = item.Identifier2()
                 page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                item.Identifier2(address)
+                item.Identifier2 = address
                 If Not String.IsNullOrEmpty(page) Then
                     Dim document As New HtmlAgilityPack.HtmlDocument
                     document.LoadHtml(page)
@@ -741,7 +741,7 @@ Public NotInheritable Class ItemPreviewPage
             Case 100
                 address = item.Identifier2()
                 page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
-                item.Identifier2(address)
+                item.Identifier2 = address
                 If Not String.IsNullOrEmpty(page) Then
                     Dim durationMatch As Match = Regex.Match(page, StringTable.GetString(-352498854), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
                     Try

@@ -4,6 +4,7 @@
 Partial Public Class Main
 
     Private ReadOnly _statusProvider As New StatusProvider(Me)
+    Private _guidePage As EPGGrid
 
     Friend Function GetChannelSelector() As PlainComboBox
         Return categories
@@ -60,6 +61,13 @@ Partial Public Class Main
 
     Friend Function GetInfoProvider() As ListContextMenu
         Return watchContextMenu
+    End Function
+
+    ''' <summary>
+    ''' The open TV guide, or Nothing.
+    ''' </summary>
+    Friend Function GetGuidePage() As EPGGrid
+        Return _guidePage
     End Function
 
     Friend Function GetProgramsTab() As TabPage

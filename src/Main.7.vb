@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports Microsoft.WindowsAPICodePack.Dialogs
 
 Partial Public Class Main
     Inherits Form
@@ -59,38 +58,17 @@ Partial Public Class Main
                         GetLogoPicture().Visible = False
                     Case Else
                         Dim result As DialogResult = DialogResult.None
-                        Dim Res As TaskDialogResult = TaskDialogResult.None
                         ' Channel numbers start at 1 and ChannelLabels at 0, so channel 3 reads
                         ' ChannelLabels(2).
                         Dim ErrorText As String = CoreResources.Resources.ErrorReleaseSearch + _
                                                     AppData.ChannelLabels(CInt(sender.GetChannelNumber() - 1UL)) + _
                                                     My.Resources.ErrorTryAgain
-                        Try
-                            With New TaskDialog() With { _
-                                .OwnerWindowHandle = Handle, _
-                                .Caption = Application.ProductName, _
-                                .Icon = TaskDialogStandardIcon.Error, _
-                                .InstructionText = CoreResources.Resources.ErrorProblem, _
-                                .Text = ErrorText, _
-                                .StandardButtons = TaskDialogStandardButtons.Retry Or TaskDialogStandardButtons.Cancel _
-                                }
-                                ' Icon and InstructionText are set again once the dialog is open,
-                                ' so they apply to the live dialog.
-                                AddHandler .Opened, Sub(dialog As TaskDialog, args As EventArgs)
-                                                        dialog.Icon = dialog.Icon
-                                                        dialog.InstructionText = dialog.InstructionText
-                                                    End Sub
-                                Res = .Show()
-                            End With
-                        Catch ex As Exception
                             ' If the task dialog cannot be shown, a plain message box asks the
                             ' same Retry/Cancel question.
                             result = MessageBox.Show(CoreResources.Resources.ErrorProblem & New String(CChar(Environment.NewLine), 2) & _
                                                      ErrorText, Application.ProductName, _
                                                      MessageBoxButtons.RetryCancel, MessageBoxIcon.Error)
-                        End Try
-                        ' Only one of the two dialogs ran; the other result stays None.
-                        If result = DialogResult.Retry Or Res = TaskDialogResult.Retry Then
+                        If result = DialogResult.Retry Then
                             Dim tmpWorker As New DownloadWorker With {.WorkerReportsProgress = True, _
                                                                       .WorkerSupportsCancellation = True}
                             tmpWorker.SetChannelNumber(sender.GetChannelNumber())

@@ -98,6 +98,10 @@ Public NotInheritable Class ProxySettings
         [Off] = 0
         [On] = 1
         [Null] = 2
+        ' The names the Options dialog uses.
+        System = [Off]
+        HTTP = [On]
+        None = [Null]
     End Enum
 
 #End Region

@@ -1,9 +1,51 @@
 Imports System.Net
 
 ''' <summary>
-''' Holds what a stream provider found.
+''' Holds what a stream provider found, and the providers, in the order they are asked.
 ''' </summary>
 Public Class StreamProviderSelector
+
+    ''' <summary>
+    ''' One instance of each provider, built once: the sites' own providers first, the general
+    ''' page readers last.
+    ''' </summary>
+    Public Shared ReadOnly Providers As New List(Of StreamProvider) From {
+        New StreamProviders.Arte(), New StreamProviders.Brightcove(), New StreamProviders.CanalPlus(),
+        New StreamProviders.MTVNetworks(), New StreamProviders.TahitiNuiTelevision(), New StreamProviders.Vimeo(),
+        New StreamProviders.beINSPORT(), New ApiStreamProvider(), New AppleLiveStreamProvider(),
+        New XmlManifestStreamProvider(), New JsonCdnStreamProvider(), New DynamicStreamProvider(),
+        New MirrorStreamProvider(), New XmlStreamProvider(), New HtmlJsonStreamProvider(),
+        New HtmlScriptStreamProvider(), New JsonStreamProvider(), New XmlStreamProvider2(),
+        New AdobeHdsStreamProvider(), New HlsPlaylistStreamProvider(), New PlaylistStreamProvider(),
+        New RegexStreamProvider(), New HtmlStreamProvider()}
+
+    ''' <summary>
+    ''' The streams of a page: each provider that handles its host is asked in turn, until one
+    ''' answers; one that returns Nothing passes the page on.
+    ''' </summary>
+    Public Shared Function FindStreams(pageUri As Uri) As List(Of FoundFileCommandLine)
+        For Each provider As StreamProvider In Providers
+            If provider.HandlesThisDomain(pageUri.Host) Then
+                Dim found As List(Of FoundFileCommandLine) = provider.GetURL(pageUri)
+                If found IsNot Nothing Then Return found
+            End If
+        Next
+        Return New List(Of FoundFileCommandLine)()
+    End Function
+
+    ''' <summary>
+    ''' The streams a search text such as "scheme:words" finds, from the provider of its scheme.
+    ''' </summary>
+    Public Shared Function Search(text As String) As List(Of FoundFileCommandLine)
+        Dim scheme As String = text.Substring(0, text.IndexOf(":"c) + 1)
+        For Each provider As StreamProvider In Providers
+            If provider.HandlesThisScheme(scheme) Then
+                Dim found As List(Of FoundFileCommandLine) = provider.GetURLFromSearch(text)
+                If found IsNot Nothing Then Return found
+            End If
+        Next
+        Return New List(Of FoundFileCommandLine)()
+    End Function
 
     ''' <summary>
     ''' One stream found on a page: either a command line for an external tool, or a stream the

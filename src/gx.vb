@@ -609,6 +609,14 @@ Public NotInheritable Class PlayerList
         Return _players.FindAll(Function(p) p.IsAvailable() Or includeAll)
     End Function
 
+    Public Function GetPlayers(includeAll As Boolean) As List(Of Captvty.Player)
+        Return FindPlayers(includeAll)
+    End Function
+
+    Public Function bjx(includeAll As Boolean) As List(Of Captvty.Player)
+        Return FindPlayers(includeAll)
+    End Function
+
     Public Function HasRemovablePlayer() As Boolean
         For Each p As Captvty.Player In _players
             If p.GetKind() = Captvty.Player.SourceKind.Custom Then Return True

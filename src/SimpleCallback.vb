@@ -1,0 +1,4 @@
+''' <summary>
+''' Work handed to a window's thread through Invoke.
+''' </summary>
+Public Delegate Sub SimpleCallback()
