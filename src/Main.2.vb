@@ -4,7 +4,7 @@ Partial Public Class Main
 	Friend WithEvents NinthChannelButton As ChannelButton
 	Friend WithEvents ChannelNumberLabel As Label
 
-	Private Sub StartChannelLoad(ByVal sender As Object, ByVal e As EventArgs) Handles rio2016Button.Click, Me.FormClosing, Me.FormClosed
+	Private Sub StartChannelLoad(ByVal sender As Object, ByVal e As EventArgs) Handles rio2016Button.Click
 		GetStatusProvider.SetBusy(True)
 		' The cached pairs are cleared before the worker starts so its progress reports fill an
 		' empty list rather than adding to the previous channel's.
