@@ -57,6 +57,17 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
+    ''' The start-up work: the status tab's checks and the free disk space.
+    ''' </summary>
+    Private Sub Main_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        checkVersionWorker.RunWorkerAsync()
+        ipLookupWorker.RunWorkerAsync()
+        tcp1935CheckWorker.RunWorkerAsync()
+        proxyCheckWorker.RunWorkerAsync()
+        freeDiskSpaceTimer.Start()
+    End Sub
+
+    ''' <summary>
     ''' Keeps the window's placement, "state:left:top:width:height", where Main.New reads it back.
     ''' </summary>
     Private Sub Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

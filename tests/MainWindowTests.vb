@@ -7,7 +7,6 @@ Public Class MainWindowTests
         Dim first As Main = Captvty.My.MyProject.Forms.Main
         Try
             first.Show()
-            Application.DoEvents()
             Assert.Equal(6, first.mainTabControl.TabPages.Count)
             Assert.Contains(first.downloadsTab, first.mainTabControl.TabPages.Cast(Of TabPage))
             Assert.Equal(43, first.horizontalButtonsPanel.Controls.OfType(Of ChannelButton)().Count())
