@@ -33,6 +33,15 @@ Public Class ChannelButton
     Public Property DirectProvider As String = String.Empty
     Public Property ProviderTarget As String
 
+    ''' <summary>
+    ''' The main window selects the channel before the channel's own loader runs.
+    ''' </summary>
+    Protected Overrides Sub OnClick(e As EventArgs)
+        Dim window As Main = TryCast(FindForm(), Main)
+        If window IsNot Nothing Then window.SelectChannel(Me)
+        MyBase.OnClick(e)
+    End Sub
+
     Public Function buq() As UInteger
         Return CUInt(Channel)
     End Function

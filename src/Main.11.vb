@@ -6,6 +6,24 @@ Partial Public Class Main
     Private ReadOnly _statusProvider As New StatusProvider(Me)
     Private _guidePage As EPGGrid
 
+    ''' <summary>
+    ''' What every channel click does first: the running listing stops, the channel becomes the
+    ''' selected one, its lists are emptied and its page shown (the custom-address page for the
+    ''' custom-address button).
+    ''' </summary>
+    Friend Sub SelectChannel(button As ChannelButton)
+        If _downloadWorker IsNot Nothing Then
+            _downloadWorker.CancelAsync()
+            _downloadWorker.GetCancelEvent().Set()
+        End If
+        AppData.SelectedChannelIndex = CInt(button.Channel)
+        programsListView.Items.Clear()
+        categories.Items.Clear()
+        Dim isCustom As Boolean = button.Channel = AppData.Channel.Custom
+        customUrlPanel.Visible = isCustom
+        If isCustom Then customUrlPanel.BringToFront()
+    End Sub
+
     Friend Function GetChannelSelector() As PlainComboBox
         Return categories
     End Function

@@ -53,6 +53,8 @@ Partial Public Class Main
         Next
 
         programsListView.ListViewItemSorter = _columnSorter
+        ' The programme list shows dates in the culture's short date and time.
+        AppConfig.ProfilePath = "g"
         lblVersion.Text = Application.ProductVersion
     End Sub
 

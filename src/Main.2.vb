@@ -38,7 +38,7 @@ Partial Public Class Main
 		fSearch.Focus()
 	End Sub
 
-	Private Sub StartGuideLoad(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub StartGuideLoad(ByVal sender As Object, ByVal e As EventArgs) Handles tf1Button.Click
 		GetStatusProvider.SetBusy(True)
 		' Both id lists are cleared before loading so entries from the previous channel do not
 		' survive.
@@ -58,7 +58,7 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = False
 	End Sub
 
-	Private Sub ShowChannelList(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub ShowChannelList(ByVal sender As Object, ByVal e As EventArgs) Handles france2Button.Click
 		GetChannelSelector.Items.Clear()
 		GetChannelSelector.Items.AddRange(AppData.TimeSlotLabels)
 		' Setting index 0 requires at least one item, so TimeSlotLabels must not be empty.
@@ -66,7 +66,7 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = True
 	End Sub
 
-	Private Sub ShowExtendedChannelList(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub ShowExtendedChannelList(ByVal sender As Object, ByVal e As EventArgs) Handles france3Button.Click
 		GetChannelSelector.Items.Clear()
 		GetChannelSelector.Items.AddRange(AppData.TimeSlotLabels)
 		' Time slots are added before genres, so index 0 always selects the first time slot.
@@ -75,7 +75,7 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = True
 	End Sub
 
-	Private Sub StartRegionLoad(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub StartRegionLoad(ByVal sender As Object, ByVal e As EventArgs) Handles canalPlusButton.Click
 		GetStatusProvider.SetBusy(True)
 		AppData.RecordedTitles.Clear()
 		AppData.ScheduledTitles.Clear()
@@ -91,7 +91,7 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = False
 	End Sub
 
-	Private Sub ShowRegionChannelList(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub ShowRegionChannelList(ByVal sender As Object, ByVal e As EventArgs) Handles france5Button.Click
 		GetChannelSelector.Items.Clear()
 		GetChannelSelector.Items.AddRange(AppData.TimeSlotLabels)
 		' Time slots come first here too, so the default selection is a time slot.
@@ -100,11 +100,11 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = True
 	End Sub
 
-	Private Sub ShowPreset(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub ShowPreset(ByVal sender As Object, ByVal e As EventArgs) Handles m6Button.Click, w9Button.Click, sixTerButton.Click
 		GetChannelSelector.FillItems(AppData.ColumnHeaders)
 	End Sub
 
-	Private Sub StartArchiveLoad(ByVal sender As Object, ByVal e As EventArgs)
+	Private Sub StartArchiveLoad(ByVal sender As Object, ByVal e As EventArgs) Handles arteButton.Click
 		GetStatusProvider.SetBusy(True)
 		' The pending pairs are cleared before the worker starts so discovery begins from an empty
 		' list.

@@ -11,7 +11,7 @@ Partial Public Class Main
     ''' handler appends to, wire the three worker events, start the worker, then lock the
     ''' selector until the completion handler fills it.
     ''' </summary>
-    Private Sub ClickLoadLiveChannels(sender As Object, e As EventArgs)
+    Private Sub ClickLoadLiveChannels(sender As Object, e As EventArgs) Handles d8Button.Click
         GetStatusProvider().bmw(True)
         ' ChannelIdList and ProgramIdList are cleared and seeded together so the same index
         ' refers to the same entry in both; clearing only one would shift every later pair.
@@ -50,7 +50,7 @@ Partial Public Class Main
     ''' Same sequence as the live loader, but these two lists start empty with no seeded first
     ''' entry.
     ''' </summary>
-    Private Sub ClickLoadChannelList(sender As Object, e As EventArgs)
+    Private Sub ClickLoadChannelList(sender As Object, e As EventArgs) Handles tmcButton.Click
         GetStatusProvider().bmw(True)
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
@@ -66,7 +66,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadEpg(sender As Object, e As EventArgs)
+    Private Sub ClickLoadEpg(sender As Object, e As EventArgs) Handles nt1Button.Click
         GetStatusProvider().bmw(True)
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
@@ -86,7 +86,7 @@ Partial Public Class Main
     ''' Unlike the loaders that reset the images, this one leaves the channel images, logo and
     ''' focus as they are.
     ''' </summary>
-    Private Sub ClickLoadRecordings(sender As Object, e As EventArgs)
+    Private Sub ClickLoadRecordings(sender As Object, e As EventArgs) Handles nrj12Button.Click, cherie25Button.Click
         GetStatusProvider().bmw(True)
         AppData.StreamPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
@@ -98,7 +98,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadFavorites(sender As Object, e As EventArgs)
+    Private Sub ClickLoadFavorites(sender As Object, e As EventArgs) Handles lcpButton.Click
         GetStatusProvider().bmw(True)
         AppData.CredentialPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
@@ -110,7 +110,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadArchive(sender As Object, e As EventArgs)
+    Private Sub ClickLoadArchive(sender As Object, e As EventArgs) Handles publicSenatButton.Click
         GetStatusProvider().bmw(True)
         AppData.SeenIds.Clear()
         AppData.QueuedIds.Clear()
@@ -127,7 +127,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ShowLoadedItems(sender As Object, e As EventArgs)
+    Private Sub ShowLoadedItems(sender As Object, e As EventArgs) Handles france4Button.Click
         ' Clearing first replaces the items; AddRange alone would append to the old ones.
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.TimeSlotLabels)
@@ -136,7 +136,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadSeries(sender As Object, e As EventArgs)
+    Private Sub ClickLoadSeries(sender As Object, e As EventArgs) Handles bfmtvButton.Click
         GetStatusProvider().bmw(True)
         AppData.FailedIds.Clear()
         AppData.RetryIds.Clear()
@@ -152,7 +152,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadSeasons(sender As Object, e As EventArgs)
+    Private Sub ClickLoadSeasons(sender As Object, e As EventArgs) Handles bfmBusinessButton.Click
         GetStatusProvider().bmw(True)
         AppData.ExpiredIds.Clear()
         AppData.SkippedIds.Clear()
@@ -168,7 +168,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ShowSeasonItems(sender As Object, e As EventArgs)
+    Private Sub ShowSeasonItems(sender As Object, e As EventArgs) Handles iteleButton.Click
         GetChannelSelector().Items.Clear()
         ' AcceptHeaders is copied to an array, so later changes to the list do not reach the
         ' selector until it is filled again.
@@ -178,7 +178,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadEpisodes(sender As Object, e As EventArgs)
+    Private Sub ClickLoadEpisodes(sender As Object, e As EventArgs) Handles btnD17.Click
         GetStatusProvider().bmw(True)
         AppData.CookieNames.Clear()
         AppData.CookieValues.Clear()
@@ -196,21 +196,21 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ShowEpisodeItems(sender As Object, e As EventArgs)
+    Private Sub ShowEpisodeItems(sender As Object, e As EventArgs) Handles gulliButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.RedirectTargets)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ShowDefaultItems(sender As Object, e As EventArgs)
+    Private Sub ShowDefaultItems(sender As Object, e As EventArgs) Handles franceOButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.TimeSlotLabels)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadMovies(sender As Object, e As EventArgs)
+    Private Sub ClickLoadMovies(sender As Object, e As EventArgs) Handles hd1Button.Click
         GetStatusProvider().bmw(True)
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
@@ -226,7 +226,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadGenres(sender As Object, e As EventArgs)
+    Private Sub ClickLoadGenres(sender As Object, e As EventArgs) Handles lEquipe21Button.Click
         GetStatusProvider().bmw(True)
         AppData.LanguageList.Clear()
         AppData.RegionList.Clear()
@@ -245,7 +245,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Resets the selector to a single placeholder entry.
     ''' </summary>
-    Private Sub ShowNoneItem(sender As Object, e As EventArgs)
+    Private Sub ShowNoneItem(sender As Object, e As EventArgs) Handles numero23Button.Click
         ' Disabled before the items change, so the user cannot pick anything while it is being
         ' reset.
         GetChannelSelector().Enabled = False
@@ -255,21 +255,21 @@ Partial Public Class Main
         GetChannelSelector().SelectedIndex = 0
     End Sub
 
-    Private Sub ShowEmptyItem(sender As Object, e As EventArgs)
+    Private Sub ShowEmptyItem(sender As Object, e As EventArgs) Handles histoireButton.Click
         GetChannelSelector().Enabled = False
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.Add(StringTable.aug(-352551658))
         GetChannelSelector().SelectedIndex = 0
     End Sub
 
-    Private Sub ShowUrItems(sender As Object, e As EventArgs)
+    Private Sub ShowUrItems(sender As Object, e As EventArgs) Handles rmcDecouverteButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.PlaybackUrls)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadUk(sender As Object, e As EventArgs)
+    Private Sub ClickLoadUk(sender As Object, e As EventArgs) Handles lciButton.Click
         GetStatusProvider().bmw(True)
         AppData.LocalizedPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
@@ -281,7 +281,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadUl(sender As Object, e As EventArgs)
+    Private Sub ClickLoadUl(sender As Object, e As EventArgs) Handles franceinfoButton.Click
         GetStatusProvider().bmw(True)
         AppData.FallbackPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
@@ -297,7 +297,7 @@ Partial Public Class Main
     ''' All three lists are cleared before the worker starts because its progress handler may
     ''' append to any of them.
     ''' </summary>
-    Private Sub ClickLoadUmUnOo(sender As Object, e As EventArgs)
+    Private Sub ClickLoadUmUnOo(sender As Object, e As EventArgs) Handles idf1Button.Click
         GetStatusProvider().bmw(True)
         AppData.ExcludedIds.Clear()
         AppData.IncludedIds.Clear()
@@ -318,14 +318,14 @@ Partial Public Class Main
         GetChannelSelector().pw()
     End Sub
 
-    Private Sub ShowVlItems(sender As Object, e As EventArgs)
+    Private Sub ShowVlItems(sender As Object, e As EventArgs) Handles outreMer1ereButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.TimeSlotLabels)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadVg(sender As Object, e As EventArgs)
+    Private Sub ClickLoadVg(sender As Object, e As EventArgs) Handles tv5MondeButton.Click
         GetStatusProvider().bmw(True)
         AppData.DeviceTags.Clear()
         AppData.DeviceNotes.Clear()
@@ -341,28 +341,28 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ShowPlaceholderItem(sender As Object, e As EventArgs)
+    Private Sub ShowPlaceholderItem(sender As Object, e As EventArgs) Handles equidiaButton.Click
         GetChannelSelector().Enabled = False
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.Add(StringTable.aug(-352551658))
         GetChannelSelector().SelectedIndex = 0
     End Sub
 
-    Private Sub ShowVlListItems(sender As Object, e As EventArgs)
+    Private Sub ShowVlListItems(sender As Object, e As EventArgs) Handles rtbfButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.RequestHeaders)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ShowVpItems(sender As Object, e As EventArgs)
+    Private Sub ShowVpItems(sender As Object, e As EventArgs) Handles rtsButton.Click
         GetChannelSelector().Items.Clear()
         GetChannelSelector().Items.AddRange(AppData.ErrorTitles)
         GetChannelSelector().SelectedIndex = 0
         GetChannelSelector().Enabled = True
     End Sub
 
-    Private Sub ClickLoadVu(sender As Object, e As EventArgs)
+    Private Sub ClickLoadVu(sender As Object, e As EventArgs) Handles iciToutvButton.Click
         GetStatusProvider().bmw(True)
         AppData.HostNames.Clear()
         AppData.PortNames.Clear()
@@ -378,7 +378,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadVw(sender As Object, e As EventArgs)
+    Private Sub ClickLoadVw(sender As Object, e As EventArgs) Handles vTeleButton.Click
         GetStatusProvider().bmw(True)
         AppData.RouteTriples.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
@@ -393,7 +393,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadVz(sender As Object, e As EventArgs)
+    Private Sub ClickLoadVz(sender As Object, e As EventArgs) Handles beinSportButton.Click
         GetStatusProvider().bmw(True)
         AppData.RouteHosts.Clear()
         AppData.RoutePaths.Clear()
@@ -409,7 +409,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadWd(sender As Object, e As EventArgs)
+    Private Sub ClickLoadWd(sender As Object, e As EventArgs) Handles btnFrance24.Click
         GetStatusProvider().bmw(True)
         AppData.ProxyHeaders.Clear()
         AppData.ProxyCookies.Clear()
@@ -425,7 +425,7 @@ Partial Public Class Main
         GetChannelSelector().Enabled = False
     End Sub
 
-    Private Sub ClickLoadWg(sender As Object, e As EventArgs)
+    Private Sub ClickLoadWg(sender As Object, e As EventArgs) Handles NinthChannelButton.Click
         GetStatusProvider().bmw(True)
         AppData.ProxyBypassList.Clear()
         AppData.ProxyAllowList.Clear()

@@ -9,7 +9,7 @@ Partial Public Class Main
 #Region "Methods: Event Handlers"
 
 #Region "Methods: Buttons"
-    Private Sub HandleCancelClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleCancelClick(ByVal sender As Object, ByVal e As EventArgs) Handles stopProgramsButton.Click
         Try
             ' Flags the worker and signals its cancel event; any exception, such as no worker
             ' having started yet, is ignored so focus still returns to the list.

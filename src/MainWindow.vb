@@ -56,7 +56,7 @@ Partial Public Class Main
         End If
     End Sub
 
-    Private Sub StartSearch(sender As Object, e As EventArgs)
+    Private Sub StartSearch(sender As Object, e As EventArgs) Handles categories.SelectionChangeCommitted
         GetStatusProvider().bmw(True) : GetStartButton().Enabled = False : GetChannelMenuButton().Enabled = False : GetPrimaryButton().Enabled = False
 
         Try

@@ -48,6 +48,6 @@ Public NotInheritable Class PlainComboBox
     ''' Selects the current entry again, so that its list is loaded anew.
     ''' </summary>
     Public Sub pw()
-        OnSelectedIndexChanged(EventArgs.Empty)
+        OnSelectionChangeCommitted(EventArgs.Empty)
     End Sub
 End Class

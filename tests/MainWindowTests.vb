@@ -1,5 +1,8 @@
 Imports Captvty
 
+' The tests share one process's windows and settings, so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class MainWindowTests
 
     <Fact>

@@ -3,7 +3,7 @@ Imports System.Data.SQLite
 Namespace StreamProviders
 
     ''' <summary>
-    ''' Reads the programme catalogues kept as local SQLite files. A catalogue holds a table
+    ''' Reads the programme catalogues kept as local SQLite files, made from Catalogue.sql: a table
     ''' categories (name) and a table programs whose first eleven columns are, in order: id, name,
     ''' title, date, time, aired (UTC), duration in seconds, thumbnail, url, description, category.
     ''' </summary>
@@ -13,11 +13,11 @@ Namespace StreamProviders
         End Sub
 
         ''' <summary>
-        ''' The programmes of the category at categoryIndex (in catalogue order), newest first; Nothing
-        ''' when the catalogue file is missing.
+        ''' The programmes of a category, newest first: index 0 is the selector's leading entry, all
+        ''' programmes; index i the i-th category of the catalogue. Nothing when the file is missing.
         ''' </summary>
         Public Shared Function OpenCatalogCommand(catalog As String, categoryIndex As Integer) As SQLiteCommand
-            Dim command As SQLiteCommand = OpenCommand(catalog, "SELECT id, name, title, date, time, aired, duration, thumbnail, url, description, category FROM programs WHERE category = (SELECT name FROM categories ORDER BY rowid LIMIT 1 OFFSET @index) ORDER BY aired DESC")
+            Dim command As SQLiteCommand = OpenCommand(catalog, "SELECT id, name, title, date, time, aired, duration, thumbnail, url, description, category FROM programs WHERE @index = 0 OR category = (SELECT name FROM categories ORDER BY rowid LIMIT 1 OFFSET @index - 1) ORDER BY aired DESC")
             If command IsNot Nothing Then command.Parameters.AddWithValue("@index", categoryIndex)
             Return command
         End Function
