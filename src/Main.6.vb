@@ -292,7 +292,7 @@ Partial Public Class Main
                         Else
                             feedUrl = AppData.ColumnFormats(CInt(subIndex))
                             If feedUrl <> TextResources.GetText(-352556991) AndAlso feedUrl <> TextResources.GetText(-352556885) AndAlso feedUrl <> TextResources.GetText(-352556897) Then
-                                String.Concat(TextResources.GetText(-352557445), AppData.ColumnFormats(CInt(subIndex)))
+                                feedUrl = String.Concat(TextResources.GetText(-352557445), AppData.ColumnFormats(CInt(subIndex)))
                             End If
                         End If
                 End Select
@@ -550,8 +550,8 @@ Partial Public Class Main
                                 e.ItemCount += 1
                             End If
                         Next
-                        firstSub += 1
                     End If
+                    firstSub += 1
                     ' A specific category (subIndex > 0) needs only one pass. Only the
                     ' all-categories case (subIndex 0) goes on looping.
                     If subIndex > 0 Then Exit Sub

@@ -136,16 +136,10 @@ Partial Public Class Main
                 rtbfDoc.LoadHtml(results)
 
                 Dim lvItems = rtbfDoc.DocumentNode.SelectNodes("//li[contains(@class,'list-li') and contains(@class,'vignette')]")
-                ' When no list items match, this returns without incrementing bkz() and without
-                ' reporting progress.
+                ' When no list items match, this returns without reporting progress.
                 If (Not lvItems Is Nothing) Then
                     For Each lvItem In lvItems
-                        ' A cancelled or stopped worker still counts this page as finished, so the
-                        ' count compared in OnSearchCompleted can still be reached.
                         If Not sender.GetRequest().IsBusy Or sender.GetRequest().CancellationPending Then
-                            With sender.GetRequest()
-                                .bla(.bkz() + 1UI)
-                            End With
                             Exit Sub
                         End If
 
@@ -189,9 +183,6 @@ Partial Public Class Main
                 Dim mc As MatchCollection = Regex.Matches(results, regpat, RegexOptions.IgnoreCase Or RegexOptions.ExplicitCapture Or RegexOptions.Singleline)
                 For Each mat As Match In mc
                     If Not sender.GetRequest().IsBusy Or sender.GetRequest().CancellationPending Then
-                        With sender.GetRequest()
-                            .bla(.bkz() + 1UI)
-                        End With
                         Exit Sub
                     End If
 
@@ -270,12 +261,8 @@ Partial Public Class Main
                 Next
             End If
 
-            ' The page counts as finished before the report. Progress then carries a new array of
-            ' every entry gathered so far, and it is sent only while the worker is busy and not
-            ' cancelled.
-            With sender.GetRequest()
-                .bla(.bkz() + 1UI)
-            End With
+            ' Progress carries a new array of every entry gathered so far, and it is sent only while
+            ' the worker is busy and not cancelled.
 
             If Not (Not sender.GetRequest().IsBusy Or sender.GetRequest().CancellationPending) Then
                 sender.GetRequest().ReportProgress(0, sender.GetEntries().ToArray())
@@ -284,10 +271,14 @@ Partial Public Class Main
     End Sub
 
     Private Sub OnSearchCompleted(sender As MessageReader, e As RunWorkerCompletedEventArgs)
-        ' Once the finished-page count reaches _retryDelay, the bkx() handle is signalled.
-        If sender.GetRequest().bkz() = _retryDelay Then
-            sender.GetRequest().bkx().Set()
-        End If
+        ' Every page counts as finished here, whatever it gave, and one at a time: pages end on
+        ' several threads. Once the count reaches _retryDelay, the bkx() handle is signalled.
+        SyncLock sender.GetRequest()
+            sender.GetRequest().bla(sender.GetRequest().bkz() + 1UI)
+            If sender.GetRequest().bkz() = _retryDelay Then
+                sender.GetRequest().bkx().Set()
+            End If
+        End SyncLock
     End Sub
 
 End Class
