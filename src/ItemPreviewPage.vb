@@ -551,7 +551,7 @@ Public NotInheritable Class ItemPreviewPage
         Dim json As JObject
 
         Select Case item.Length2()
-            Case 68
+            Case 68, 1, 10, 11, 20
                 If item.Parent2() Is Nothing Then
                     address = item.Identifier2()
                     page = Captvty.Functions.DownloadString(address, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)

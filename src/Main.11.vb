@@ -21,6 +21,7 @@ Partial Public Class Main
         categories.Items.Clear()
         Dim isCustom As Boolean = button.Channel = AppData.Channel.Custom
         customUrlPanel.Visible = isCustom
+        summaryTab.SetOverlayVisible(isCustom)
         If isCustom Then customUrlPanel.BringToFront()
     End Sub
 

@@ -56,6 +56,9 @@ Partial Public Class Main
         ' The programme list shows dates in the culture's short date and time.
         AppConfig.ProfilePath = "g"
         lblVersion.Text = Application.ProductVersion
+        ' The watch button's right part opens the players' menu.
+        watchButton.BarImage = ImageResources.edj()
+        watchButton.ReadOnly = False
     End Sub
 
     ''' <summary>

@@ -44,6 +44,13 @@ Public Class ProgramButtonBase
         MyBase.OnMouseDown(mevent)
     End Sub
 
+    ''' <summary>
+    ''' The last press was on the right part.
+    ''' </summary>
+    Public Function IsRightPartPressed() As Boolean
+        Return _changeDockStyle = DockStyle.Right
+    End Function
+
     Protected Overrides Sub OnClick(e As EventArgs)
         IsPressed = False
         MyBase.OnClick(e)

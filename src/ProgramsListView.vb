@@ -146,6 +146,7 @@ Inherits ListViewBase
     ''' </summary>
     ''' <param name="e"></param>
     Protected Overrides Sub OnResize(e As EventArgs)
+        MyBase.OnResize(e)
         If _img Is Nothing OrElse _img.Width <> Me.Width OrElse _img.Height <> Me.Height Then
             ' A zero-sized bitmap cannot be created, so the old buffers stay until the size is
             ' non-zero again.
