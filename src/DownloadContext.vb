@@ -1,5 +1,5 @@
 ''' <summary>
-''' The programme a download request works on, shared with the OSD it opens.
+''' The programme a download request works on.
 ''' </summary>
 Public NotInheritable Class DownloadContext
     Public Item As ChannelListItem
@@ -12,19 +12,4 @@ Public NotInheritable Class DownloadContext
             Title = other.Title
         End If
     End Sub
-
-    ''' <summary>
-    ''' Shows the OSD "channel >> title" for this programme. Runs on the window's thread.
-    ''' </summary>
-    Public Function GetCaptionForm() As CaptionForm
-        Return New CaptionForm(Title, AppData.ChannelLabels(CInt(Item.Length2() - 1UI)), Nothing)
-    End Function
-
-    Public Function GetCaptionForm2() As CaptionForm
-        Return GetCaptionForm()
-    End Function
-
-    Public Function GetCaptionForm3() As CaptionForm
-        Return GetCaptionForm()
-    End Function
 End Class

@@ -138,16 +138,19 @@ Partial Public Class Main
 
     ''' <summary>
     ''' Shows what the program of a download writes to its error output in its row: the
-    ''' percentage when the line has one, else the line.
+    ''' percentage when the line has one, else the line, and the size it tells.
     ''' </summary>
     Friend Sub externalDumpExeErrorOutputHandler(sender As Object, e As DataReceivedEventArgs)
         If String.IsNullOrEmpty(e.Data) OrElse AppConfig.GetIsClosing() Then Return
         Dim id As Integer = DirectCast(sender, DumpProcess).Id
         Dim percent As Match = Regex.Match(e.Data, "([0-9]+(?:\.[0-9]+)?)%")
+        Dim size As Match = Regex.Match(e.Data, "([0-9]+(?:\.[0-9]+)?) ?([kKMG]i?B)\b")
         Dim text As String = If(percent.Success, percent.Groups(1).Value & "%", e.Data.Trim())
         BeginInvoke(New SimpleCallback(Sub()
                                            Dim row As DownloadListViewItem = FindProcessDownload(id)
-                                           If row IsNot Nothing Then row.SubItems(2).Text = text
+                                           If row Is Nothing Then Return
+                                           row.SubItems(2).Text = text
+                                           If size.Success Then row.SubItems(3).Text = size.Groups(1).Value & " " & size.Groups(2).Value
                                        End Sub))
     End Sub
 
@@ -255,7 +258,9 @@ Partial Public Class Main
     ''' <summary>
     ''' The stream addresses of a programme. Its address is a stream the program reads itself
     ''' (an HLS playlist or an HDS or Smooth Streaming manifest) or a page: a page is handed to
-    ''' the stream providers, and the first stream they find is taken.
+    ''' the stream providers. Of the streams they find, the quality prompt (videoSku) picks one
+    ''' when there are several; it goes to the slot of the program that reads it: httpuri for the
+    ''' stream dump tool, metadataurl for the RTMP tool, drmuri for a manifest or the converter.
     ''' </summary>
     Private Sub getUrls(item As ChannelListItem, qsid As Integer, ByRef httpuri As String, ByRef drmuri As String, ByRef metadataurl As String, ByRef tracklang As String,
                         segments As Dictionary(Of String, Integer), mode As Integer, userRequested As Boolean, autodub As Boolean)
@@ -267,12 +272,25 @@ Partial Public Class Main
         End If
         Dim pageUri As Uri = Nothing
         If Not Uri.TryCreate(address, UriKind.Absolute, pageUri) Then Return
+        Dim sources As New List(Of ImageSource)
         For Each found As StreamProviderSelector.FoundFileCommandLine In StreamProviderSelector.FindStreams(pageUri)
-            If found.elf() <> DownloadListViewItem.DownloaderKind.External AndAlso IsStreamAddress(found.dtc()) Then
-                drmuri = found.dtc()
-                Return
-            End If
+            Dim tool As String = If(found.elf() = DownloadListViewItem.DownloaderKind.External AndAlso found.ele() IsNot Nothing, found.ele().FileName, AppConfig.StoreFolderPath3)
+            sources.Add(New ImageSource With {.Name = found.dtd(), .Description = found.dte(), .Path = found.dtc(), .Source = tool})
         Next
+        If sources.Count = 0 Then Return
+        Dim chosen As String = sources(0).Path
+        If sources.Count > 1 Then
+            chosen = CStr(Invoke(videoSku, New Object() {chosen, item.Created2, sources, item, userRequested}))
+            If chosen Is Nothing Then Return
+        End If
+        Dim source As ImageSource = sources.First(Function(s) s.Path = chosen)
+        If source.Source = AppConfig.StoreFolderPath1 Then
+            httpuri = source.Path
+        ElseIf source.Source = AppConfig.StoreFolderPath2 Then
+            metadataurl = source.Path
+        Else
+            drmuri = source.Path
+        End If
     End Sub
 
     Private Shared Function IsStreamAddress(address As String) As Boolean

@@ -132,8 +132,8 @@ Partial Public Class Main
                             dumpexternaldash.StartInfo.ErrorDialog = False
                             dumpexternaldash.StartInfo.CreateNoWindow = True
                             dumpexternaldash.StartInfo.RedirectStandardInput = True
-                            dumpexternaldash.SetOwnerForm(DirectCast(Invoke(New ResultProvider(Of CaptionForm)(AddressOf context.GetCaptionForm)), Form))
                             dumpexternaldash.Start()
+                            dumpexternaldash.SetOwnerForm(DirectCast(Invoke(_closeHandler, New Object() {AppData.ChannelLabels(CInt(context.Item.Length2() - 1UL)), context.Title, dumpexternaldash}), Form))
                             dumpexternaldash.StandardInput.AutoFlush = True
                             Dim FrancetelevisionsProvider As New AppleHTTPLiveStreaming(drmuri, Nothing)
                             FrancetelevisionsProvider.StartWatching(dumpexternaldash, Me, context.Item.Identifier2(), True)
@@ -211,8 +211,8 @@ Partial Public Class Main
                                 dumpexternaldash.StartInfo.ErrorDialog = False
                                 dumpexternaldash.StartInfo.CreateNoWindow = True
                                 dumpexternaldash.StartInfo.RedirectStandardInput = True
-                                dumpexternaldash.SetOwnerForm(DirectCast(Invoke(New ResultProvider(Of CaptionForm)(AddressOf context.GetCaptionForm2)), Form))
                                 dumpexternaldash.Start()
+                                dumpexternaldash.SetOwnerForm(DirectCast(Invoke(_closeHandler, New Object() {AppData.ChannelLabels(CInt(context.Item.Length2() - 1UL)), context.Title, dumpexternaldash}), Form))
                                 dumpexternaldash.StandardInput.AutoFlush = True
                                 Dim FrancetelevisionsProvider As New AppleHTTPLiveStreaming(drmuri, Nothing)
                                 FrancetelevisionsProvider.StartWatching(dumpexternaldash, Me, context.Item.Identifier2(), True)
@@ -304,8 +304,8 @@ Partial Public Class Main
                             dumpexternaldash.StartInfo.ErrorDialog = False
                             dumpexternaldash.StartInfo.CreateNoWindow = True
                             dumpexternaldash.StartInfo.RedirectStandardInput = True
-                            dumpexternaldash.SetOwnerForm(DirectCast(Invoke(New ResultProvider(Of CaptionForm)(AddressOf context.GetCaptionForm3)), Form))
                             dumpexternaldash.Start()
+                            dumpexternaldash.SetOwnerForm(DirectCast(Invoke(_closeHandler, New Object() {AppData.ChannelLabels(CInt(context.Item.Length2() - 1UL)), context.Title, dumpexternaldash}), Form))
                             dumpexternaldash.StandardInput.AutoFlush = True
                             Dim FrancetelevisionsProvider As New AppleHTTPLiveStreaming(drmuri, Nothing)
                             FrancetelevisionsProvider.StartWatching(dumpexternaldash, Me, context.Item.Identifier2(), True)

@@ -20,6 +20,11 @@ Namespace Downloaders
         Private _files As New List(Of String)
         Private _cookies As New CookieContainer
         Private _key As Byte()
+        ''' <summary>
+        ''' The key tag's IV; without one, each segment's media sequence number is its IV.
+        ''' </summary>
+        Private _keyIV As Byte()
+        Private _mediaSequence As Long
         Private _outputPath As String
         Private _hasFinished As Boolean
         Private _clProcess As Process
@@ -106,7 +111,10 @@ Namespace Downloaders
                 request.UserAgent = AppConfig.ServerAddress
                 request.Headers.Add("X-Playback-Session-Id", _sessionGuid)
                 If _ip IsNot Nothing Then request.Headers.Add("ClientIP", _ip.ToString)
-                Dim response As String = New StreamReader(request.GetResponse.GetResponseStream).ReadToEnd()
+                Dim response As String
+                Using answer As WebResponse = request.GetResponse()
+                    response = New StreamReader(answer.GetResponseStream).ReadToEnd()
+                End Using
 
                 ' Each variant playlist is fetched and its #EXT-X-ENDLIST count compared with the
                 ' first nonzero count; a gap above 5 fails. Without validation, only a finished
@@ -124,11 +132,14 @@ Namespace Downloaders
                             If line.Contains("#EXT-X-STREAM-INF") Then
                                 line = sr.ReadLine
                                 If line IsNot Nothing Then
-                                    Dim requestVariant = DirectCast(WebRequest.Create(line.Trim()), HttpWebRequest)
+                                    Dim requestVariant = DirectCast(WebRequest.Create(New Uri(New Uri(Path), line.Trim())), HttpWebRequest)
                                     requestVariant.UserAgent = AppConfig.ServerAddress
                                     requestVariant.Headers.Add("X-Playback-Session-Id", _sessionGuid)
                                     If _ip IsNot Nothing Then requestVariant.Headers.Add("ClientIP", _ip.ToString)
-                                    Dim responseVariant As String = New StreamReader(requestVariant.GetResponse.GetResponseStream).ReadToEnd()
+                                    Dim responseVariant As String
+                                    Using answer As WebResponse = requestVariant.GetResponse()
+                                        responseVariant = New StreamReader(answer.GetResponseStream).ReadToEnd()
+                                    End Using
                                     Dim rVarCount = Regex.Matches(responseVariant, "#EXT-X-ENDLIST", RegexOptions.IgnoreCase).Count
                                     If rCount = 0 Then
                                         rCount = rVarCount
@@ -251,6 +262,17 @@ Namespace Downloaders
                             If line.IndexOf("com.apple.streamingkeydelivery", 0, StringComparison.OrdinalIgnoreCase) > -1 Then
                                 Exit Do
                             End If
+                            _key = Nothing
+                            _keyIV = Nothing
+                            If Regex.IsMatch(line, "METHOD=NONE", RegexOptions.IgnoreCase) Then
+                                line = sr.ReadLine
+                                Continue Do
+                            End If
+                            Dim ivText As String = Regex.Match(line, "IV=0[xX]([0-9A-Fa-f]+)").Groups(1).Value
+                            If ivText <> String.Empty Then
+                                ivText = ivText.PadLeft(32, "0"c)
+                                _keyIV = Enumerable.Range(0, 16).Select(Function(n) Convert.ToByte(ivText.Substring(n * 2, 2), 16)).ToArray()
+                            End If
                             Dim keyurl = Regex.Match(line, "URI=""(.*?)""").Groups(1).Value
                             ' Key URIs resolve against the media playlist, not the master.
                             keyurl = New Uri(New Uri(m3L), keyurl).ToString
@@ -261,6 +283,8 @@ Namespace Downloaders
                                 End Using
                             Catch
                             End Try
+                        ElseIf line.StartsWith("#EXT-X-MEDIA-SEQUENCE:") Then
+                            Long.TryParse(line.Substring(22), _mediaSequence)
                         ElseIf line.StartsWith("#EXT-X-ENDLIST") Then
                             Exit Do
                         ElseIf line.StartsWith("#EXTINF") Then
@@ -438,8 +462,8 @@ Namespace Downloaders
                         _outFile.Seek(0, SeekOrigin.End)
                         ' From the second segment on, writing starts 188 bytes (one CreateTsPacket
                         ' length) before the end, over the marker packet the previous write
-                        ' appended when it added one.
-                        If index > 1 Then _outFile.Seek(-188, SeekOrigin.End)
+                        ' appended; the last position follows one that added none.
+                        If index > 1 AndAlso index < _files.Count Then _outFile.Seek(-188, SeekOrigin.End)
                         ' Appends a marker packet carrying this position so an interrupted
                         ' download can resume. The last two positions get none.
                         If index < (_files.Count - 1) Then data = ConcatBytes({data, CreateTsPacket(index)})
@@ -566,13 +590,13 @@ Namespace Downloaders
             Using mmstr As New MemoryStream
                 Dim rik As Rijndael = Rijndael.Create()
                 rik.Key = _key
-                ' The IV is the segment's 1-based position in _files as a 16-byte big-endian
-                ' number. For index 5, GetBytes gives 05 00 00 00, Resize pads it to 16 bytes, and
-                ' Reverse leaves 00 … 00 05. It is never read from the key tag.
-                Dim iv As Byte() = BitConverter.GetBytes(index)
+                ' The IV is the key tag's, else the segment's media sequence number (the list's first
+                ' number plus the 1-based position less one) as a 16-byte big-endian number: for
+                ' 5, GetBytes gives 05 00 …, Resize pads it to 16 bytes, and Reverse leaves 00 … 05.
+                Dim iv As Byte() = BitConverter.GetBytes(_mediaSequence + index - 1)
                 Array.Resize(iv, 16)
                 Array.Reverse(iv)
-                rik.IV = iv
+                rik.IV = If(_keyIV, iv)
                 Using cs As New CryptoStream(mmstr, rik.CreateDecryptor(), CryptoStreamMode.Write)
                     cs.Write(data, 0, data.Length)
                 End Using
