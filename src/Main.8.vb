@@ -96,12 +96,26 @@ Partial Public Class Main
                         outputdirectory &= ".ts"
                     End If
                     process.FileName = AppConfig.StoreFolderPath1
-                    process.Arguments = "-url " & httpuri & """"
+                    process.Arguments = "-url """ & httpuri & """"
                     If downloadadd = Functions.DownloadMode.WatchExternal Then
                         process.Arguments &= " -ignoreeof"
                     End If
                 ElseIf Not String.IsNullOrEmpty(drmuri) Then
                     process.FileName = AppConfig.StoreFolderPath3
+                    Dim key As String = Nothing
+                    Dim isUserSelectedSite As Boolean = False
+                    If drmuri.StartsWith("[") Then
+                        isUserSelectedSite = True
+                        key = drmuri.Split(CChar(","))(1)
+                        drmuri = drmuri.Split(CChar(","))(2)
+                    End If
+                    Dim forcereconnect As Boolean = False
+                    Dim RP As IPAddress = Nothing
+                    If context.Item.Length2() = 101UL AndAlso drmuri(0) = "+" Then
+                        drmuri = drmuri.Substring(1)
+                        forcereconnect = True
+                        RP = AddressHelper.ResolveAddress("gigyalogindomain")
+                    End If
                     If context.Item.Length2() = 99UL Then
                         If downloadadd = Functions.DownloadMode.Download Then
                             outputdirectory &= ".ts"
@@ -588,20 +602,6 @@ Partial Public Class Main
                             End If
                             Return
                         End If
-                        Dim key As String = Nothing
-                        Dim isUserSelectedSite As Boolean = False
-                        If drmuri.StartsWith("[") Then
-                            isUserSelectedSite = True
-                            key = drmuri.Split(CChar(","))(1)
-                            drmuri = drmuri.Split(CChar(","))(2)
-                        End If
-                        Dim forcereconnect As Boolean = False
-                        Dim RP As IPAddress = Nothing
-                        If context.Item.Length2() = 101UL AndAlso drmuri(0) = "+" Then
-                            drmuri = drmuri.Substring(1)
-                            forcereconnect = True
-                            RP = AddressHelper.ResolveAddress("gigyalogindomain")
-                        End If
                         Dim responsecode As Integer = Integer.Parse(Functions.GetWebData(drmuri, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, True, 30000, False, False, RP, Nothing))
                         If responsecode <> 200 Then
                             If responsecode = 403 Or responsecode = 401 Then
@@ -623,9 +623,9 @@ Partial Public Class Main
                         If downloadadd <> Functions.DownloadMode.WatchExternal Then
                             process.Arguments &= " -debug"
                         End If
-                        process.Arguments &= " -rtmpvercustom """ & ProxySettings.GetProxyDescription()
+                        process.Arguments &= " -rtmpvercustom """ & ProxySettings.GetProxyDescription() & """"
                         If forcereconnect Then
-                            process.Arguments &= " -rtmpforcereconnect " & AddressHelper.ResolveAddress("gigyalogindomain").ToString() & """"
+                            process.Arguments &= " -rtmpforcereconnect " & AddressHelper.ResolveAddress("gigyalogindomain").ToString()
                         End If
                     End If
                 ElseIf Not String.IsNullOrEmpty(metadataurl) Then
@@ -637,9 +637,9 @@ Partial Public Class Main
                         Case 15, 24
                             process.Arguments = Regex.Replace(metadataurl, "http://.*?\.mtv\.it/.*?/", " ")
                         Case 102
-                            process.Arguments = "--play-stream " & metadataurl.Replace("http://metadata.asx", " ") & """"
+                            process.Arguments = "--play-stream """ & metadataurl.Replace("http://metadata.asx", " ") & """"
                         Case Else
-                            process.Arguments = "--play-stream " & metadataurl & """"
+                            process.Arguments = "--play-stream """ & metadataurl & """"
                     End Select
                     process.Arguments &= " --player-url " & CStr(AppConfig.RtmpPort)
                     If context.Item.Length2() = 13UL OrElse context.Item.Length2() = 18UL Then

@@ -179,4 +179,40 @@ Public Class DownloadTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ProgrammeOfAUserSiteIsDumpedWithItsArgumentsWhole()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        ' The converter the program names (AppConfig.StoreFolderPath3), here a script that writes
+        ' down its arguments.
+        Dim tool As String = Path.Combine(folder, AppConfig.StoreFolderPath3)
+        Directory.CreateDirectory(Path.GetDirectoryName(tool))
+        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "for a in ""$@""; do printf '%s\n' ""$a""; done > args.txt" & vbLf)
+        Process.Start("chmod", "+x " & tool).WaitForExit()
+        Dim previous As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        AppConfig.AppVersion = Path.Combine(folder, "downloads")
+        Using server As New LocalServer(), window As New Main()
+            server.Add("stream.f4m", "<manifest/>")
+            Try
+                window.Show()
+                AppData.SelectedChannelIndex = CInt(AppData.Channel.M6)
+                Dim row As New ChannelListItem With {.Length2 = CUInt(AppData.Channel.M6), .Source2 = "The film", .Text = "The film", .Identifier2 = "[site,key1," & server.Address & "stream.f4m"}
+                row.Created2 = New Date(2026, 3, 2)
+                row.Visible2 = False
+                row.SubItems.AddRange(New String() {"The film", "2 mars", "Film"})
+                window.programsListView.Items.Add(row)
+                row.Selected = True
+                window.Download(False)
+                Dim arguments As String = Path.Combine(AppConfig.AppVersion, "args.txt")
+                Assert.True(ProgrammeListingTests.WaitFor(Function() IO.File.Exists(arguments) AndAlso window.downloadsListView.Items.Count = 1))
+                ProgrammeListingTests.WaitFor(Function() IO.File.ReadAllLines(arguments).Length >= 6)
+                Assert.Equal({server.Address & "stream.f4m", "-debug", "-rtmpvercustom", "", "-o", "The film - 2026-03-02_key1"}, IO.File.ReadAllLines(arguments))
+            Finally
+                window.Close()
+                AppConfig.SetIsClosing(False)
+                Environment.CurrentDirectory = previous
+            End Try
+        End Using
+    End Sub
+
 End Class
