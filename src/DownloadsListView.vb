@@ -39,10 +39,10 @@ Public NotInheritable Class DownloadsListView
                     e.Graphics.DrawRectangle(Pens.SteelBlue, New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, e.Bounds.Width - 4, e.Bounds.Height - 3))
                     ' The number is parsed with invariant culture, so the decimal separator must
                     ' be a dot. At 50 % in a 200 px cell the fill is 100 - 5 = 95 px.
-                    e.Graphics.FillRectangle(Brushes.LightBlue, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, CInt(Double.Parse(percentageTxt.TrimEnd(" "c, "%"c), Functions.InvariantCulture) * e.Bounds.Width / 100 - 5), e.Bounds.Height - 4))
+                    e.Graphics.FillRectangle(Brushes.LightBlue, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, CInt(Val(percentageTxt) * e.Bounds.Width / 100 - 5), e.Bounds.Height - 4))
                 Else
                     e.Graphics.DrawRectangle(Pens.SteelBlue, New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.Width - 4, e.Bounds.Height - 5))
-                    e.Graphics.FillRectangle(Brushes.LightBlue, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 3, CInt(Double.Parse(percentageTxt.TrimEnd(" "c, "%"c), Functions.InvariantCulture) * e.Bounds.Width / 100 - 5), e.Bounds.Height - 6))
+                    e.Graphics.FillRectangle(Brushes.LightBlue, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 3, CInt(Val(percentageTxt) * e.Bounds.Width / 100 - 5), e.Bounds.Height - 6))
                 End If
                 TextRenderer.DrawText(e.Graphics, percentageTxt, Font, New Rectangle(e.Bounds.X + 2, e.Bounds.Y, e.Bounds.Width - 5, e.Bounds.Height),
                                       ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)

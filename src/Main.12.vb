@@ -141,7 +141,7 @@ Partial Public Class Main
     ''' percentage when the line has one, else the line, and the size it tells.
     ''' </summary>
     Friend Sub externalDumpExeErrorOutputHandler(sender As Object, e As DataReceivedEventArgs)
-        If String.IsNullOrEmpty(e.Data) OrElse AppConfig.GetIsClosing() Then Return
+        If String.IsNullOrEmpty(e.Data) OrElse AppConfig.GetIsClosing() OrElse Not IsHandleCreated Then Return
         Dim id As Integer = DirectCast(sender, DumpProcess).Id
         Dim percent As Match = Regex.Match(e.Data, "([0-9]+(?:\.[0-9]+)?)%")
         Dim size As Match = Regex.Match(e.Data, "([0-9]+(?:\.[0-9]+)?) ?([kKMG]i?B)\b")
@@ -159,7 +159,7 @@ Partial Public Class Main
     ''' conversion list as the settings ask.
     ''' </summary>
     Friend Sub externalDumpExeExitHandler(sender As Object, e As EventArgs)
-        If AppConfig.GetIsClosing() Then Return
+        If AppConfig.GetIsClosing() OrElse Not IsHandleCreated Then Return
         Dim dumper As DumpProcess = DirectCast(sender, DumpProcess)
         Dim id As Integer = dumper.Id
         Dim succeeded As Boolean = dumper.ExitCode = 0

@@ -8,6 +8,10 @@ Friend NotInheritable Class LocalServer
 
     Private ReadOnly _listener As New HttpListener()
     Public ReadOnly Files As New Dictionary(Of String, Byte())
+    ''' <summary>
+    ''' A path listed here is answered only once its event is set.
+    ''' </summary>
+    Public ReadOnly Gates As New Dictionary(Of String, Threading.ManualResetEvent)
     Public ReadOnly Address As String
 
     Public Sub New()
@@ -33,6 +37,8 @@ Friend NotInheritable Class LocalServer
         Catch ex As Exception
             Return
         End Try
+        Dim gate As Threading.ManualResetEvent = Nothing
+        If Gates.TryGetValue(context.Request.Url.AbsolutePath.TrimStart("/"c), gate) Then gate.WaitOne()
         Dim body As Byte() = Nothing
         If Files.TryGetValue(context.Request.Url.AbsolutePath.TrimStart("/"c), body) Then
             context.Response.ContentLength64 = body.Length

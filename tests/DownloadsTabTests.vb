@@ -1,0 +1,88 @@
+Imports System.Reflection
+Imports Captvty
+Imports Captvty.Downloaders
+
+Public Class DownloadsTabTests
+
+    Private Shared Sub Click(link As LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(Nothing)})
+    End Sub
+
+    Private Shared Function NewRow(window As Main, file As String) As DownloadListViewItem
+        Dim row As New DownloadListViewItem()
+        row.SetFileName(file)
+        row.SetExtension("ts")
+        row.Text = Path.GetFileNameWithoutExtension(file)
+        row.SubItems.AddRange(New String() {"TS", String.Empty, String.Empty, String.Empty, String.Empty, String.Empty})
+        window.downloadsListView.Items.Add(row)
+        Return row
+    End Function
+
+    <Fact>
+    Public Sub FinishedRowsAreClearedAndARunningOnePausesAndResumesToTheWholeFile()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Dim segments As Byte()() = Enumerable.Range(1, 4).Select(Function(n) Enumerable.Range(0, 3).SelectMany(
+            Function(packet) New Byte() {&H47, CByte(n), CByte(packet)}.Concat(Enumerable.Repeat(CByte(n), 185))).ToArray()).ToArray()
+        Dim list As String = "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 4).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf
+        Using server As New LocalServer(), window As New Main()
+            server.Add("short.m3u8", "#EXTM3U" & vbLf & "#EXTINF:4," & vbLf & "s1.ts" & vbLf & "#EXT-X-ENDLIST" & vbLf)
+            server.Add("long.m3u8", list)
+            For n As Integer = 1 To 4
+                server.Files("s" & n & ".ts") = segments(n - 1)
+            Next
+            Dim gate As New Threading.ManualResetEvent(False)
+            server.Gates("s3.ts") = gate
+            window.Show()
+            window.mainTabControl.SelectedTab = window.downloadsTab
+            Dim finished As DownloadListViewItem = NewRow(window, Path.Combine(folder, "short.ts"))
+            finished.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "short.m3u8", finished.GetFileName(), Nothing, Nothing), server.Address & "short.m3u8")
+            Assert.True(ProgrammeListingTests.WaitFor(Function() finished.GetState() = DownloadListViewItem.DownloadState.Terminated))
+            Dim running As DownloadListViewItem = NewRow(window, Path.Combine(folder, "long.ts"))
+            running.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "long.m3u8", running.GetFileName(), Nothing, Nothing), server.Address & "long.m3u8")
+            Assert.True(ProgrammeListingTests.WaitFor(Function() running.SubItems(2).Text.EndsWith("%")))
+
+            Click(window.clearListLink)
+            Assert.Equal({running}, window.downloadsListView.Items.Cast(Of DownloadListViewItem)().ToArray())
+
+            running.Selected = True
+            window.pauseDownloadButton.PerformClick()
+            gate.Set()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() running.GetState() = DownloadListViewItem.DownloadState.Paused), running.SubItems(2).Text)
+            Assert.True(IO.File.ReadAllBytes(running.GetFileName()).Length < segments.Sum(Function(s) s.Length))
+            window.pauseDownloadButton.PerformClick()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() running.GetState() = DownloadListViewItem.DownloadState.Terminated))
+            Assert.Equal(segments.SelectMany(Function(s) s).ToArray(), IO.File.ReadAllBytes(running.GetFileName()))
+            window.Close()
+        End Using
+        AppConfig.SetIsClosing(False)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheSelectedRowsKeepsTheRunningOnes()
+        Using window As New Main()
+            window.Show()
+            window.mainTabControl.SelectedTab = window.downloadsTab
+            Dim running As DownloadListViewItem = NewRow(window, "running.ts")
+            running.SetState(DownloadListViewItem.DownloadState.Downloading)
+            Dim paused As DownloadListViewItem = NewRow(window, "paused.ts")
+            paused.SetState(DownloadListViewItem.DownloadState.Paused)
+            running.Selected = True
+            paused.Selected = True
+            window.downloadsListView.DeleteSelectedFiles(False)
+            Assert.Equal({running}, window.downloadsListView.Items.Cast(Of DownloadListViewItem)().ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARunningRowPastItsEstimateIsPainted()
+        Using window As New Main(), picture As New Bitmap(200, 20), graphics As Graphics = Graphics.FromImage(picture)
+            Dim row As DownloadListViewItem = NewRow(window, "programme.ts")
+            row.SetState(DownloadListViewItem.DownloadState.Downloading)
+            row.SubItems(2).Text = "?%"
+            Dim paint As New DrawListViewSubItemEventArgs(graphics, New Rectangle(0, 0, 200, 20), row, row.SubItems(2), 0, 2, window.downloadsListView.Columns(2), ListViewItemStates.Default)
+            GetType(ListView).GetMethod("OnDrawSubItem", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(window.downloadsListView, New Object() {paint})
+        End Using
+    End Sub
+
+End Class
