@@ -5,4 +5,5 @@ Public Enum StreamKind As Integer
     General = 0
     Video = 1
     Audio = 2
+    Text = 3
 End Enum

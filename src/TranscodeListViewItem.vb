@@ -115,7 +115,7 @@ Public NotInheritable Class TranscodeListViewItem
         Try
             ' FileInfo.Length throws when the file is missing; the message is shown and nothing
             ' starts.
-            Dim sizeInBytes As Integer = (New IO.FileInfo(Me.FilePath)).Length
+            Dim sizeInBytes As Long = (New IO.FileInfo(Me.FilePath)).Length
         Catch ex As Exception
             MessageBox.Show(ex.Message(), Application.ProductName(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -165,7 +165,7 @@ Public NotInheritable Class TranscodeListViewItem
     Public Sub StartMpeg2TsFix()
         '/ Test if file exists.
         Try
-            Dim sizeInBytes As Integer = (New IO.FileInfo(Me.FilePath)).Length
+            Dim sizeInBytes As Long = (New IO.FileInfo(Me.FilePath)).Length
         Catch ex As Exception
             MessageBox.Show(ex.Message(), Application.ProductName(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -178,7 +178,7 @@ Public NotInheritable Class TranscodeListViewItem
     Public Sub StartMpeg4Fix()
         '/ Test if file exists.
         Try
-            Dim sizeInBytes As Integer = (New IO.FileInfo(Me.FilePath)).Length
+            Dim sizeInBytes As Long = (New IO.FileInfo(Me.FilePath)).Length
         Catch ex As Exception
             MessageBox.Show(ex.Message(), Application.ProductName(), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -228,18 +228,18 @@ Public NotInheritable Class TranscodeListViewItem
         Me.AudioTracks.Clear()
         Me.AudioBitrates.Clear()
         ' The bound is one less than what asv returns, so a result of zero skips the loop.
-        For i As Integer = 0 To mt.asv(StreamKind.Video, UInteger.MaxValue) - 1
-            Dim bitrateString As String = mt.asv(StreamKind.Video, i, StringTable.aug(-352470852), InfoFormat.Text, InfoFormat.Name)
+        For i As Integer = 0 To mt.asv(StreamKind.Audio, UInteger.MaxValue) - 1
+            Dim bitrateString As String = mt.asv(StreamKind.Audio, i, StringTable.aug(-352470852), InfoFormat.Text, InfoFormat.Name)
             ' The text is appended after the separator only when non-empty, so no trailing
             ' separator appears.
             If Not String.IsNullOrEmpty(bitrateString) Then
-                Me.AudioTracks.Add(mt.asv(StreamKind.Video, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name) & StringTable.aug(-352572549) & bitrateString)
+                Me.AudioTracks.Add(mt.asv(StreamKind.Audio, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name) & StringTable.aug(-352572549) & bitrateString)
             Else
-                Me.AudioTracks.Add(mt.asv(StreamKind.Video, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name))
+                Me.AudioTracks.Add(mt.asv(StreamKind.Audio, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name))
             End If
 
             Try
-                Me.AudioBitrates.Add(CInt(mt.asv(StreamKind.Video, i, StringTable.aug(-352470823), InfoFormat.Text, InfoFormat.Name)))
+                Me.AudioBitrates.Add(CInt(mt.asv(StreamKind.Audio, i, StringTable.aug(-352470823), InfoFormat.Text, InfoFormat.Name)))
             Catch
                 ' The 0 placeholder keeps AudioBitrates index-aligned with AudioTracks; the
                 ' completed handler treats 0 as unknown and shows no rate.
@@ -250,16 +250,16 @@ Public NotInheritable Class TranscodeListViewItem
         '/ Add subtitle data.
         Me.SubtitleTracks.Clear()
         Me.SubtitleBitrates.Clear()
-        For i As Integer = 0 To mt.asv(StreamKind.Audio, UInteger.MaxValue) - 1
-            Dim bitrateString As String = mt.asv(StreamKind.Audio, i, StringTable.aug(-352470852), InfoFormat.Text, InfoFormat.Name)
+        For i As Integer = 0 To mt.asv(StreamKind.Text, UInteger.MaxValue) - 1
+            Dim bitrateString As String = mt.asv(StreamKind.Text, i, StringTable.aug(-352470852), InfoFormat.Text, InfoFormat.Name)
             If Not String.IsNullOrEmpty(bitrateString) Then
-                Me.SubtitleTracks.Add(mt.asv(StreamKind.Audio, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name) & StringTable.aug(-352572549) & bitrateString)
+                Me.SubtitleTracks.Add(mt.asv(StreamKind.Text, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name) & StringTable.aug(-352572549) & bitrateString)
             Else
-                Me.SubtitleTracks.Add(mt.asv(StreamKind.Audio, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name))
+                Me.SubtitleTracks.Add(mt.asv(StreamKind.Text, i, StringTable.aug(-352525290), InfoFormat.Text, InfoFormat.Name))
             End If
 
             Try
-                Me.SubtitleBitrates.Add(CInt(mt.asv(StreamKind.Audio, i, StringTable.aug(-352470823), InfoFormat.Text, InfoFormat.Name)))
+                Me.SubtitleBitrates.Add(CInt(mt.asv(StreamKind.Text, i, StringTable.aug(-352470823), InfoFormat.Text, InfoFormat.Name)))
             Catch
                 ' Same placeholder rule: SubtitleBitrates stays index-aligned with SubtitleTracks.
                 Me.SubtitleBitrates.Add(0)
@@ -268,7 +268,7 @@ Public NotInheritable Class TranscodeListViewItem
 
         '/ Add overall bitrate.
         Try
-            Me.OverallBitrate = CInt(mt.asv(StreamKind.Audio, 0, StringTable.aug(-352470213), InfoFormat.Text, InfoFormat.Name))
+            Me.OverallBitrate = CInt(mt.asv(StreamKind.General, 0, StringTable.aug(-352470213), InfoFormat.Text, InfoFormat.Name))
         Catch : End Try
     End Sub
     '/ Update listview item.

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports Captvty
 
@@ -11,59 +12,109 @@ End Class
 <Collection("Working folder")>
 Public Class ConversionTests
 
+    ''' <summary>
+    ''' A one-second file made from ffmpeg's test sources, with audioStreams audio streams.
+    ''' </summary>
+    Private Shared Function MakeMedia(file As String, audioStreams As Integer) As String
+        Dim inputs As String = String.Concat(Enumerable.Range(0, audioStreams).Select(Function(n) " -f lavfi -i sine=frequency=" & (440 + n * 100) & ":duration=1"))
+        Dim maps As String = " -map 0:v" & String.Concat(Enumerable.Range(1, audioStreams).Select(Function(n) " -map " & n & ":a"))
+        Run("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=1:size=160x120:rate=10" & inputs & maps & " -c:v mpeg2video -c:a mp2 """ & file & """")
+        Return file
+    End Function
+
+    Private Shared Sub Run(program As String, arguments As String)
+        Using p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    Private Shared Function Streams(file As String, kind As StreamKind) As Integer
+        Dim reader As New MediaInfoReader
+        If reader.asv(file) <> 1 Then Return -1
+        Return reader.asv(kind, UInteger.MaxValue)
+    End Function
+
+    Private Shared Sub Click(link As LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(Nothing)})
+    End Sub
+
+    ''' <summary>
+    ''' Adds a file to the conversion list as the add link does, and waits for its media information.
+    ''' </summary>
+    Private Shared Function Add(window As Main, file As String) As TranscodeListViewItem
+        window.transcodeListView.AddFiles({file}, True)
+        Dim item As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single(Function(i) i.FilePath = file)
+        Assert.True(ProgrammeListingTests.WaitFor(Function() item.AudioTracks.Count > 0), file & " exists=" & IO.File.Exists(file) & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
+        ProgrammeListingTests.WaitFor(Function() False, 500)
+        Return item
+    End Function
+
     <Fact>
-    Public Sub MediaIsReadAndConvertedToMpeg4()
+    Public Sub FilesAreConvertedToMp4MergedAndRepaired()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
         Dim oldFolder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        ' The converter is reached through its AppConfig path, relative to the working folder.
+        Run("sh", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "link-tools.sh") & """")
+        Dim window As New Main()
         Try
-            Dim source As String = Path.Combine(folder, "x.ts")
-            If Run("ffmpeg", "-nostdin -v error -f lavfi -i testsrc=duration=1:size=160x120:rate=10 -f lavfi -i sine=duration=1 -c:v libx264 -c:a aac """ & source & """") <> 0 Then
-                Run("ffmpeg", "-nostdin -v error -y -f lavfi -i testsrc=duration=1:size=160x120:rate=10 -f lavfi -i sine=duration=1 -c:v mpeg2video -c:a mp2 """ & source & """")
-            End If
+            window.Show()
+            window.mainTabControl.SelectedTab = window.conversionTab
+            Dim first As String = MakeMedia(Path.Combine(folder, "first.ts"), 1)
+            Dim second As String = MakeMedia(Path.Combine(folder, "second.ts"), 1)
 
-            Dim reader As New MediaInfoReader
-            Assert.Equal(1, reader.asv(source))
-            Assert.Equal("MPEG-TS", reader.asv(StreamKind.General, 0, "Format", InfoFormat.Text, InfoFormat.Name))
-            Assert.Equal(1, reader.asv(StreamKind.Video, UInteger.MaxValue))
-            Assert.Equal(1, reader.asv(StreamKind.Audio, UInteger.MaxValue))
-            Assert.Equal("160", reader.asv(StreamKind.Video, 0, "Width", InfoFormat.Text, InfoFormat.Name))
+            Dim item As TranscodeListViewItem = Add(window, first)
+            Click(window.toMp4Link)
+            Dim mp4 As String = Path.ChangeExtension(first, StringTable.aug(-352573601))
+            Assert.True(ProgrammeListingTests.WaitFor(Function() item.FilePath = mp4 AndAlso item.Progress = 100, 60000), item.FilePath & " " & item.Progress & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
+            Assert.Equal(1, Streams(mp4, StreamKind.Video))
+            Assert.Equal(1, Streams(mp4, StreamKind.Audio))
 
-            ' The converter is reached through its AppConfig path, relative to the working folder.
-            Environment.CurrentDirectory = folder
-            Directory.CreateDirectory(Path.GetDirectoryName(AppConfig.StoreFolderPath3))
-            Assert.Equal(0, Run("ln", "-s -- """ & FindOnPath("ffmpeg") & """ """ & AppConfig.StoreFolderPath3 & """"))
+            ' The merge as the merge link starts it once its dialog has given the output file.
+            Dim merged As New TranscodeListViewItem(Path.Combine(folder, "merged"), False, ContainerFormatMapper.ContainerFormat.Unspecified)
+            merged.Tags = New List(Of String) From {first, second}
+            window.transcodeListView.Items.Add(merged)
+            merged.StartConcatenate()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() merged.Progress = 100 AndAlso IO.File.Exists(merged.FilePath), 60000), merged.FilePath & " " & merged.Progress & " " & String.Join("|", merged.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
+            Assert.Equal(1, Streams(merged.FilePath, StreamKind.Video))
 
-            ' Started from a thread without a synchronization context, so the item's workers
-            ' raise their events on the thread pool.
-            Dim item As TranscodeListViewItem = Task.Run(Function() New TranscodeListViewItem(source, ContainerFormatMapper.ContainerFormat.MPEG4)).Result
-            Dim output As String = Path.ChangeExtension(source, StringTable.aug(-352573601))
-            Dim deadline As Date = Date.Now.AddSeconds(60)
-            Do Until (item.FilePath = output AndAlso item.Progress = 100) OrElse Date.Now > deadline
-                Thread.Sleep(100)
-            Loop
-
-            Assert.Equal(output, item.FilePath)
-            Assert.True(File.Exists(output))
-            Dim converted As New MediaInfoReader
-            Assert.Equal(1, converted.asv(output))
-            Assert.Equal("MPEG-4", converted.asv(StreamKind.General, 0, "Format", InfoFormat.Text, InfoFormat.Name))
-            Assert.Equal(1, converted.asv(StreamKind.Audio, UInteger.MaxValue))
+            Dim broken As String = MakeMedia(Path.Combine(folder, "broken.ts"), 1)
+            item = Add(window, broken)
+            item.StartMpeg2TsFix()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() item.Progress = 100 AndAlso Not item.IsBusy, 60000), item.Progress & " " & item.IsBusy & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
+            Assert.Equal(1, Streams(broken, StreamKind.Video))
         Finally
+            window.Close()
+            AppConfig.SetIsClosing(False)
             Environment.CurrentDirectory = oldFolder
-            Directory.Delete(folder, True)
         End Try
     End Sub
 
-    Private Shared Function Run(program As String, arguments As String) As Integer
-        Using p As Process = Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False})
-            p.WaitForExit()
-            Return p.ExitCode
+    <Fact>
+    Public Sub AudioTracksAreTheAudioStreamsAndSubtitlesTheTextOnes()
+        Dim file As String = MakeMedia(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts"), 2)
+        Using window As New Main()
+            Dim item As TranscodeListViewItem = Add(window, file)
+            Assert.Equal(2, item.AudioTracks.Count)
+            Assert.Equal(0, item.SubtitleTracks.Count)
         End Using
-    End Function
+    End Sub
 
-    Private Shared Function FindOnPath(program As String) As String
-        Return Environment.GetEnvironmentVariable("PATH").Split(Path.PathSeparator).Select(Function(f) Path.Combine(f, program)).First(Function(f) File.Exists(f))
-    End Function
+    <Fact>
+    Public Sub FilesOfTwoGigabytesAndMoreAreTaken()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts")
+        MakeMedia(file, 1)
+        Using stream As New FileStream(file, FileMode.Open)
+            stream.SetLength(2200000000L)
+        End Using
+        Try
+            Dim item As New TranscodeListViewItem(file, False, ContainerFormatMapper.ContainerFormat.Unspecified)
+            Dim started As Task = Task.Run(Sub() item.StartTranscode(ContainerFormatMapper.ContainerFormat.Unspecified))
+            Assert.True(started.Wait(10000))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
 
 End Class

@@ -5,12 +5,12 @@ Imports Captvty
 Public Class ProgrammeListingTests
 
     ''' <summary>
-    ''' Pumps the window's messages until the condition holds or ten seconds pass.
+    ''' Pumps the window's messages until the condition holds or the time (ten seconds) passes.
     ''' </summary>
-    Friend Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+    Friend Shared Function WaitFor(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
         Dim watch As Stopwatch = Stopwatch.StartNew()
         Do Until condition()
-            If watch.ElapsedMilliseconds > 10000 Then Return False
+            If watch.ElapsedMilliseconds > milliseconds Then Return False
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
