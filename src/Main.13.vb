@@ -28,11 +28,13 @@ Partial Public Class Main
         Dim address As String = ReadSetting("Proxy", "Address")
         If Not String.IsNullOrEmpty(address) Then
             Try
-                Dim proxy As New Net.WebProxy(Uri.UriSchemeHttp & Uri.SchemeDelimiter & address)
+                ' Written as host, separator, port (ProxySettings.GetProxyAddress).
+                Dim parts As String() = address.Split({StringTable.aug(-352567664)}, StringSplitOptions.None)
+                Dim proxy As New Net.WebProxy(parts(0), CInt(parts(1)))
                 Dim userName As String = ReadSetting("Proxy", "UserName")
                 If Not String.IsNullOrEmpty(userName) Then proxy.Credentials = New Net.NetworkCredential(userName, ReadSetting("Proxy", "Password"))
                 ProxySettings.SetProxy(proxy)
-            Catch ex As UriFormatException
+            Catch ex As Exception When TypeOf ex Is UriFormatException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is IndexOutOfRangeException
             End Try
         End If
         Dim mode As ProxySettings.ProxyMode = CType(CInt(Val(ReadSetting("Proxy", "Mode"))), ProxySettings.ProxyMode)
@@ -82,6 +84,16 @@ Partial Public Class Main
         AppConfig.LocalPath = String.Join(":", CInt(state), bounds.Left, bounds.Top, bounds.Width, bounds.Height)
         AppConfig.WindowBounds = bounds
         Functions.cgs(StringTable.aug(-352518836), StringTable.aug(-352518722), AppConfig.LocalPath, AppConfig.SettingsFilePath)
+    End Sub
+
+    ''' <summary>
+    ''' The Options dialog; the proxy it chose shows in the status tab.
+    ''' </summary>
+    Private Sub optionsButton_Click(sender As Object, e As EventArgs) Handles optionsButton.Click
+        Using dialog As New Options()
+            dialog.ShowDialog(Me)
+        End Using
+        proxyLabel.Text = ProxySettings.GetProxyDisplayName()
     End Sub
 
     Private Shared Function ReadSetting(section As String, key As String) As String

@@ -143,10 +143,10 @@ Partial Public Class Main
             AppConfig.DownloadPreference = choice
             ' Preference 0 is written as Nothing rather than "0".
             If AppConfig.DownloadPreference = 0 Then
-                Functions.WriteSetting("JSON", "SetIcon", _
+                Functions.WriteSetting("Settings", "DownloadMode", _
                                        Nothing, AppConfig.SettingsFilePath)
             Else
-                Functions.WriteSetting("JSON", "SetIcon", _
+                Functions.WriteSetting("Settings", "DownloadMode", _
                                        CStr(AppConfig.DownloadPreference), AppConfig.SettingsFilePath)
             End If
         End If

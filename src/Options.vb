@@ -45,9 +45,9 @@ Partial Public Class Options
     ' The two streaming kinds get dedicated buttons; any other location is treated as a player
     ' path.
     For Each p As Player In AppConfig.ApplicationLog.GetPlayers(True)
-      If p.GetLocation() = "Adobe HTTP Dynamic Streaming" Then
+      If p.GetKind() = Player.SourceKind.AdobeHDS Then
         Me.PlayerList.Controls.Add(New PlayerButton(Player.SourceKind.AdobeHDS))
-      ElseIf p.GetLocation() = "MPEG-DASH" Then
+      ElseIf p.GetKind() = Player.SourceKind.MpegDash Then
         Me.PlayerList.Controls.Add(New PlayerButton(Player.SourceKind.MpegDash))
       Else
         Me.PlayerList.Controls.Add(New PlayerButton(p.GetLocation()))
@@ -84,7 +84,7 @@ Partial Public Class Options
       End If
       ' Only the part after the last directory separator is tested, so folder segments in the
       ' format never affect whether OK is accepted.
-      If Not System.Text.RegularExpressions.Regex.IsMatch(filenameToCheck, (".+(\\{1,2}([0-9]+)?\.(\w+)?)")) Then
+      If Not System.Text.RegularExpressions.Regex.IsMatch(filenameToCheck, (".+(#{0,2}([0-9]+)?\.(\w+)?)")) Then
         MessageBox.Show("Du hast einen benutzerdefinierten Dateinamen, aber keine Dateiendung oder Kommentare angegeben (z.B. ""#.mp4""). Die Endung ist aber erforderlich.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Return
       End If
