@@ -64,9 +64,11 @@ Partial Public Class Main
     End Sub
 
     ''' <summary>
-    ''' The start-up work: the status tab's checks and the free disk space.
+    ''' The start-up work: the prerequisite check, the status tab's checks and the free disk
+    ''' space. The prerequisites are Windows components, so their check runs on Windows.
     ''' </summary>
     Private Sub Main_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then PrerequisiteChecker.CheckPrerequisites()
         checkVersionWorker.RunWorkerAsync()
         ipLookupWorker.RunWorkerAsync()
         tcp1935CheckWorker.RunWorkerAsync()
