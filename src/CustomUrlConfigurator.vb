@@ -11,7 +11,9 @@ Public NotInheritable Class CustomUrlConfigurator
 #Region "Methods"
 
     Public Sub LoadUrl(ByVal url As String)
-        Dim urlRegex As New Regex("^(?<L>\w+):\/\/(?<N>[^:\/]+)(?:\:(?<C>\d{1,5}))?(?:\/(?<A>.+(?=\/\/))|\/(?:\/)|)\/(?<Y>(?:(?:mp4:\/)|)[^:]+(?:\s|>|)?)(?:\s*|)(?:live=1|)(?:\s*swfUrl=(?<W>\S+))?(?:\s*pageUrl=(?<V>\S+))?$", RegexOptions.IgnoreCase)
+        ' The application is what stands before "//", else the first segment of the path; the play
+        ' path is the rest.
+        Dim urlRegex As New Regex("^(?<L>\w+):\/\/(?<N>[^:\/]+)(?:\:(?<C>\d{1,5}))?\/(?<A>[^\s]+?(?=\/\/)|[^\/\s]+)\/+(?<Y>[^\s]+)(?:\s+live=1)?(?:\s+swfUrl=(?<W>\S+))?(?:\s+pageUrl=(?<V>\S+))?\s*$", RegexOptions.IgnoreCase)
         Dim m As Match = urlRegex.Match(url)
         Dim protocol = m.Groups("L").Value.ToLower()
         ' The cases must follow the item order of QualityCombo, because getCmdRtmpdump passes the
@@ -41,6 +43,7 @@ Public NotInheritable Class CustomUrlConfigurator
         End If
         Me.AOptionText.Text = m.Groups("A").Value.Trim("/"c)
         Me.YOptionText.Text = m.Groups("Y").Value.Trim("/"c)
+        Me.WOptionText.Text = m.Groups("W").Value
         ' Any query string is cut off before taking the file name, so "dir/clip.flv?x=1" gives
         ' "clip".
         Me.OutputNameText.Text = Path.GetFileNameWithoutExtension(m.Groups("Y").Value.Split("?"c)(0))
@@ -121,7 +124,9 @@ Public NotInheritable Class CustomUrlConfigurator
 
     Private Function getCmdRtmpdump(ByVal fn As Boolean) As String
         Dim tmp As String = "-r " & DirectCast(Me.FindForm(), Main).cboUrl.Text & " "
-        tmp &= IIf(LOptionCheck.Checked, " --protocol " & QualityCombo.SelectedIndex, String.Empty)
+        ' The list's order is RTMP, RTMPE, RTMPS, RTMPT, RTMPTE, RTMFP; the tool numbers them
+        ' RTMP 0, RTMPT 1, RTMPE 2, RTMPTE 3, RTMPS 4, RTMFP 8.
+        tmp &= IIf(LOptionCheck.Checked, " --protocol " & {0, 2, 4, 1, 3, 8}(QualityCombo.SelectedIndex), String.Empty)
         tmp &= IIf(COptionCheck.Checked, " --port " & COptionText.Text, " --port " & AppConfig.RtmpPort)
         tmp &= IIf(NOptionCheck.Checked, " --host " & NOptionText.Text, String.Empty)
         tmp &= IIf(AOptionCheck.Checked, " --app " & AOptionText.Text & " ", String.Empty)

@@ -45,7 +45,11 @@ Public NotInheritable Class DownloadPanel
         AddHandler downloadButton.Click, Sub() StartDownload(downloadButton)
         ' Order matters here, because StartDownload takes the name box two columns and the label
         ' one column left of the button.
-        Controls.AddRange(New Control() {nameBox, extensionLabel, downloadButton})
+        ' The cells are given, because Mono's GetControlFromPosition finds only placed controls.
+        Dim row As Integer = If(Controls.Count = 0, 0, GetPositionFromControl(Controls(Controls.Count - 1)).Row + 1)
+        Controls.Add(nameBox, 0, row)
+        Controls.Add(extensionLabel, 1, row)
+        Controls.Add(downloadButton, 2, row)
     End Sub
 
     ''' <summary>

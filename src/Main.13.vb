@@ -54,6 +54,7 @@ Partial Public Class Main
             customUrlComboBox.Items.Add(url)
         Next
 
+        customProvidersComboBox.Items.AddRange(StreamProviderSelector.Providers.Select(Function(provider) provider.ToString()).ToArray())
         programsListView.ListViewItemSorter = _columnSorter
         ' The programme list shows dates in the culture's short date and time.
         AppConfig.ProfilePath = "g"
