@@ -49,7 +49,7 @@ Public Class EPGGrid
         lblTeaser.Text = Nothing
 
         'Ajout de tous les boutons chaînes (de façon inversée)
-        For Each c As ChannelButton In AppHost.Instance.MainWindow.ChannelSplitter.Panel1.Controls.Cast(Of ChannelButton).Reverse()
+        For Each c As ChannelButton In AppHost.Instance.MainWindow.horizontalButtonsPanel.Controls.Cast(Of ChannelButton).Reverse()
             If Not String.IsNullOrEmpty(c.TVDBID) Then
                 ' Several ids separated by ";" give one column each, logo taken from the parsed
                 ' id; CUInt throws on a non-numeric id.

@@ -113,12 +113,6 @@ Partial Public Class Main
         End Get
     End Property
 
-    Friend ReadOnly Property ChannelSplitter As HorizontalSplitContainer
-        Get
-            Return horizontalSplitter
-        End Get
-    End Property
-
     ''' <summary>
     ''' The button that pauses and resumes the downloads.
     ''' </summary>

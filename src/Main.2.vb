@@ -22,7 +22,7 @@ Partial Public Class Main
 		GetChannelSelector.Enabled = False
 	End Sub
 
-	Private Sub CancelLoading(ByVal sender As Object, ByVal e As EventArgs) Handles epgLink.LinkClicked
+	Private Sub CancelLoading(ByVal sender As Object, ByVal e As EventArgs)
 		' Any exception from the cancel calls is swallowed so the view below is still reset.
 		Try
 			' Cancellation is requested before the resume event is set, so a worker released from

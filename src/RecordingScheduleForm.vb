@@ -104,11 +104,11 @@ Friend NotInheritable Class RecordingScheduleForm
                 If AppConfig.ServerTimeZone.IsDaylightSavingTime(mdtBegin.Value) Then
                     LblLocalTZWarning.Text = String.Format(LblLocalTZWarning.Text,
                                                            If(currentTimezoneOffset < TimeSpan.Zero, StringTable.aug(-352551626), StringTable.aug(-352501210)),
-                                                           currentTimezoneOffset.ToString(StringTable.aug(-352501202)), StringTable.aug(-352501224))
+                                                           currentTimezoneOffset.ToString(), StringTable.aug(-352501224)) ' Stand-in: its text is no TimeSpan format, so the default one is used.
                 Else
                     LblLocalTZWarning.Text = String.Format(LblLocalTZWarning.Text,
                                                            If(currentTimezoneOffset < TimeSpan.Zero, StringTable.aug(-352551626), StringTable.aug(-352501210)),
-                                                           currentTimezoneOffset.ToString(StringTable.aug(-352501202)), StringTable.aug(-352501071))
+                                                           currentTimezoneOffset.ToString(), StringTable.aug(-352501071)) ' Stand-in: its text is no TimeSpan format, so the default one is used.
                 End If
                 TlpLocalTZWarning.Visible = True
             End If
@@ -219,7 +219,7 @@ Friend NotInheritable Class RecordingScheduleForm
             ' Minutes are rounded down, so 59.9 shows as 59.
             Return Math.Floor(GetRemainingDuration().TotalMinutes) & StringTable.aug(-352578746)
         ElseIf (GetRemainingDuration().TotalDays < 1) Then
-            Return GetRemainingDuration().ToString(StringTable.aug(-352502618))
+            Return GetRemainingDuration().ToString() ' Stand-in: its text is no TimeSpan format, so the default one is used.
         Else
             ' Past a day, total hours are shown; 26 h 15 min passes 26.25 and 15.
             Return String.Format(StringTable.aug(-352502632), GetRemainingDuration().TotalHours, GetRemainingDuration().Minutes)

@@ -2,8 +2,9 @@ Imports System.Net
 Imports System.Threading
 
 ''' <summary>
-''' Records a channel's live stream between two times with the dump tool (AppConfig.StoreFolderPath3),
-''' into the downloads folder; the times come from RecordingScheduleForm.
+''' Records a channel's live stream between two times with the stream dump tool
+''' (AppConfig.StoreFolderPath1), into the downloads folder; the times come from
+''' RecordingScheduleForm, and the recording shows as a row of the recordings tab.
 ''' </summary>
 Friend NotInheritable Class ScheduledRecorder
 
@@ -21,6 +22,8 @@ Friend NotInheritable Class ScheduledRecorder
     Private _process As Process
     Private _outputFile As String
     Private _recordEnd As Date
+    Private ReadOnly _channel As AppData.Channel
+    Private _state As Label
 
     ''' <summary>
     ''' A provider set for all channels: the first "name,address" entry of its ";"-list.
@@ -32,6 +35,7 @@ Friend NotInheritable Class ScheduledRecorder
 
     Public Sub New(source As StreamSource, channel As AppData.Channel)
         _source = source
+        _channel = channel
     End Sub
 
     ''' <summary>
@@ -59,6 +63,7 @@ Friend NotInheritable Class ScheduledRecorder
         SyncLock _active
             _active.Add(Me)
         End SyncLock
+        _state = AppHost.GetMainForm().AddRecordingRow(If(_channel = AppData.Channel.Custom, Nothing, AppData.ChannelLabels(CInt(_channel) - 1)), title, recordStart, _recordEnd)
         ' Armed after the field is set, since a begin already passed ticks at once.
         _timer = New Timer(AddressOf OnTimer, Nothing, Timeout.Infinite, Timeout.Infinite)
         _timer.Change(DueTime(recordStart), Timeout.Infinite)
@@ -74,16 +79,23 @@ Friend NotInheritable Class ScheduledRecorder
     Private Sub OnTimer(state As Object)
         If _process Is Nothing Then
             Try
-                _process = Process.Start(New ProcessStartInfo(AppConfig.StoreFolderPath3, """" & _source.GetAddress() & """ -o """ & _outputFile & """") With {.UseShellExecute = False, .CreateNoWindow = True})
+                _process = Process.Start(New ProcessStartInfo(AppConfig.StoreFolderPath1, "-url """ & _source.GetAddress() & """ -o """ & _outputFile & """") With {.UseShellExecute = False, .CreateNoWindow = True})
             Catch ex As ComponentModel.Win32Exception
+                ShowState("Failed")
                 Finish()
                 Return
             End Try
+            ShowState("Recording")
             _timer.Change(DueTime(_recordEnd), Timeout.Infinite)
         Else
             If Not _process.HasExited Then _process.Kill()
+            ShowState("Done")
             Finish()
         End If
+    End Sub
+
+    Private Sub ShowState(text As String)
+        _state.BeginInvoke(New SimpleCallback(Sub() _state.Text = text))
     End Sub
 
     Private Sub Finish()
