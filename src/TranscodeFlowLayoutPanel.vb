@@ -20,7 +20,7 @@ Public NotInheritable Class PaddedTexturedFlowPanel
     End Sub
 End Class
 
-Public NotInheritable Class TexturedFlowPanel
+Public NotInheritable Class ToolbarPanel
     Inherits FlowLayoutPanel
     Protected Overrides Sub CreateHandle()
         MyBase.CreateHandle()
