@@ -9,6 +9,8 @@ Partial Public Class Main
     ''' Shows a check's result in its row of the status tab, adding the row the first time.
     ''' </summary>
     Private Sub SetStatus(check As String, result As String)
+        ' A check may end after the window has closed.
+        If IsDisposed Then Return
         For index As Integer = 0 To statusGridView.Rows.Count - 1
             If CStr(statusGridView.Rows(index).Cells(0).Value) = check Then
                 statusGridView.Rows(index).Cells(1).Value = result
