@@ -147,7 +147,7 @@ Module Functions
 
 #End Region
 
-#Region "guide"
+#Region "Guide and recordings"
 
     ''' <summary>
     ''' The date as the current culture writes it in full, with the time when it is exact.
@@ -217,7 +217,7 @@ Module Functions
 
 #End Region
 
-#Region "conv"
+#Region "Conversion"
 
     ''' <summary>
     ''' The format label of a file extension.
@@ -255,7 +255,7 @@ Module Functions
 
 #End Region
 
-#Region "prov"
+#Region "Web and text"
 
     ''' <summary>
     ''' The culture of the channels' pages and of the shown dates and numbers.
@@ -472,7 +472,7 @@ Module Functions
 
 #End Region
 
-#Region "dl"
+#Region "Downloads"
 
     ''' <summary>
     ''' What a programme request asks for: nothing (0), a download, watching in the program, or
@@ -598,7 +598,7 @@ Module Functions
 
 #End Region
 
-#Region "main"
+#Region "Main window and settings"
 
     <DllImport("user32.dll", EntryPoint:="SendMessage")>
     Private Function SendMessage(hWnd As IntPtr, msg As UInteger, wParam As IntPtr, lParam As IntPtr) As IntPtr
