@@ -90,7 +90,7 @@ Public NotInheritable Class TranscodeQueueListView : Inherits ListViewBase
     Public Sub ExportFileList(ByVal filePaths As List(Of String))
         ' At least one path is required. The suggested file name is the first file's name with the
         ' regex matches removed.
-        Dim saveFileDlg As New SaveFileDialog With {.InitialDirectory = IO.Path.GetDirectoryName(filePaths(0)), .FileName = Regex.Replace(IO.Path.GetFileNameWithoutExtension(filePaths(0)), StringTable.aug(-352469987), String.Empty) & StringTable.aug(-352469903), .Filter = StringTable.aug(-352469910), .DefaultExt = StringTable.aug(-352469848)}
+        Dim saveFileDlg As New SaveFileDialog With {.InitialDirectory = IO.Path.GetDirectoryName(filePaths(0)), .FileName = Regex.Replace(IO.Path.GetFileNameWithoutExtension(filePaths(0)), StringTable.aug(-352469987), String.Empty) & StringTable.aug(-352469903), .DefaultExt = StringTable.aug(-352469848)} ' Stand-in: its filter text is no filter .NET takes, so none is given.
         If saveFileDlg.ShowDialog = DialogResult.OK Then
             Dim item As New Captvty.TranscodeListViewItem(saveFileDlg.FileName, False, ContainerFormatMapper.ContainerFormat.Unspecified)
             item.Tags = filePaths

@@ -71,16 +71,29 @@ Public Class ConversionTests
             Assert.Equal(1, Streams(mp4, StreamKind.Video))
             Assert.Equal(1, Streams(mp4, StreamKind.Audio))
 
-            ' The merge as the merge link starts it once its dialog has given the output file.
-            Dim merged As New TranscodeListViewItem(Path.Combine(folder, "merged"), False, ContainerFormatMapper.ContainerFormat.Unspecified)
-            merged.Tags = New List(Of String) From {first, second}
-            window.transcodeListView.Items.Add(merged)
-            merged.StartConcatenate()
-            Assert.True(ProgrammeListingTests.WaitFor(Function() merged.Progress = 100 AndAlso IO.File.Exists(merged.FilePath), 60000), merged.FilePath & " " & merged.Progress & " " & String.Join("|", merged.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
-            Assert.Equal(1, Streams(merged.FilePath, StreamKind.Video))
-
+            ' The merge link asks for the output file; the test answers its dialog.
             Dim broken As String = MakeMedia(Path.Combine(folder, "broken.ts"), 1)
+            Dim secondItem As TranscodeListViewItem = Add(window, second)
             item = Add(window, broken)
+            secondItem.Selected = True
+            Dim mergedPath As String = Path.Combine(folder, "merged.mkv")
+            Dim answer As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler answer.Tick, Sub()
+                                        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot window AndAlso f.AcceptButton IsNot Nothing)
+                                        If dialog Is Nothing Then Return
+                                        answer.Stop()
+                                        dialog.Controls.OfType(Of ComboBox)().Single(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = mergedPath
+                                        DirectCast(dialog.AcceptButton, Button).PerformClick()
+                                    End Sub
+            answer.Start()
+            Click(window.mergeLink)
+            Dim merged As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single(Function(i) i.Tags IsNot Nothing)
+            Assert.True(ProgrammeListingTests.WaitFor(Function() merged.Progress = 100 AndAlso IO.File.Exists(merged.FilePath), 60000), merged.FilePath & " " & merged.Progress & " " & String.Join("|", merged.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
+            Assert.Equal(mergedPath, merged.FilePath)
+            Dim reader As New MediaInfoReader
+            reader.asv(mergedPath)
+            Assert.InRange(CDbl(reader.asv(StreamKind.General, 0, "Duration", InfoFormat.Text, InfoFormat.Name)), 1900, 2100)
+
             item.StartMpeg2TsFix()
             Assert.True(ProgrammeListingTests.WaitFor(Function() item.Progress = 100 AndAlso Not item.IsBusy, 60000), item.Progress & " " & item.IsBusy & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
             Assert.Equal(1, Streams(broken, StreamKind.Video))
