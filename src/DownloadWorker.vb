@@ -24,6 +24,25 @@ Public Class DownloadWorker
     ''' Ends a wait of the worker: the end of a batch of pages, or a cancellation.
     ''' </summary>
     Public ReadOnly BatchDone As New ManualResetEvent(False)
+    ''' <summary>
+    ''' The busy state a listing or a loader set last; the worker made after it ends it.
+    ''' </summary>
+    Friend Shared BusyStatus As Main.StatusProvider
+    Private Shared _newest As DownloadWorker
+    Private ReadOnly _busyStatus As Main.StatusProvider = BusyStatus
+
+    Public Sub New()
+        _newest = Me
+    End Sub
+
+    ''' <summary>
+    ''' After its handlers, the newest worker ends the busy state; a late one that a newer worker
+    ''' replaced leaves it.
+    ''' </summary>
+    Protected Overrides Sub OnRunWorkerCompleted(e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        MyBase.OnRunWorkerCompleted(e)
+        If _newest Is Me AndAlso _busyStatus IsNot Nothing Then _busyStatus.SetBusy(False)
+    End Sub
 
     Public Function bkr() As UInteger
         Return ChannelId

@@ -521,6 +521,7 @@ Public NotInheritable Class ItemPreviewPage
             ' The primary and start buttons are enabled only once the latest details have arrived.
             AppHost.Current().MainForm().GetPrimaryButton().Enabled = True
             AppHost.Current().MainForm().GetStartButton().Enabled = True
+            AppHost.Current().MainForm().GetChannelMenuButton().Enabled = True
 
             ' This is the second half of SaveItemToFile. IsLoaded is now True, so the save goes
             ' ahead instead of starting another load.

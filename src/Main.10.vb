@@ -1111,17 +1111,20 @@ Partial Public Class Main
         Me.tableLayoutPanel3.RowStyles.Add(New System.Windows.Forms.RowStyle())
         Me.tableLayoutPanel3.TabIndex = 1
         Me.watchButton.AutoSize = True
+        Me.watchButton.Enabled = False
         Me.watchButton.Name = "watchButton"
         Me.watchButton.Size = New System.Drawing.Size(100, 28)
         Me.watchButton.TabIndex = 0
         Me.watchButton.Text = "Watch"
         Me.downloadButton.AutoSize = True
+        Me.downloadButton.Enabled = False
         Me.downloadButton.Name = "downloadButton"
         Me.downloadButton.Size = New System.Drawing.Size(100, 28)
         Me.downloadButton.TabIndex = 1
         Me.downloadButton.Text = "Download"
         Me.downloadButton.UseVisualStyleBackColor = True
         Me.saveProgramInfosButton.AutoSize = True
+        Me.saveProgramInfosButton.Enabled = False
         Me.saveProgramInfosButton.Name = "saveProgramInfosButton"
         Me.saveProgramInfosButton.Size = New System.Drawing.Size(100, 28)
         Me.saveProgramInfosButton.TabIndex = 2

@@ -18,6 +18,7 @@ Partial Public Class Main
         End If
         AppData.SelectedChannelIndex = CInt(button.Channel)
         programsListView.Items.Clear()
+        GetStartButton().Enabled = False : GetChannelMenuButton().Enabled = False : GetPrimaryButton().Enabled = False
         categories.Items.Clear()
         Dim isCustom As Boolean = button.Channel = AppData.Channel.Custom
         customUrlPanel.Visible = isCustom
@@ -159,6 +160,7 @@ Partial Public Class Main
         Public Sub SetBusy(busy As Boolean)
             _owner.stopProgramsButton.Enabled = busy
             _owner.UseWaitCursor = busy
+            If busy Then DownloadWorker.BusyStatus = Me
         End Sub
 
         Public Sub bmw(busy As Boolean)

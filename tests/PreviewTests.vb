@@ -11,7 +11,7 @@ Public Class PreviewTests
     ''' <summary>
     ''' Selects a row as a click of the user does.
     ''' </summary>
-    Private Shared Sub ClickRow(window As Main, row As ChannelListItem)
+    Friend Shared Sub ClickRow(window As Main, row As ChannelListItem)
         row.Selected = True
         GetType(ProgramsListView).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(window.programsListView, New Object() {EventArgs.Empty})
     End Sub
@@ -27,9 +27,10 @@ Public Class PreviewTests
     <Fact>
     Public Sub SelectedProgrammeShowsOnTheSummaryAndItsDetailsAreSaved()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim window As New Main()
+        Dim window As Main = Captvty.My.MyProject.Forms.Main
         Try
             window.Show()
+            Assert.False(window.saveProgramInfosButton.Enabled)
             AppConfig.AppVersion = folder
             AppData.SelectedChannelIndex = CInt(AppData.Channel.M6)
             Dim row As ChannelListItem = NewRow(CInt(AppData.Channel.M6), "The evening magazine", "http://localhost/")

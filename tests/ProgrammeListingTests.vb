@@ -23,7 +23,7 @@ Public Class ProgrammeListingTests
         Directory.CreateDirectory(folder)
         Dim previous As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = folder
-        Dim window As New Main()
+        Dim window As Main = Captvty.My.MyProject.Forms.Main
         Try
             ' The catalogue of channel 1, at the path the program names for it.
             Using connection As New SQLiteConnection("Data Source=" & Path.Combine(folder, StringTable.GetText(-352526704)))
@@ -58,6 +58,16 @@ Public Class ProgrammeListingTests
             Assert.Equal("News", rows(0).SubItems(3).Text)
             Assert.Equal("http://localhost/2", rows(0).Identifier2)
             Assert.Equal(TimeSpan.FromMinutes(30), rows(0).Duration2)
+
+            ' The busy state ends with the listing; the commands wait for a programme to be shown.
+            Assert.False(window.stopProgramsButton.Enabled)
+            Assert.False(window.UseWaitCursor)
+            Assert.False(window.saveProgramInfosButton.Enabled)
+            PreviewTests.ClickRow(window, rows(0))
+            Assert.True(WaitFor(Function() window.summaryTab.IsLoaded))
+            Assert.True(window.saveProgramInfosButton.Enabled AndAlso window.watchButton.Enabled AndAlso window.downloadButton.Enabled)
+            window.france2Button.PerformClick()
+            Assert.False(window.saveProgramInfosButton.Enabled OrElse window.watchButton.Enabled OrElse window.downloadButton.Enabled)
         Finally
             window.Close()
             AppConfig.SetIsClosing(False)
