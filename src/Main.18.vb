@@ -21,7 +21,7 @@ Partial Public Class Main
         Dim found As List(Of StreamProviderSelector.FoundFileCommandLine)
         Try
             If address IsNot Nothing AndAlso (address.Scheme = Uri.UriSchemeHttp OrElse address.Scheme = Uri.UriSchemeHttps) Then
-                found = StreamProviderSelector.FindStreams(address)
+                found = StreamProviderSelector.FindStreams(address, StreamProviderSelector.Providers.ElementAtOrDefault(customProvidersComboBox.SelectedIndex))
             Else
                 found = StreamProviderSelector.Search(text)
             End If

@@ -20,12 +20,12 @@ Public Class StreamProviderSelector
         New RegexStreamProvider(), New HtmlStreamProvider()}
 
     ''' <summary>
-    ''' The streams of a page: each provider that handles its host is asked in turn, until one
-    ''' answers; one that returns Nothing passes the page on.
+    ''' The streams of a page: the chosen provider alone, else each provider that handles its host
+    ''' in turn, until one answers; one that returns Nothing passes the page on.
     ''' </summary>
-    Public Shared Function FindStreams(pageUri As Uri) As List(Of FoundFileCommandLine)
+    Public Shared Function FindStreams(pageUri As Uri, Optional chosen As StreamProvider = Nothing) As List(Of FoundFileCommandLine)
         For Each provider As StreamProvider In Providers
-            If provider.HandlesThisDomain(pageUri.Host) Then
+            If If(chosen Is Nothing, provider.HandlesThisDomain(pageUri.Host), provider Is chosen) Then
                 Dim found As List(Of FoundFileCommandLine) = provider.GetURL(pageUri)
                 If found IsNot Nothing Then Return found
             End If

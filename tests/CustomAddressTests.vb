@@ -20,6 +20,52 @@ Public Class CustomAddressTests
     End Sub
 
     <Fact>
+    Public Sub TheChosenProviderAloneReceivesThePage()
+        Dim asked As New List(Of StreamProvider)
+        Dim chosen As New PageRecorder(asked, False)
+        ' Without a choice the first recorder, which takes every host, would receive the page.
+        StreamProviderSelector.Providers.AddRange({New PageRecorder(asked, True), chosen})
+        Try
+            Using window As New Main()
+                window.Show()
+                window.customUrlButton.PerformClick()
+                window.customProvidersComboBox.SelectedIndex = StreamProviderSelector.Providers.IndexOf(chosen)
+                window.customUrlComboBox.Text = "http://127.0.0.1:9/programme"
+                window.customHttpUrlOkButton.PerformClick()
+                Assert.Equal(New StreamProvider() {chosen}, asked.ToArray())
+                window.Close()
+            End Using
+        Finally
+            StreamProviderSelector.Providers.RemoveAll(Function(provider) TypeOf provider Is PageRecorder)
+        End Try
+        AppConfig.SetIsClosing(False)
+    End Sub
+
+    ''' <summary>
+    ''' Notes each page it receives and passes it on.
+    ''' </summary>
+    Private NotInheritable Class PageRecorder
+        Inherits StreamProvider
+
+        Private ReadOnly _asked As List(Of StreamProvider)
+        Private ReadOnly _takesEveryHost As Boolean
+
+        Public Sub New(asked As List(Of StreamProvider), takesEveryHost As Boolean)
+            _asked = asked
+            _takesEveryHost = takesEveryHost
+        End Sub
+
+        Public Overrides Function HandlesThisDomain(host As String) As Boolean
+            Return _takesEveryHost
+        End Function
+
+        Public Overrides Function GetURL(pageUri As Uri) As List(Of StreamProviderSelector.FoundFileCommandLine)
+            _asked.Add(Me)
+            Return Nothing
+        End Function
+    End Class
+
+    <Fact>
     Public Sub AFoundStreamDownloadsThroughItsRowButton()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim segment As Byte() = Enumerable.Range(0, 3).SelectMany(Function(packet) New Byte() {&H47, 1, CByte(packet)}.Concat(Enumerable.Repeat(CByte(7), 185))).ToArray()
