@@ -63,7 +63,7 @@ Partial Public NotInheritable Class CustomUrlConfigurator
         Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-        Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.RtmpdumpLayout.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.RtmpdumpLayout.Controls.Add(Me.InstructionLabel, 0, 0)
         Me.RtmpdumpLayout.Controls.Add(Me.YOptionCheck, 0, 4)
@@ -85,6 +85,7 @@ Partial Public NotInheritable Class CustomUrlConfigurator
         Me.RtmpdumpLayout.Controls.Add(Me.TestButton, 3, 7)
         Me.RtmpdumpLayout.Controls.Add(Me.OkButton, 4, 7)
         Me.RtmpdumpLayout.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.RtmpdumpLayout.AutoScroll = True
         Me.RtmpdumpLayout.Location = New System.Drawing.Point(0, 0)
         Me.RtmpdumpLayout.Margin = New System.Windows.Forms.Padding(0)
         Me.RtmpdumpLayout.Name = "tlpRtmpdump"

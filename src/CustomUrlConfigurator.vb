@@ -126,7 +126,7 @@ Public NotInheritable Class CustomUrlConfigurator
         Dim tmp As String = "-r " & DirectCast(Me.FindForm(), Main).cboUrl.Text & " "
         ' The list's order is RTMP, RTMPE, RTMPS, RTMPT, RTMPTE, RTMFP; the tool numbers them
         ' RTMP 0, RTMPT 1, RTMPE 2, RTMPTE 3, RTMPS 4, RTMFP 8.
-        tmp &= IIf(LOptionCheck.Checked, " --protocol " & {0, 2, 4, 1, 3, 8}(QualityCombo.SelectedIndex), String.Empty)
+        tmp &= If(LOptionCheck.Checked, " --protocol " & {0, 2, 4, 1, 3, 8}(QualityCombo.SelectedIndex), String.Empty)
         tmp &= IIf(COptionCheck.Checked, " --port " & COptionText.Text, " --port " & AppConfig.RtmpPort)
         tmp &= IIf(NOptionCheck.Checked, " --host " & NOptionText.Text, String.Empty)
         tmp &= IIf(AOptionCheck.Checked, " --app " & AOptionText.Text & " ", String.Empty)
