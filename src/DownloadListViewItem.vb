@@ -214,7 +214,7 @@ Public NotInheritable Class DownloadListViewItem
             Exit Sub
         End If
 
-        If Selected Then
+        If Selected AndAlso Not DownloadState.Paused.Equals(e.Result) Then
             AppHost.GetForms().GetMainForm().stripButtoncontinue.Enabled = False
         End If
 

@@ -68,7 +68,7 @@ Public NotInheritable Class DownloadsListView
     ''' </summary>
     Public Sub RemoveCompleted()
         ' Only Terminated items are removed; running and other items stay.
-        For Each item As DownloadListViewItem In Me.Items
+        For Each item As DownloadListViewItem In New ArrayList(Me.Items)
             If item.GetState() = DownloadListViewItem.DownloadState.Terminated Then item.Remove()
         Next
     End Sub
@@ -171,16 +171,16 @@ Public NotInheritable Class DownloadsListView
                         ' With AllDialogs the user can cancel, which raises
                         ' OperationCanceledException and keeps the item in the list. Other errors
                         ' are swallowed and the item is still removed.
-                        AppHost.Computer.FileSystem.DeleteFile(si.GetFileName(), FileIO.UIOption.AllDialogs, fileAction)
+                        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then IO.File.Delete(si.GetFileName()) Else AppHost.Computer.FileSystem.DeleteFile(si.GetFileName(), FileIO.UIOption.AllDialogs, fileAction)
                         ' .flv downloads also leave a .bin file next to them.
                         If si.GetExtension() = "flv" Then
                             Try
-                                AppHost.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(si.GetFileName(), ".bin"), FileIO.UIOption.OnlyErrorDialogs, fileAction)
+                                If Environment.OSVersion.Platform <> PlatformID.Win32NT Then IO.File.Delete(IO.Path.ChangeExtension(si.GetFileName(), ".bin")) Else AppHost.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(si.GetFileName(), ".bin"), FileIO.UIOption.OnlyErrorDialogs, fileAction)
                             Catch
                             End Try
                         End If
                         Try
-                            AppHost.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(si.GetFileName(), ".cc"), FileIO.UIOption.OnlyErrorDialogs, fileAction)
+                            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then IO.File.Delete(IO.Path.ChangeExtension(si.GetFileName(), ".cc")) Else AppHost.Computer.FileSystem.DeleteFile(IO.Path.ChangeExtension(si.GetFileName(), ".cc"), FileIO.UIOption.OnlyErrorDialogs, fileAction)
                         Catch
                         End Try
                     Catch ex As OperationCanceledException

@@ -25,7 +25,7 @@ Public Class DownloadsTabTests
         Dim segments As Byte()() = Enumerable.Range(1, 4).Select(Function(n) Enumerable.Range(0, 3).SelectMany(
             Function(packet) New Byte() {&H47, CByte(n), CByte(packet)}.Concat(Enumerable.Repeat(CByte(n), 185))).ToArray()).ToArray()
         Dim list As String = "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 4).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf
-        Using server As New LocalServer(), window As New Main()
+        Using server As New LocalServer(), window As Main = AppHost.GetMainForm()
             server.Add("short.m3u8", "#EXTM3U" & vbLf & "#EXTINF:4," & vbLf & "s1.ts" & vbLf & "#EXT-X-ENDLIST" & vbLf)
             server.Add("long.m3u8", list)
             For n As Integer = 1 To 4
@@ -35,9 +35,11 @@ Public Class DownloadsTabTests
             server.Gates("s3.ts") = gate
             window.Show()
             window.mainTabControl.SelectedTab = window.downloadsTab
-            Dim finished As DownloadListViewItem = NewRow(window, Path.Combine(folder, "short.ts"))
-            finished.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "short.m3u8", finished.GetFileName(), Nothing, Nothing), server.Address & "short.m3u8")
-            Assert.True(ProgrammeListingTests.WaitFor(Function() finished.GetState() = DownloadListViewItem.DownloadState.Terminated))
+            For Each name As String In {"short.ts", "short2.ts"}
+                Dim finished As DownloadListViewItem = NewRow(window, Path.Combine(folder, name))
+                finished.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "short.m3u8", finished.GetFileName(), Nothing, Nothing), server.Address & "short.m3u8")
+                Assert.True(ProgrammeListingTests.WaitFor(Function() finished.GetState() = DownloadListViewItem.DownloadState.Terminated))
+            Next
             Dim running As DownloadListViewItem = NewRow(window, Path.Combine(folder, "long.ts"))
             running.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "long.m3u8", running.GetFileName(), Nothing, Nothing), server.Address & "long.m3u8")
             Assert.True(ProgrammeListingTests.WaitFor(Function() running.SubItems(2).Text.EndsWith("%")))
@@ -50,6 +52,7 @@ Public Class DownloadsTabTests
             gate.Set()
             Assert.True(ProgrammeListingTests.WaitFor(Function() running.GetState() = DownloadListViewItem.DownloadState.Paused), running.SubItems(2).Text)
             Assert.True(IO.File.ReadAllBytes(running.GetFileName()).Length < segments.Sum(Function(s) s.Length))
+            Assert.True(window.pauseDownloadButton.Enabled)
             window.pauseDownloadButton.PerformClick()
             Assert.True(ProgrammeListingTests.WaitFor(Function() running.GetState() = DownloadListViewItem.DownloadState.Terminated))
             Assert.Equal(segments.SelectMany(Function(s) s).ToArray(), IO.File.ReadAllBytes(running.GetFileName()))
@@ -71,6 +74,12 @@ Public Class DownloadsTabTests
             paused.Selected = True
             window.downloadsListView.DeleteSelectedFiles(False)
             Assert.Equal({running}, window.downloadsListView.Items.Cast(Of DownloadListViewItem)().ToArray())
+            Dim file As String = Path.GetTempFileName()
+            Dim finished As DownloadListViewItem = NewRow(window, file)
+            finished.SetState(DownloadListViewItem.DownloadState.Terminated)
+            finished.Selected = True
+            window.downloadsListView.DeleteSelectedFiles(True)
+            Assert.False(IO.File.Exists(file))
         End Using
     End Sub
 
