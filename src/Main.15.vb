@@ -49,6 +49,10 @@ Partial Public Class Main
     End Sub
 
     Private Sub openDownloadsLink_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles openDownloadsLink.LinkClicked, openDownloads2Link.LinkClicked
+        If sender Is openDownloads2Link AndAlso downloadsListView.SelectedItems.Count > 0 Then
+            Functions.ejn(DirectCast(downloadsListView.SelectedItems(0), DownloadListViewItem).GetFileName())
+            Return
+        End If
         IO.Directory.CreateDirectory(AppConfig.AppVersion)
         Functions.ejn(AppConfig.AppVersion)
     End Sub
