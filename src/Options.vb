@@ -120,7 +120,7 @@ Partial Public Class Options
     ' PendingMessage keeps the text as typed, which may be relative. AppVersion gets the resolved
     ' path with invalid characters stripped. If the loaded text was empty, TextChanged never fired
     ' and downloadDir is still Nothing unless the user edited or browsed.
-    AppConfig.AppVersion = Me.downloadDir
+    AppConfig.AppVersion = If(Me.downloadDir, AppConfig.AppVersion)
     Functions.WriteRegistryValue("Settings", "DownloadDir", AppConfig.PendingMessage, AppConfig.SettingsFilePath)
     AppConfig.IsPremium = Me.ChannelFoldersCheckBox.Checked
     If AppConfig.IsPremium Then
