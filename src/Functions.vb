@@ -510,6 +510,20 @@ Module Functions
         ''' </summary>
         Public Sub ItemFinished(stoppedByUser As Boolean)
             Release()
+            If Not stoppedByUser AndAlso _running = 0 Then ApplyComputerState()
+        End Sub
+
+        ''' <summary>
+        ''' Carries out the choice of "When the downloads are done": 1 sleep, 2 shut down.
+        ''' </summary>
+        Private Shared Sub ApplyComputerState()
+            Dim choice As Integer = AppHost.GetForms().GetMainForm().computerStateComboBox.SelectedIndex
+            If choice < 1 Then Return
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Process.Start(New ProcessStartInfo(If(choice = 1, "rundll32", "shutdown"), If(choice = 1, "powrprof.dll,SetSuspendState 0,1,0", "/s /t 0")) With {.UseShellExecute = False, .CreateNoWindow = True})
+            Else
+                Process.Start(New ProcessStartInfo("systemctl", If(choice = 1, "suspend", "poweroff")) With {.UseShellExecute = False})
+            End If
         End Sub
 
         ''' <summary>

@@ -59,6 +59,55 @@ Public Class DownloadsTabTests
     End Sub
 
     <Fact>
+    Public Sub SleepRunsOnceWhenTheLastDownloadEndsAndNotAfterAPause()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        ' A stand-in for the command, first in PATH before Sleep is chosen: it only writes down its
+        ' arguments.
+        Dim calls As String = Path.Combine(folder, "calls.txt")
+        IO.File.WriteAllText(Path.Combine(folder, "systemctl"), "#!/bin/sh" & vbLf & "echo ""$@"" >> '" & calls & "'" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(folder, "systemctl")).WaitForExit()
+        Dim previous As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", folder & Path.PathSeparator & previous)
+        ' Windows of other tests closed with downloads running leave them counted.
+        GetType(Functions.DownloadCounter).GetField("_running", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Functions.DownloadQueue, 0)
+        Using server As New LocalServer(), window As New Main()
+            Try
+                server.Add("short.m3u8", "#EXTM3U" & vbLf & "#EXTINF:4," & vbLf & "s1.ts" & vbLf & "#EXT-X-ENDLIST" & vbLf)
+                server.Add("long.m3u8", "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 3).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf)
+                For n As Integer = 1 To 3
+                    server.Files("s" & n & ".ts") = New Byte() {&H47}.Concat(New Byte(186) {}).ToArray()
+                Next
+                Dim gate As New Threading.ManualResetEvent(False)
+                server.Gates("s2.ts") = gate
+                window.Show()
+                window.mainTabControl.SelectedTab = window.downloadsTab
+                AppHost.GetMainForm().computerStateComboBox.SelectedIndex = 1
+                Dim running As DownloadListViewItem = NewRow(window, Path.Combine(folder, "long.ts"))
+                running.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "long.m3u8", running.GetFileName(), Nothing, Nothing), server.Address & "long.m3u8")
+                Assert.True(ProgrammeListingTests.WaitFor(Function() running.SubItems(2).Text.EndsWith("%")))
+                Dim finished As DownloadListViewItem = NewRow(window, Path.Combine(folder, "short.ts"))
+                finished.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "short.m3u8", finished.GetFileName(), Nothing, Nothing), server.Address & "short.m3u8")
+                Assert.True(ProgrammeListingTests.WaitFor(Function() finished.GetState() = DownloadListViewItem.DownloadState.Terminated))
+
+                running.Selected = True
+                window.pauseDownloadButton.PerformClick()
+                gate.Set()
+                Assert.True(ProgrammeListingTests.WaitFor(Function() running.GetState() = DownloadListViewItem.DownloadState.Paused))
+                Assert.False(ProgrammeListingTests.WaitFor(Function() IO.File.Exists(calls), 1000))
+                window.pauseDownloadButton.PerformClick()
+                Assert.True(ProgrammeListingTests.WaitFor(Function() IO.File.Exists(calls) AndAlso IO.File.ReadAllText(calls) <> String.Empty))
+                Assert.Equal({"suspend"}, IO.File.ReadAllLines(calls))
+            Finally
+                AppHost.GetMainForm().computerStateComboBox.SelectedIndex = 0
+                window.Close()
+                AppConfig.SetIsClosing(False)
+                Environment.SetEnvironmentVariable("PATH", previous)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RemovingTheSelectedRowsKeepsTheRunningOnes()
         Using window As New Main()
             window.Show()
