@@ -166,7 +166,7 @@ Partial Public Class Main
         Dim killed As Boolean = Functions.KilledProcessPIDs.Contains(id)
         BeginInvoke(New SimpleCallback(Sub()
                                            Dim row As DownloadListViewItem = FindProcessDownload(id)
-                                           Functions.DownloadQueue.ItemFinished(succeeded)
+                                           Functions.DownloadQueue.ItemFinished(killed)
                                            If row Is Nothing Then Return
                                            If killed Then
                                                row.SetState(DownloadListViewItem.DownloadState.Cancelled)
