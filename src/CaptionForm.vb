@@ -266,7 +266,7 @@ Public NotInheritable Class CaptionForm
     Private Sub WatchTargetProcess(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles MainWindowWorker.DoWork
         ' There is no cancellation, so this polls every 20 ms until one of the exits below is
         ' reached.
-        While True
+        While Not _watchedProcess.HasExited ' On Windows an exited process's MainWindowHandle throws and ends the loop; not under Mono.
             'Main window of the watched process
             If _watchedProcess.acs AndAlso _watchedProcess.MainWindowHandle = Captvty.Functions.cgs Then
                 Exit While

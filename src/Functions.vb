@@ -573,11 +573,12 @@ Module Functions
     End Function
 
     ''' <summary>
-    ''' The handle of the program's active window, or IntPtr.Zero when another program is in front.
+    ''' The handle of the program's active window, or -1, a handle no window has, when another
+    ''' program is in front (IntPtr.Zero is every process's MainWindowHandle under Mono).
     ''' </summary>
     Public Function cgs() As IntPtr
         Dim active As Form = Form.ActiveForm
-        If active Is Nothing OrElse Not active.IsHandleCreated Then Return IntPtr.Zero
+        If active Is Nothing OrElse Not active.IsHandleCreated Then Return New IntPtr(-1)
         Return active.Handle
     End Function
 

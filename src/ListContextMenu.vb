@@ -11,7 +11,7 @@ Public Class ListContextMenu
         MenuItems.Clear()
         Dim players As List(Of Player) = AppConfig.ApplicationLog.FindPlayers(False)
         For index As Integer = 0 To players.Count - 1
-            Dim playerIndex As Integer = index
+            Dim playerIndex As Integer = AppConfig.ApplicationLog.FindPlayers(True).IndexOf(players(index))
             Dim item As New MenuItem(players(index).GetDescription(True), Sub() ang(playerIndex, True))
             item.DefaultItem = index = 0
             MenuItems.Add(item)

@@ -180,6 +180,59 @@ Public Class DownloadTests
     End Sub
 
     <Fact>
+    Public Sub WatchWithStartsThePlayerPickedAfterAMissingOneAndShowsTheCaptionWhileItPlays()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        AppConfig.AppVersion = folder
+        ' Segments larger than the buffer on the player's input reach it as they come.
+        Dim plain As Byte()() = Enumerable.Range(1, 3).Select(Function(n) Enumerable.Repeat(CByte(n), 8192).ToArray()).ToArray()
+        Dim size As Integer = plain.Sum(Function(segment) segment.Length)
+        ' Players that record what comes on their input: the first is missing at the start.
+        Dim players As String() = {Path.Combine(folder, "missing"), Path.Combine(folder, "right")}
+        Dim record As Action(Of String) = Sub(player)
+                                              IO.File.WriteAllText(player, "#!/bin/sh" & vbLf & "head -c " & size & " > ""$0.ts""" & vbLf)
+                                              Process.Start("chmod", "+x " & player).WaitForExit()
+                                          End Sub
+        record(players(1))
+        For i As Integer = 0 To 1
+            Functions.WriteIniValue(StringTable.GetString(-352486568), CStr(i), players(i), AppConfig.SettingsFilePath)
+        Next
+        ' The menu reaches the window through its default instance.
+        Using server As New LocalServer(), window As Main = AppHost.ecu().efp()
+            server.Add("media.m3u8", "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 3).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf)
+            For i As Integer = 0 To 2
+                server.Files("s" & (i + 1) & ".ts") = plain(i)
+            Next
+            server.Gates("s3.ts") = New Threading.ManualResetEvent(False)
+            Try
+                window.Show()
+                ' Installed after the start, it stays missing in the list but would record if started.
+                record(players(0))
+                Dim row As New ChannelListItem With {.Length2 = CUInt(AppData.Channel.TF1), .Source2 = "The film", .Text = "The film", .Identifier2 = server.Address & "media.m3u8"}
+                row.SubItems.AddRange(New String() {"The film", "2 mars", "Film"})
+                window.programsListView.Items.Add(row)
+                row.Selected = True
+                window.watchContextMenu.anf(window.programsListView)
+                window.watchContextMenu.MenuItems.Cast(Of MenuItem)().Single(Function(item) item.Text.EndsWith("right")).PerformClick()
+
+                Dim received As String = players(1) & ".ts"
+                Assert.True(ProgrammeListingTests.WaitFor(Function() IO.File.Exists(received) AndAlso New FileInfo(received).Length = plain(0).Length + plain(1).Length))
+                ProgrammeListingTests.WaitFor(Function() False, 500)
+                Assert.Single(Application.OpenForms.OfType(Of CaptionForm)())
+                server.Gates("s3.ts").Set()
+                Assert.True(ProgrammeListingTests.WaitFor(Function() Not Application.OpenForms.OfType(Of CaptionForm)().Any()))
+                Assert.Equal(plain.SelectMany(Function(segment) segment).ToArray(), IO.File.ReadAllBytes(received))
+                Assert.False(IO.File.Exists(players(0) & ".ts"))
+            Finally
+                server.Gates("s3.ts").Set()
+                Functions.cgs(StringTable.GetString(-352486568), Nothing, Nothing, AppConfig.SettingsFilePath)
+                window.Close()
+                AppConfig.SetIsClosing(False)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ProgrammeOfAUserSiteIsDumpedWithItsArgumentsWhole()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         ' The converter the program names (AppConfig.StoreFolderPath3), here a script that writes
