@@ -487,9 +487,9 @@ Public NotInheritable Class PlayerButtonPanel : Inherits FlowLayoutPanel
             ' A shortcut that is picked resolves to its target, so the target path is what gets
             ' stored.
             dialog.DereferenceLinks = True
-            dialog.Filter = StringTable.GetString(-352496540)
+            'dialog.Filter = StringTable.GetString(-352496540) ' Stand-in: its text is no filter (.NET rejects it), so all files are listed.
             ' The dialog opens at the root of the drive that holds the system folder.
-            dialog.InitialDirectory = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.System))
+            dialog.InitialDirectory = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.System) & Path.DirectorySeparatorChar) ' Mono's system folder is "", which GetPathRoot rejects; with the separator it is the root.
 
             If dialog.ShowDialog() = DialogResult.OK AndAlso ConfirmPlayerFile(dialog.FileName) Then
                 Controls.Add(New PlayerButton(dialog.FileName))

@@ -32,9 +32,10 @@ Public Class OptionsTests
     Public Sub ChangedOptionsAreWrittenAndReadBackAtTheNextStart()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim refused As Boolean
+        Dim player As String = Path.GetTempFileName()
         Using window As New Main()
             window.Show()
-            Answer(Function()
+            Dim answers As Timer = Answer(Function()
                        Dim options As Options = OpenForm(Of Options)()
                        If options Is Nothing Then Return False
                        options.DownloadDirTextBox.Text = folder
@@ -60,10 +61,32 @@ Public Class OptionsTests
                    Function()
                        Dim options As Options = OpenForm(Of Options)()
                        options.CustomFilenameFormatTextBox.Text = "[Title] - #.mp4"
-                       options.OkButton.PerformClick()
+                       ' What the players' Add… link runs; OK follows whatever it does.
+                       options.BeginInvoke(New Action(Sub()
+                                                          Try
+                                                              options.PlayerList.AddPlayerFromFile()
+                                                          Finally
+                                                              options.OkButton.PerformClick()
+                                                          End Try
+                                                      End Sub))
+                       Return True
+                   End Function,
+                   Function()
+                       Dim picker As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) Not TypeOf f Is Options AndAlso Not TypeOf f Is Main)
+                       If picker Is Nothing Then Return False
+                       picker.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = player
+                       picker.AcceptButton.PerformClick()
+                       Return True
+                   End Function,
+                   Function()
+                       ' A program the list does not know is added on Yes, the first button.
+                       Dim question As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) Not TypeOf f Is Options AndAlso Not TypeOf f Is Main)
+                       If question Is Nothing Then Return False
+                       question.Controls.OfType(Of Button)().First().PerformClick()
                        Return True
                    End Function)
             window.optionsButton.PerformClick()
+            answers.Stop()
             Assert.True(refused)
             Assert.Equal("-352578579127.0.0.1", window.proxyLabel.Text)
             window.Close()
@@ -73,6 +96,7 @@ Public Class OptionsTests
             Assert.Equal("1", Setting("Settings", "ChannelFolders"))
             Assert.Equal("[Title] - #.mp4", Setting("Settings", "CustomFilenameFormat"))
             Assert.Equal("127.0.0.1" & StringTable.aug(-352567664) & "8080", Setting("Proxy", "Address"))
+            Assert.Equal(player, Setting(StringTable.GetString(-352486568), "2"))
 
             ' A new start: the values come back from the settings file.
             AppConfig.PendingMessage = String.Empty
@@ -100,6 +124,7 @@ Public Class OptionsTests
                 Functions.cgs("Settings", key, Nothing, AppConfig.SettingsFilePath)
             Next
             Functions.cgs("Proxy", Nothing, Nothing, AppConfig.SettingsFilePath)
+            Functions.cgs(StringTable.GetString(-352486568), Nothing, Nothing, AppConfig.SettingsFilePath)
             ProxySettings.SetProxyMode(ProxySettings.ProxyMode.Off)
             AppConfig.IsRegistered = False
             AppConfig.IsPremium = False
