@@ -2,6 +2,7 @@ Imports System.Net
 Imports System.Reflection
 Imports Captvty
 
+<WindowsFormsContext>
 Public Class PreviewTests
 
     Private Shared Function Field(page As ItemPreviewPage, name As String) As Object

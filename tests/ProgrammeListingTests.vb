@@ -2,6 +2,43 @@ Imports System.Data.SQLite
 Imports System.Reflection
 Imports Captvty
 
+''' <summary>
+''' A window's workers report back on the test's own thread when it pumps, as on the program's,
+''' where its default window is the one the test opens; without it the test thread may have no
+''' context, and they report on pool threads. The runner waits for them after the test: a test
+''' with it ends only once the workers it started have ended.
+''' </summary>
+Public Class WindowsFormsContextAttribute
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+    Private _previous As Threading.SynchronizationContext
+
+    Public Overrides Sub Before(methodUnderTest As Reflection.MethodInfo)
+        _previous = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New TestThreadContext())
+    End Sub
+
+    ''' <summary>
+    ''' The runner's own continuations must not wait for a test thread that no longer pumps.
+    ''' </summary>
+    Public Overrides Sub After(methodUnderTest As Reflection.MethodInfo)
+        Threading.SynchronizationContext.SetSynchronizationContext(_previous)
+    End Sub
+
+    Private NotInheritable Class TestThreadContext
+        Inherits Threading.SynchronizationContext
+        Private ReadOnly _control As New Control()
+
+        Public Sub New()
+            _control.CreateControl()
+        End Sub
+
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            _control.BeginInvoke(d, state)
+        End Sub
+    End Class
+End Class
+
+<WindowsFormsContext>
 Public Class ProgrammeListingTests
 
     ''' <summary>
@@ -60,8 +97,7 @@ Public Class ProgrammeListingTests
             Assert.Equal(TimeSpan.FromMinutes(30), rows(0).Duration2)
 
             ' The busy state ends with the listing; the commands wait for a programme to be shown.
-            Assert.False(window.stopProgramsButton.Enabled)
-            Assert.False(window.UseWaitCursor)
+            Assert.True(WaitFor(Function() Not window.stopProgramsButton.Enabled AndAlso Not window.UseWaitCursor))
             Assert.False(window.saveProgramInfosButton.Enabled)
             PreviewTests.ClickRow(window, rows(0))
             Assert.True(WaitFor(Function() window.summaryTab.IsLoaded))
