@@ -5,7 +5,7 @@ Imports Captvty
 ''' <summary>
 ''' A window's workers report back on the test's own thread when it pumps, as on the program's,
 ''' where its default window is the one the test opens; without it the test thread may have no
-''' context, and they report on pool threads. The runner waits for them after the test: a test
+''' context, and they report on pool threads, at once. The runner waits for them after the test: a test
 ''' with it ends only once the workers it started have ended.
 ''' </summary>
 Public Class WindowsFormsContextAttribute

@@ -1,6 +1,6 @@
 Imports Captvty
 
-<Collection("Working folder")>
+<Collection("Working folder"), WindowsFormsContext>
 Public Class RecordingTests
 
     <Fact>
