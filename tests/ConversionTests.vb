@@ -11,6 +11,7 @@ End Class
 
 <Collection("Working folder")>
 Public Class ConversionTests
+    Inherits WindowTest
 
     ''' <summary>
     ''' A one-second file made from ffmpeg's test sources, with audioStreams audio streams.

@@ -3,6 +3,7 @@ Imports Captvty
 Imports Captvty.Downloaders
 
 Public Class CustomAddressTests
+    Inherits WindowTest
 
     <Fact>
     Public Sub AnAddressNoProviderHandlesListsNothingAndSaysSo()

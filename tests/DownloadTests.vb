@@ -3,6 +3,7 @@ Imports Captvty
 Imports Captvty.Downloaders
 
 Public Class DownloadTests
+    Inherits WindowTest
 
     ''' <summary>
     ''' Three MPEG-TS segments of five packets each, every packet marked with its segment and

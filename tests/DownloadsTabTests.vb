@@ -3,6 +3,7 @@ Imports Captvty
 Imports Captvty.Downloaders
 
 Public Class DownloadsTabTests
+    Inherits WindowTest
 
     Private Shared Sub Click(link As LinkLabel)
         GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(Nothing)})

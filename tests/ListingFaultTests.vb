@@ -8,6 +8,7 @@ Imports Captvty
 ''' StartSearch runs it.
 ''' </summary>
 Public Class ListingFaultTests
+    Inherits WindowTest
 
     ''' <summary>
     ''' Runs the listing of a channel and category; False when it has not ended after ten seconds.

@@ -4,6 +4,7 @@ Imports Captvty
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class MainWindowTests
+    Inherits WindowTest
 
     <Fact>
     Public Sub MainWindowOpensWithItsTabsAndChannelsAndANewOneRestoresItsPlacement()

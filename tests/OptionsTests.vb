@@ -3,6 +3,7 @@ Imports System.Text
 Imports Captvty
 
 Public Class OptionsTests
+    Inherits WindowTest
 
     Private Shared Function Setting(section As String, key As String) As String
         Dim buffer As New StringBuilder(1024)

@@ -4,6 +4,7 @@ Imports Captvty
 
 <WindowsFormsContext>
 Public Class PreviewTests
+    Inherits WindowTest
 
     Private Shared Function Field(page As ItemPreviewPage, name As String) As Object
         Return GetType(ItemPreviewPage).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(page)

@@ -40,6 +40,7 @@ End Class
 
 <WindowsFormsContext>
 Public Class ProgrammeListingTests
+    Inherits WindowTest
 
     ''' <summary>
     ''' Pumps the window's messages until the condition holds or the time (ten seconds) passes.

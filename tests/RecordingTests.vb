@@ -2,6 +2,7 @@ Imports Captvty
 
 <Collection("Working folder"), WindowsFormsContext>
 Public Class RecordingTests
+    Inherits WindowTest
 
     <Fact>
     Public Sub TheScheduleDialogPadsTheProgrammesTimes()

@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports Captvty
 
 Public Class StatusTests
+    Inherits WindowTest
 
     Private Shared Sub Complete(worker As BackgroundWorker, e As RunWorkerCompletedEventArgs)
         GetType(BackgroundWorker).GetMethod("OnRunWorkerCompleted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(worker, New Object() {e})
