@@ -32,14 +32,16 @@ Public NotInheritable Class ApiStreamProvider
         If String.IsNullOrWhiteSpace(connectionID) Then
             Dim docHTML As New HtmlAgilityPack.HtmlDocument
             docHTML.LoadHtml(Contents)
-            connectionID = docHTML.DocumentNode.SelectSingleNode("//section[@id='episode-player']").Attributes("data-connection-id").Value
+            Dim playerNode = docHTML.DocumentNode.SelectSingleNode("//section[@id='episode-player']")
+            If playerNode Is Nothing Then Return Nothing
+            connectionID = playerNode.Attributes("data-connection-id").Value
 
             ' Replace removes every "//", not just the leading one. For example, "//abc123"
             ' becomes "abc123".
             If connectionID.StartsWith("//") Then
                 connectionID = connectionID.Replace("//", Nothing)
             Else
-                Dim metadataQuery = New Uri(New Uri("http://api.vodvortex.com/api/episode_embedded?version=3.16&embed_code="), pageURL.AbsolutePath.Substring(1)).ToString
+                Dim metadataQuery = "http://api.vodvortex.com/api/episode_embedded?version=3.16&embed_code=" & pageURL.AbsolutePath.Substring(1)
                 Contents = Captvty.Functions.cgs(metadataQuery, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
                 ' Contents now holds the API response, not the page, so the moeishi/fragile regex
                 ' below scans that response.
