@@ -27,8 +27,10 @@ Public NotInheritable Class ArrowButton
         MyBase.OnPaint(e)
 
         Dim textSize As Size = TextRenderer.MeasureText(e.Graphics, MyBase.Text, MyBase.Font)
-        e.Graphics.DrawLine(New Pen(MyBase.ForeColor), New Point(textSize.Width + ImageResources.edv.Width, MyBase.Height / 2 + 1),
-                            New Point(MyBase.Right - 8, MyBase.Height / 2 + 1))
+        Using linePen As New Pen(MyBase.ForeColor)
+            e.Graphics.DrawLine(linePen, New Point(textSize.Width + ImageResources.edv.Width, MyBase.Height / 2 + 1),
+                                New Point(MyBase.Width - 8, MyBase.Height / 2 + 1))
+        End Using
 
         If MyBase.Focused Then ControlPaint.DrawFocusRectangle(e.Graphics, MyBase.ClientRectangle)
         If Me.GetShowArrow() Then
