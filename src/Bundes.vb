@@ -423,7 +423,9 @@ Public NotInheritable Class BlockingQueue(Of T)
             While _Q.Count = 0
                 ' Monitor.Wait releases the lock on _Q while waiting and takes it back before
                 ' returning. This lets Enqueue get in and pulse.
-                Monitor.Wait(_Q)
+                If Not Monitor.Wait(_Q, queueAttente) Then
+                    Exit While
+                End If
             End While
         End SyncLock
     End Sub
@@ -438,7 +440,9 @@ Public NotInheritable Class BlockingQueue(Of T)
         Dim Value As T
         SyncLock _Q
             While _Q.Count = 0
-                Monitor.Wait(_Q)
+                If Not Monitor.Wait(_Q, queueAttente) Then
+                    Exit While
+                End If
             End While
             Value = _Q.Dequeue()
         End SyncLock
@@ -449,7 +453,9 @@ Public NotInheritable Class BlockingQueue(Of T)
     ''' One item per line, oldest first, in queue order.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Return Join(_Q.ToArray(), Environment.NewLine)
+        SyncLock _Q
+            Return Join(_Q.ToArray(), Environment.NewLine)
+        End SyncLock
     End Function
 
     Public Function ItemCount() As Integer
@@ -462,12 +468,14 @@ Public NotInheritable Class BlockingQueue(Of T)
     ''' unchanged.
     ''' </summary>
     Public Sub TrimToThree()
-        Do While True
-            If _Q.Count <= 3 Then
-                Exit Do
-            End If
-            _Q.Dequeue()
-        Loop
+        SyncLock _Q
+            Do While True
+                If _Q.Count <= 3 Then
+                    Exit Do
+                End If
+                _Q.Dequeue()
+            Loop
+        End SyncLock
     End Sub
 
 End Class
