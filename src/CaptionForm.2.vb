@@ -60,10 +60,14 @@ Partial Public NotInheritable Class CaptionForm
                     SelectObject(memDc, oldFont)
                     DeleteObject(bitmap)
                     DeleteObject(fontHandle)
-                    ReleaseDC(memDc, -1)
-                    DeleteDC(memDc)
+                    RestoreMemoryDC(memDc, -1)
                 End If
             End If
+            DeleteDC(memDc)
+            ReleaseScreenDC(hwnd, screenDc)
         End If
     End Sub
+
+    Private Declare Function RestoreMemoryDC Lib "gdi32.dll" Alias "RestoreDC" (ByVal hdc As IntPtr, ByVal savedDc As Integer) As Boolean
+    Private Declare Function ReleaseScreenDC Lib "user32.dll" Alias "ReleaseDC" (ByVal hWnd As IntPtr, ByVal hdc As IntPtr) As Integer
 End Class
