@@ -67,9 +67,14 @@ Partial Public NotInheritable Class CaptionForm
 					DeleteObject(dibSection)
 					DeleteObject(fontHandle)
 					RestoreDC(memoryDc, -1)
-					DeleteDC(memoryDc)
 				End If
 			End If
+			DeleteDC(memoryDc)
+			ReleaseWindowDC(hwnd, targetDc)
 		End If
 	End Sub
+
+	<DllImport("user32.dll", EntryPoint:="ReleaseDC")> _
+	Private Shared Function ReleaseWindowDC(hWnd As IntPtr, hDC As IntPtr) As Integer
+	End Function
 End Class
