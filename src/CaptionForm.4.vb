@@ -71,10 +71,15 @@ Partial Public NotInheritable Class CaptionForm
                 Call DeleteObject(dib)
                 Call DeleteObject(hFont)
                 Call RestoreDC(memoryDc, -1) 'Restoring DC state 
-                Call DeleteDC(memoryDc)
             End If
         End If
+        Call DeleteDC(memoryDc)
+        Call ReleaseWindowDc(hwnd, windowDc)
 
     End Sub
+
+    <DllImport("user32.dll", EntryPoint:="ReleaseDC")>
+    Private Shared Function ReleaseWindowDc(ByVal hWnd As IntPtr, ByVal hDC As IntPtr) As Integer
+    End Function
 
 End Class
