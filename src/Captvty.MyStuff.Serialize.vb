@@ -189,8 +189,8 @@ Friend NotInheritable Class ObjectAmfWriter
 
     ''' <summary>
     ''' Lists go out as arrays (marker 9) when writer.eca() is true, otherwise as objects (marker
-    ''' 10) through ObjectListWrapper. Dictionaries and all other values go out as objects. For an
-    ''' Exception only the marker 10 is written, with no body.
+    ''' 10) through ObjectListWrapper. Dictionaries and all other values go out as objects. An
+    ''' Exception is also written as marker 10 followed by its object body.
     ''' </summary>
     Public Sub SetValue(writer As AmfWriter, value As Object) Implements IPropertyBag.SetValue
         If TypeOf value Is System.Collections.IList Then
@@ -207,6 +207,7 @@ Friend NotInheritable Class ObjectAmfWriter
             writer.asg(value)
         ElseIf TypeOf value Is System.Exception Then
             writer.asd(CByte(10))
+            writer.asg(value)
         Else
             writer.asd(CByte(10))
             writer.asg(value)
