@@ -102,7 +102,7 @@ Public NotInheritable Class FileDownloader
                             End If
                             ' Progress is in thousandths of totalSize. Example: 500,000 of
                             ' 2,000,000 bytes reports 250.
-                            worker.ReportProgress(CInt(bytesDownloaded * 1000L / CDbl(totalSize)), progressInfo)
+                            worker.ReportProgress(If(totalSize > 0L, CInt(bytesDownloaded * 1000L / CDbl(totalSize)), 1000), progressInfo)
                             lastBytesDownloaded = bytesDownloaded
                             ' Restarting the watch means the next speed covers only the time since
                             ' this report.
@@ -192,8 +192,12 @@ Public NotInheritable Class FileDownloader
         headerText = System.Text.Encoding.ASCII.GetString(header)
 
         Using headerStream As New System.IO.MemoryStream(header)
-            ' If the marker is absent, IndexOf gives -1 and the read starts at offset 8.
-            headerStream.Seek(headerText.IndexOf(StringTable.aug(-352567584)) + 9, System.IO.SeekOrigin.Begin)
+            ' If the marker is absent, IndexOf gives -1 and the total size is unknown.
+            Dim markerIndex As Integer = headerText.IndexOf(StringTable.aug(-352567584))
+            If markerIndex < 0 Then
+                Return 0L
+            End If
+            headerStream.Seek(markerIndex + 9, System.IO.SeekOrigin.Begin)
             headerStream.Read(durationBytes, 0, 8)
 
             ' The value is stored big-endian, while BitConverter reads in machine order, which is
