@@ -31,9 +31,9 @@ Public NotInheritable Class HtmlJsonStreamProvider
         Dim document As New HtmlAgilityPack.HtmlDocument()
         document.LoadHtml(html)
 
-        ' A missing node makes this line throw. A missing attribute gives an empty string, which
-        ' returns Nothing below.
-        Dim mediaJson As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352460677)).GetAttributeValue(StringTable.aug(-352460623), String.Empty)
+        ' A missing node gives Nothing here. A missing attribute gives an empty string. Both
+        ' return Nothing below.
+        Dim mediaJson As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352460677))?.GetAttributeValue(StringTable.aug(-352460623), String.Empty)
         If String.IsNullOrEmpty(mediaJson) Then
             Return Nothing
         End If
