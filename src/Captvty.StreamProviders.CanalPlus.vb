@@ -75,10 +75,12 @@ Public NotInheritable Class HtmlScriptStreamProvider
         Dim document As New HtmlAgilityPack.HtmlDocument()
         document.LoadHtml(html)
 
-        ' Both nodes and attributes must exist; otherwise GetURL throws.
-        Dim videoUrl As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352505345)).Attributes(StringTable.aug(-352528313)).Value
+        ' A missing node returns Nothing; a node without its attribute makes GetURL throw.
+        Dim videoUrl As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352505345))?.Attributes(StringTable.aug(-352528313)).Value
+        If videoUrl Is Nothing Then Return Nothing
         videoUrl = StringTable.aug(-352505406) & WebUtility.HtmlDecode(videoUrl)
-        Dim tokenData As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352505801)).Attributes(StringTable.aug(-352505827)).Value
+        Dim tokenData As String = document.DocumentNode.SelectSingleNode(StringTable.aug(-352505801))?.Attributes(StringTable.aug(-352505827)).Value
+        If tokenData Is Nothing Then Return Nothing
 
         Dim tokenUrl As String = String.Format(StringTable.aug(-352505844), tokenData)
 
@@ -179,6 +181,9 @@ Public NotInheritable Class XmlManifestStreamProvider
         cookies = Nothing
         responseInfo = Nothing
         html = Captvty.Functions.cgs(manifestUrl, cookies, Nothing, Nothing, Nothing, responseInfo, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
+        If String.IsNullOrEmpty(html) Then
+            Return Nothing
+        End If
 
         Dim manifest As New XmlDocument()
         ' External resources referenced by the manifest are not fetched.
