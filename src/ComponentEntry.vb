@@ -60,17 +60,17 @@ Public NotInheritable Class ComponentEntry
     End Function
 
     Public Overrides Function GetHashCode() As Integer
-        ' Uses the same three fields as Equals; Name does not affect the hash.
-        Return Category.GetHashCode() + Extension.GetHashCode() + Version.GetHashCode()
+        ' Uses Category (ignoring case) and Version from Equals; Extension and Name do not affect
+        ' the hash, because Extension only has to end with the other's extension.
+        Return StringComparer.OrdinalIgnoreCase.GetHashCode(Category) Xor Version.GetHashCode()
     End Function
 
     ''' <summary>
     ''' Loads the list of component entries once and returns it.
     ''' </summary>
     Public Shared Function LoadEntries() As List(Of ComponentEntry)
-        ' Loads only once. After a failure, the entries read so far are kept and loading is never
-        ' retried, because s_entries is already set. An element missing a child stops the loop at
-        ' that element.
+        ' Loads only once. After a failure, the error is traced, an empty list is returned and
+        ' loading is tried again on the next call. An element missing a child fails the whole load.
         If s_entries Is Nothing Then
             s_entries = New List(Of ComponentEntry)()
             Try
@@ -79,6 +79,9 @@ Public NotInheritable Class ComponentEntry
                     s_entries.Add(New ComponentEntry With {.Name = element.Element(StringTable.aug(-352580029)).Value, .Category = element.Element(StringTable.aug(-352579917)).Value, .Extension = element.Element(StringTable.aug(-352579907)).Value, .Version = element.Element(StringTable.aug(-352579924)).Value})
                 Next
             Catch ex As Exception
+                s_entries = Nothing
+                System.Diagnostics.Trace.TraceError(ex.ToString())
+                Return New List(Of ComponentEntry)()
             End Try
         End If
         ' Every call returns the same shared list, so a change made by one caller is seen by all.
