@@ -79,14 +79,14 @@ Public NotInheritable Class CustomUrlConfigurator
             .RedirectStandardError = True}
 
         p.Start()
+        Dim errstr = p.StandardError.ReadToEnd()
         p.WaitForExit()
+        p.Dispose()
 
         Application.UseWaitCursor = False
 
         DirectCast(sender, Button).Text = Me.configuratorText
         DirectCast(sender, Button).Enabled = True
-
-        Dim errstr = p.StandardError.ReadToEnd()
 
         If errstr.Contains("ERROR: Failed to connect, server did not reply") Then
             ' Only the whole seconds before the "." are kept, so "12.7" gives 12 s. If a pattern
@@ -137,7 +137,7 @@ Public NotInheritable Class CustomUrlConfigurator
         tmp &= " "
 
         ' ChangeExtension replaces any extension the user typed, so "clip.mp4" becomes "clip.flv".
-        If fn Then tmp &= " --flv " & Path.Combine(AppConfig.AppVersion, "Streams", Path.ChangeExtension(OutputNameText.Text, ".flv")) & " "
+        If fn Then tmp &= " --flv """ & Path.Combine(AppConfig.AppVersion, "Streams", Path.ChangeExtension(OutputNameText.Text, ".flv")) & """ "
 
         Return tmp
     End Function
