@@ -294,16 +294,17 @@ Public NotInheritable Class DownloadListViewItem
         processInfo.Arguments = "-itags artist=test -new """ & GetFileName() & """ """ & Path.ChangeExtension(GetFileName(), ".mp4") & """"
         processInfo.CreateNoWindow = True
         processInfo.UseShellExecute = False
-        Dim indexProcess As New Process()
-        indexProcess.StartInfo = processInfo
-        indexProcess.Start()
-        indexProcess.WaitForExit()
-        ' Only a positive exit code counts as failure. On failure e.Result stays Nothing.
-        If indexProcess.ExitCode > 0 Then
+        Using indexProcess As New Process()
+            indexProcess.StartInfo = processInfo
+            indexProcess.Start()
+            indexProcess.WaitForExit()
+            ' Any nonzero exit code counts as failure. On failure e.Result stays Nothing.
+            If indexProcess.ExitCode <> 0 Then
 
-            MessageBox.Show("MP4BOX ERROR", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Exit Sub
-        End If
+                MessageBox.Show("MP4BOX ERROR", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
+        End Using
         e.Result = ".mp4"
     End Sub
 
