@@ -47,13 +47,15 @@ Public NotInheritable Class DownloadsListView
                 TextRenderer.DrawText(e.Graphics, percentageTxt, Font, New Rectangle(e.Bounds.X + 2, e.Bounds.Y, e.Bounds.Width - 5, e.Bounds.Height),
                                       ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
             ElseIf item.GetState() = DownloadListViewItem.DownloadState.Terminated Then
-                If Environment.OSVersion.Version.Major < 6 Then
-                    e.Graphics.DrawRectangle(New Pen(Color.FromArgb(70, 180, 74)), New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, e.Bounds.Width - 4, e.Bounds.Height - 3))
-                    e.Graphics.FillRectangle(CType(New SolidBrush(Color.FromArgb(183, 230, 173)), Brush), New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width - 5, e.Bounds.Height - 4))
-                Else
-                    e.Graphics.DrawRectangle(New Pen(Color.FromArgb(70, 180, 74)), New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.Width - 4, e.Bounds.Height - 5))
-                    e.Graphics.FillRectangle(CType(New SolidBrush(Color.FromArgb(183, 230, 173)), Brush), New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 3, e.Bounds.Width - 5, e.Bounds.Height - 6))
-                End If
+                Using termPen As New Pen(Color.FromArgb(70, 180, 74)), termBrush As New SolidBrush(Color.FromArgb(183, 230, 173))
+                    If Environment.OSVersion.Version.Major < 6 Then
+                        e.Graphics.DrawRectangle(termPen, New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 1, e.Bounds.Width - 4, e.Bounds.Height - 3))
+                        e.Graphics.FillRectangle(termBrush, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 2, e.Bounds.Width - 5, e.Bounds.Height - 4))
+                    Else
+                        e.Graphics.DrawRectangle(termPen, New Rectangle(e.Bounds.X + 1, e.Bounds.Y + 2, e.Bounds.Width - 4, e.Bounds.Height - 5))
+                        e.Graphics.FillRectangle(termBrush, New Rectangle(e.Bounds.X + 2, e.Bounds.Y + 3, e.Bounds.Width - 5, e.Bounds.Height - 6))
+                    End If
+                End Using
                 TextRenderer.DrawText(e.Graphics, percentageTxt, Font, New Rectangle(e.Bounds.X + 2, e.Bounds.Y, e.Bounds.Width - 5, e.Bounds.Height),
                                       ForeColor, TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
             Else
@@ -125,24 +127,26 @@ Public NotInheritable Class DownloadsListView
                         si.StopDownloader(False)
                     End If
                 Else ' Not an HTTP download
+                    Dim killedProc As Process = Nothing
                     Try
                         ' For these kinds, GetTotalBytes() is used as the process ID. A failed
                         ' Kill is ignored.
-                        Process.GetProcessById(CInt(si.GetTotalBytes())).Kill()
+                        Dim downloadProc As Process = Process.GetProcessById(CInt(si.GetTotalBytes()))
+                        downloadProc.Kill()
+                        killedProc = downloadProc
                     Catch ex As Exception
                     End Try
                     ' The ID is recorded even when Kill failed.
                     Functions.KilledProcessPIDs.Add(si.GetTotalBytes())
                     If confirmRes = DialogResult.Yes Then
-                        ' Waits until GetProcessById throws, meaning the process is gone, before
-                        ' its files are deleted.
-                        Do
+                        ' Waits until a successfully killed process has exited before its files
+                        ' are deleted.
+                        If killedProc IsNot Nothing Then
                             Try
-                                Process.GetProcessById(CInt(si.GetTotalBytes()))
+                                killedProc.WaitForExit()
                             Catch ex As Exception
-                                Exit Do
                             End Try
-                        Loop
+                        End If
                         ' Deleting local files
                         Try
                             IO.File.Delete(si.GetFileName())
