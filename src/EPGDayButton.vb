@@ -23,8 +23,8 @@ Public NotInheritable Class EPGDayButton
         If GetDayOffset() > 1 Then
             Me.Text = Functions.InvariantCulture.TextInfo.ToTitleCase(btnDate.ToString("dddd"))
         End If
-        If btnDate.Day = 1 Then
-            Me.Text &= ", "
+        If btnDate.Day = 1 AndAlso (btnDate.Year > Now.Year OrElse (btnDate.Year = Now.Year AndAlso btnDate.Month > Now.Month)) Then
+            Me.Text &= ","
         End If
         ' The month name is added only when the day falls in a later month than today.
         If btnDate.Year > Now.Year OrElse (btnDate.Year = Now.Year AndAlso btnDate.Month > Now.Month) Then Me.Text &= String.Format(" ({0:MMMM})", btnDate)
