@@ -37,7 +37,7 @@ Public NotInheritable Class ExternalToolRunner
         ' Console text from the tool is decoded with code page 850.
         psi.StandardOutputEncoding = System.Text.Encoding.GetEncoding(850)
 
-        Dim myProcess As New Process With {.StartInfo = psi}
+        Using myProcess As New Process With {.StartInfo = psi}
         myProcess.Start()
 
         ' All output is read before WaitForExit. This prevents a hang when the tool fills the
@@ -49,6 +49,7 @@ Public NotInheritable Class ExternalToolRunner
             MessageBox.Show(StringTable.aug(-352576283) & If(output.Contains(StringTable.aug(-352575682)), StringTable.aug(-352575579), StringTable.aug(-352575702) & output), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End If
+        End Using
 
         Return True
     End Function
