@@ -84,11 +84,12 @@ Partial Public NotInheritable Class GlowCaptionForm
                     DeleteObject(hfont)
 
                     RestoreDC(hdc_Paint_Memory, -1)
-                    DeleteDC(hdc_Paint_Memory)
 
                 End If
 
             End If
+
+            DeleteDC(hdc_Paint_Memory)
 
         End If
     End Sub
