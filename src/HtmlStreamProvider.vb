@@ -22,10 +22,12 @@ Public NotInheritable Class HtmlStreamProvider
         Else
             Dim doc As New HtmlDocument()
             doc.LoadHtml(page)
-            title = doc.DocumentNode.SelectSingleNode(StringTable.GetString(-352460289)).InnerText
+            Dim titleNode As HtmlNode = doc.DocumentNode.SelectSingleNode(StringTable.GetString(-352460289))
+            title = If(titleNode Is Nothing, String.Empty, titleNode.InnerText)
             title = WebUtility.HtmlDecode(title)
             nodes = doc.DocumentNode.SelectNodes(StringTable.GetString(-352460334))
             result = New List(Of Captvty.StreamProviderSelector.FoundFileCommandLine)
+            If nodes Is Nothing Then Return result
             For Each node As HtmlNode In nodes
                 Dim url As String = node.GetAttributeValue(StringTable.GetString(-352460741), String.Empty)
                 If 200 = Captvty.Functions.DownloadString(url, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, True, 0, False, False, Nothing, Nothing) Then
