@@ -90,6 +90,7 @@ Public NotInheritable Class ItemPreviewPage
             e.Graphics.DrawImage(ImageResources.ShortcutIcon(), CInt(ClientSize.Width / 2 - shortcutSize.Width / 2) - 21, helpTextPosition + shortcutSize.Height * 2)
             e.Graphics.DrawImage(ImageResources.HelpIcon(), CInt(ClientSize.Width / 2 - shortcutSize.Width / 2) - 21, helpTextPosition + shortcutSize.Height * 2 + ImageResources.ShortcutIcon().Height + 2)
             TextRenderer.DrawText(e.Graphics, helpText, helpFont, New Rectangle(CInt(ClientSize.Width / 2 - shortcutSize.Width / 2), helpTextPosition + shortcutSize.Height * 2 + ImageResources.ShortcutIcon().Height + 2, shortcutSize.Width, ClientSize.Height), Color.Black, TextFormatFlags.Default)
+            helpFont.Dispose()
             Exit Sub
         End If
 
@@ -136,10 +137,13 @@ Public NotInheritable Class ItemPreviewPage
         End Using
 
         'render spacer line
-        e.Graphics.DrawLine(New Pen(Me.accentColor), thmbLeft, textTop + headerSize.Height + padding, thmbRight, textTop + headerSize.Height + padding)
+        Using accentPen As New Pen(Me.accentColor)
+            e.Graphics.DrawLine(accentPen, thmbLeft, textTop + headerSize.Height + padding, thmbRight, textTop + headerSize.Height + padding)
+        End Using
 
         'render header
         TextRenderer.DrawText(e.Graphics, Me.itemTitle, largeFont, New Rectangle(thmbLeft, textTop, thmbRight - 160 - 10 - 10 - thmbLeft, headerSize.Height), ForeColor, TextFormatFlags.NoPrefix Or TextFormatFlags.WordBreak Or TextFormatFlags.LeftAndRightPadding)
+        largeFont.Dispose()
 
         textTop += headerSize.Height + padding
 
@@ -155,7 +159,9 @@ Public NotInheritable Class ItemPreviewPage
             thmbHeight = CInt(160 / Me.thumbnailAspect)
             Dim thmbRect As Rectangle = New Rectangle(thmbRight - 160, textTop, 160, thmbHeight)
             e.Graphics.DrawImage(Me.thumbnail, thmbRect)
-            e.Graphics.DrawRectangle(New Pen(Me.accentColor), thmbRect)
+            Using accentPen As New Pen(Me.accentColor)
+                e.Graphics.DrawRectangle(accentPen, thmbRect)
+            End Using
         End If
         textTop += padding
 
@@ -202,7 +208,8 @@ Public NotInheritable Class ItemPreviewPage
         End If
 
         'take the background colour of the tab
-        Dim backColor As Color = background.GetPixel(0, textTop + headerSize.Height + padding)
+        Dim backColor As Color = background.GetPixel(0, Math.Min(textTop, background.Height - 1))
+        background.Dispose()
         background = Nothing
 
         Using bridge As Graphics = Graphics.FromImage(textImage)
@@ -249,13 +256,18 @@ Public NotInheritable Class ItemPreviewPage
                 e.Graphics.DrawImage(ImageResources.ScrollDown(), Me.scrollDownBounds.Location)
             End If
         End If
+        textImage.Dispose()
         If isOverlayVisible Then
             Dim TextOverlaybmp As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
             If Application.RenderWithVisualStyles Then
                 Dim rndr As New VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.Tab.Body.Normal)
-                rndr.DrawBackground(Graphics.FromImage(TextOverlaybmp), Me.ClientRectangle)
+                Using overlayGraphics As Graphics = Graphics.FromImage(TextOverlaybmp)
+                    rndr.DrawBackground(overlayGraphics, Me.ClientRectangle)
+                End Using
             Else
-                Graphics.FromImage(TextOverlaybmp).Clear(SystemColors.Control)
+                Using overlayGraphics As Graphics = Graphics.FromImage(TextOverlaybmp)
+                    overlayGraphics.Clear(SystemColors.Control)
+                End Using
             End If
             Dim ColourMatrix As New ColorMatrix
             ' Matrix33 scales alpha, so 0.5 draws the tab background at half opacity over the
@@ -264,6 +276,8 @@ Public NotInheritable Class ItemPreviewPage
             Dim ImageAttribs As New ImageAttributes
             ImageAttribs.SetColorMatrix(ColourMatrix, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
             e.Graphics.DrawImage(TextOverlaybmp, New Rectangle(0, 0, Me.ClientSize.Width, Me.ClientSize.Height), 0, 0, Me.ClientSize.Width, Me.ClientSize.Height, GraphicsUnit.Pixel, ImageAttribs)
+            ImageAttribs.Dispose()
+            TextOverlaybmp.Dispose()
         Else
             Me.AccessibleName = Me.summary
         End If
@@ -317,9 +331,11 @@ Public NotInheritable Class ItemPreviewPage
             'remember scroll direction
             Me.scrollDirection = 1
         ElseIf Me.scrollDownBounds.Contains(e.Location) Then
-            ' A press outside both buttons keeps the previous direction. It starts at 0, for which
-            ' ScrollContent does nothing.
             Me.scrollDirection = -1
+        Else
+            ' A press outside both buttons sets the direction to 0, for which ScrollContent does
+            ' nothing.
+            Me.scrollDirection = 0
         End If
 
         'if there are hidden lines, scroll
@@ -412,6 +428,8 @@ Public NotInheritable Class ItemPreviewPage
     Private Sub LoadDetails(ByVal sender As BackgroundWorker, ByVal e As DoWorkEventArgs)
         Dim details As ItemDetails = FetchDetails(CType(e.Argument(0), ChannelListItem), CInt(e.Argument(1)))
         Dim saveWhenDone As Boolean = CBool(e.Argument(2))
+        Dim loadedThumbnail As Bitmap = Nothing
+        Dim loadedAspect As Single = 0
 
         Try
             Using client As New CookieWebClient
@@ -419,19 +437,23 @@ Public NotInheritable Class ItemPreviewPage
 
                 ' Any download or decode failure is swallowed by the Catch below. The thumbnail
                 ' then stays Nothing, as set in LoadItem.
-                Me.thumbnail = CType(Image.FromStream(New IO.MemoryStream(client.DownloadData(details.ImageUrl))), Bitmap)
+                loadedThumbnail = CType(Image.FromStream(New IO.MemoryStream(client.DownloadData(details.ImageUrl))), Bitmap)
 
                 ' An image of 1x1 or smaller (Width + Height at most 2) counts as no thumbnail.
-                If Me.thumbnail.Width + Me.thumbnail.Height <= 2 Then
-                    Me.thumbnail = Nothing
+                If loadedThumbnail.Width + loadedThumbnail.Height <= 2 Then
+                    loadedThumbnail = Nothing
                 End If
 
                 ' The aspect ratio fixes the drawn height at a 160 px width in OnPaint.
-                Me.thumbnailAspect = CSng(Me.thumbnail.Width / Me.thumbnail.Height)
+                loadedAspect = CSng(loadedThumbnail.Width / loadedThumbnail.Height)
             End Using
         Catch
         End Try
 
+        Me.Invoke(New MethodInvoker(Sub()
+        If sender IsNot Me.lastWorker Then Return
+        Me.thumbnailAspect = loadedAspect
+        Me.thumbnail = loadedThumbnail
         Me.itemTitle = details.Title.Trim()
         ' The date counts as exact when a page date was parsed; otherwise the list item's own flag
         ' decides.
@@ -462,6 +484,7 @@ Public NotInheritable Class ItemPreviewPage
         If details.Notes IsNot Nothing Then
             Me.notes = details.Notes
         End If
+        End Sub))
 
         ' The result keeps the order item, details, saveWhenDone that LoadDetailsCompleted unpacks
         ' by index.
@@ -475,6 +498,14 @@ Public NotInheritable Class ItemPreviewPage
         ' Only the most recently started worker may touch the list item and the UI; results from
         ' loads superseded by a newer LoadItem call are dropped here.
         If sender Is Me.lastWorker Then
+            If e.Error IsNot Nothing Then
+                Me.isWaiting = False
+                Me.Refresh()
+                AppHost.Current().MainForm().GetPrimaryButton().Enabled = True
+                AppHost.Current().MainForm().GetStartButton().Enabled = True
+                AppHost.Current().MainForm().GetChannelMenuButton().Enabled = True
+                Exit Sub
+            End If
             Dim item As ChannelListItem = CType(e.Result(0), ChannelListItem)
             Dim details As ItemDetails = CType(e.Result(1), ItemDetails)
             Dim saveWhenDone As Boolean = CBool(e.Result(2))
@@ -701,9 +732,12 @@ Public NotInheritable Class ItemPreviewPage
                     item.Identifier2 = address
                     If Not String.IsNullOrEmpty(page) Then
                         'extract date
-                        Dim dateString As String = Regex.Match(page, StringTable.GetString(-352499552)).Groups(1).Value
-                        details.Date = DateTime.Parse(dateString)
-                        details.HasParsedDate = True
+                        Try
+                            Dim dateString As String = Regex.Match(page, StringTable.GetString(-352499552)).Groups(1).Value
+                            details.Date = DateTime.Parse(dateString)
+                            details.HasParsedDate = True
+                        Catch ex As Exception
+                        End Try
 
                         'extract description
                         details.Description = Regex.Match(page, StringTable.GetString(-352499556), RegexOptions.IgnoreCase Or RegexOptions.Singleline).Groups(1).Value
