@@ -34,7 +34,7 @@ Friend NotInheritable Class ProcessProbe
 
     Private Function CheckVideoValid() As Boolean
         Dim url As String = Captvty.StreamProviders.M6.dpt(videoIdClass & countryChar & i.aug(-352540352), False)
-        Dim probe As New Process()
+        Using probe As New Process()
 
         probe.StartInfo.FileName = AppConfig.MediaPlayerPath
         probe.StartInfo.Arguments = i.aug(-352540127) & url & i.aug(-352507762)
@@ -45,11 +45,12 @@ Friend NotInheritable Class ProcessProbe
 
         Dim pipeReader As IO.StreamReader
         probe.Start()
-        probe.WaitForExit()
 
         pipeReader = probe.StandardError
         Dim output As String = pipeReader.ReadToEnd()
+        probe.WaitForExit()
         Return output.Contains(i.aug(-352540028))
+        End Using
 
     End Function
 End Class
@@ -74,8 +75,12 @@ Public NotInheritable Class JsonStreamProvider : Inherits StreamProvider
             Return Nothing
         End If
 
-        Dim json As JObject = DirectCast(JsonConvert.DeserializeObject(Regex.Matches(html, i.aug(-352517208), RegexOptions.IgnoreCase Or RegexOptions.Singleline) _
-                                                                        .Cast(Of Match).Last.Groups(1).Value.Trim.TrimEnd(";"c)), JObject)
+        Dim lastMatch As Match = Regex.Matches(html, i.aug(-352517208), RegexOptions.IgnoreCase Or RegexOptions.Singleline) _
+                                                                        .Cast(Of Match).LastOrDefault()
+        If lastMatch Is Nothing Then
+            Return Nothing
+        End If
+        Dim json As JObject = DirectCast(JsonConvert.DeserializeObject(lastMatch.Groups(1).Value.Trim.TrimEnd(";"c)), JObject)
 
         Dim filename As String = json.Item(i.aug(-352517127)).Item(i.aug(-352542665)).Item(i.aug(-352572656))
         Dim url As String = json.Item(i.aug(-352517127)).Item(i.aug(-352542665)).Item(i.aug(-352517142)).Item(i.aug(-352517154)).Item(0).Item(i.aug(-352572927))
@@ -87,7 +92,7 @@ Public NotInheritable Class JsonStreamProvider : Inherits StreamProvider
         Return New List(Of StreamProviderSelector.FoundFileCommandLine)({
         New StreamProviderSelector.FoundFileCommandLine(url,
                                                         filename,
-                                                        Path.GetExtension(url).Substring(1),
+                                                        Path.GetExtension(url).TrimStart("."c),
                                                         New ProcessStartInfo(AppConfig.DownloaderPath, i.aug(-352566937) & url & i.aug(-352505718) & ProxySettings.GetProxyDescription()),
                                                         Nothing,
                                                         Nothing,
