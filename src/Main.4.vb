@@ -154,6 +154,7 @@ Partial Public Class Main
             Dim HP As New HtmlAgilityPack.HtmlDocument
             HP.LoadHtml(req)
             Dim chColl = HP.DocumentNode.SelectNodes(StringTable.aug(-352528007))
+            If chColl Is Nothing Then Return
             For Each node As HtmlNode In chColl
                 Dim chl As String = node.SelectSingleNode(StringTable.aug(-352528055)).InnerText
                 chl = chl.Replace(StringTable.aug(-352527937), StringTable.aug(-352527979))
@@ -199,6 +200,7 @@ Partial Public Class Main
             Dim HP As New HtmlAgilityPack.HtmlDocument
             HP.LoadHtml(req)
             Dim id_code = HP.DocumentNode.SelectNodes(StringTable.aug(-352527934))
+            If id_code Is Nothing Then Return
             For Each node As HtmlNode In id_code
                 Dim chtitles = node.SelectSingleNode(StringTable.aug(-352528264)).GetAttributeValue(StringTable.aug(-352528313), String.Empty)
                 ' Decodes entities such as "&amp;" to "&" so the shown title matches the page
@@ -249,9 +251,11 @@ Partial Public Class Main
         Dim cookies As CookieContainer = Nothing
         Dim location As String = Nothing
         Dim req = Functions.cgs(AppData.AuthScheme, cookies, Nothing, Nothing, Nothing, location, True, Nothing, Nothing, Nothing, False, 60000, False, False, Nothing, Nothing)
+        If String.IsNullOrEmpty(req) Then Return
         Dim document = New HtmlAgilityPack.HtmlDocument()
         document.LoadHtml(req)
         Dim idents = document.DocumentNode.SelectNodes(StringTable.aug(-352528179))
+        If idents Is Nothing Then Return
         For Each n As HtmlNode In idents
             ' The attribute text is compared with the number 0, so "0" and "00" are both skipped.
             ' A value that cannot be read as a number, including an empty one, throws instead of
@@ -450,8 +454,11 @@ Partial Public Class Main
 
     End Sub
     Private Sub ShowMatchedTitles(sender As Object, e As RunWorkerCompletedEventArgs)
-        GetChannelSelector().Items.AddRange(AppData.AcceptHeaders.ToArray)
-        GetChannelSelector().Enabled = True
+        If AppData.SelectedChannelIndex = DirectCast(sender, DownloadWorker).bkr() Then
+            GetChannelSelector().Items.Clear()
+            GetChannelSelector().Items.AddRange(AppData.AcceptHeaders.ToArray)
+            GetChannelSelector().Enabled = True
+        End If
     End Sub
 
     Private Sub HandleEmptyWork(sender As DownloadWorker, e As DoWorkEventArgs)
