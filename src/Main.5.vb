@@ -158,9 +158,11 @@ Partial Public Class Main
             Dim urls As HtmlNodeCollection = doc.DocumentNode.SelectNodes(StringTable.aug(-352529222))
             ' Each matched node is narrowed to one child node. Its attribute value becomes the
             ' path, and its first child's text becomes the shown name.
-            For Each node In urls.Select(Function(u) u.SelectSingleNode(StringTable.aug(-352583616)))
-                sender.ReportProgress(0, New String() {node.Attributes(StringTable.aug(-352529275)).Value, node.FirstChild.InnerText})
-            Next
+            If urls IsNot Nothing Then
+                For Each node In urls.Select(Function(u) u.SelectSingleNode(StringTable.aug(-352583616))).Where(Function(n) n IsNot Nothing)
+                    sender.ReportProgress(0, New String() {node.Attributes(StringTable.aug(-352529275)).Value, node.FirstChild.InnerText})
+                Next
+            End If
         End If
 
     End Sub
