@@ -30,10 +30,10 @@ Partial Public Class Main
             GetLogoPicture().Visible = False
             GetChannelImages().Visible = True
 
-            ' Any report from a worker that is not the current one clears the list first, so only
-            ' that worker's latest batch stays shown.
+            ' Any report from a worker that is not the current one is dropped, so only the current
+            ' worker's items are shown.
             If sender IsNot _downloadWorker Then
-                GetProgramsList().Items.Clear()
+                Return
             End If
             ' UserState is either one ChannelListItem or a late-bound collection; an empty batch
             ' adds nothing.
