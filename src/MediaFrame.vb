@@ -81,7 +81,7 @@ Public NotInheritable Class MediaFrame
                 position += 6
             End If
             If HasOffset() Then
-                SetOffset(New Nullable(Of SByte)(CSByte(data(Interlocked.Increment(position) - 1))))
+                SetOffset(New Nullable(Of SByte)(CSByte((CInt(data(Interlocked.Increment(position) - 1)) Xor 128) - 128)))
             End If
             If HasPayload() Then
                 Dim textlen As Byte = data(Interlocked.Increment(position) - 1)
