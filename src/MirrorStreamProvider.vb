@@ -54,7 +54,7 @@ Public NotInheritable Class MirrorStreamProvider
         ElseIf Contents.Contains("options.populateNote = ") Or Contents.Contains("options.populateContent = ") Then
             ' Any failure here leaves FoundLinks as the empty list.
             Try
-                Dim rawUrl As String = Regex.Match(Contents, "[""']([^""']+)[""']").Groups(0).Value
+                Dim rawUrl As String = Regex.Match(Contents, "options\.populate(?:Note|Content) = [""']([^""']+)[""']").Groups(1).Value
                 FoundLinks = GetPlaylist(Uri.UriSchemeHttp & Uri.SchemeDelimiter & rawUrl)
             Catch ex As Exception
             End Try
