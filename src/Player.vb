@@ -14,6 +14,10 @@ Partial Public NotInheritable Class Player
     <DllImport("shell32.dll", EntryPoint:="ExtractAssociatedIcon")>
     Private Shared Function ExtractAssociatedIcon(hInst As IntPtr, iconPath As Text.StringBuilder, ByRef iconIndex As UShort) As IntPtr
     End Function
+
+    <DllImport("user32.dll", EntryPoint:="DestroyIcon")>
+    Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+    End Function
 #End Region
 #Region "Functions"
     ''' <summary>
@@ -232,10 +236,15 @@ Partial Public NotInheritable Class Player
     End Function
     Private Function extractFile(ByVal fnm As String) As Drawing.Icon
         Dim a As UInt16
-        Dim b As New Text.StringBuilder(fnm)
+        Dim b As New Text.StringBuilder(fnm, 260)
         ' A zero handle makes Icon.FromHandle throw; every caller catches this and leaves the icon
         ' Nothing.
-        Return Drawing.Icon.FromHandle(ExtractAssociatedIcon(IntPtr.Zero, b, a))
+        Dim h As IntPtr = ExtractAssociatedIcon(IntPtr.Zero, b, a)
+        Try
+            Return CType(Drawing.Icon.FromHandle(h).Clone(), Drawing.Icon)
+        Finally
+            If h <> IntPtr.Zero Then DestroyIcon(h)
+        End Try
     End Function
 #End Region
 
