@@ -38,7 +38,12 @@ Module PrerequisiteChecker
             ' This registry lookup only chooses which prompt text to show. It never lets the check
             ' pass on its own.
             Dim registryPath As String = IIf(Environment.Is64BitOperatingSystem, StringTable.aug(-352573750), StringTable.aug(-352575230))
-            Try : isSuiteInstalled = LocalMachine.OpenSubKey(registryPath).GetValue(StringTable.aug(-352575122)) IsNot Nothing : Catch : End Try
+            Try
+                Using suiteKey As Microsoft.Win32.RegistryKey = LocalMachine.OpenSubKey(registryPath)
+                    isSuiteInstalled = suiteKey.GetValue(StringTable.aug(-352575122)) IsNot Nothing
+                End Using
+            Catch
+            End Try
         End If
         If Not isComponentInstalled Then
             Dim promptMessage As String = StringTable.aug(-352575144)
@@ -54,7 +59,9 @@ Module PrerequisiteChecker
         Try
             ' Passes only when the first value is 0 and the second value is either absent or 0. A
             ' missing key throws and leaves isAllowed False.
-            isAllowed = CurrentUser.OpenSubKey(StringTable.aug(-352574499)).GetValue(StringTable.aug(-352574965)) = 0 AndAlso (Not CurrentUser.OpenSubKey(StringTable.aug(-352574499)).GetValueNames().Contains(StringTable.aug(-352574858)) OrElse CurrentUser.OpenSubKey(StringTable.aug(-352574499)).GetValue(StringTable.aug(-352574858)) = 0)
+            Using policyKey As Microsoft.Win32.RegistryKey = CurrentUser.OpenSubKey(StringTable.aug(-352574499))
+                isAllowed = policyKey.GetValue(StringTable.aug(-352574965)) = 0 AndAlso (Not policyKey.GetValueNames().Contains(StringTable.aug(-352574858)) OrElse policyKey.GetValue(StringTable.aug(-352574858)) = 0)
+            End Using
         Catch
         End Try
         If Not isAllowed Then
