@@ -5,7 +5,6 @@ Imports Newtonsoft.Json.Linq
 Public NotInheritable Class ProgramButton
     Inherits ProgramButtonBase
 
-    Private ReadOnly _graphics As Graphics = Graphics.FromHwnd(IntPtr.Zero)
     Private _idString As String
     Private _id As Integer
     Private _titleString As String
@@ -119,7 +118,9 @@ Public NotInheritable Class ProgramButton
 
         'measure text & set height
 
-        _titleStringSize = TextRenderer.MeasureText(CreateGraphics(), _fullString, Font, New Size(ComputeTextWidth(), 0), TextFormatFlags.ExternalLeading Or TextFormatFlags.NoPrefix Or TextFormatFlags.WordBreak Or TextFormatFlags.WordEllipsis)
+        Using g = CreateGraphics()
+            _titleStringSize = TextRenderer.MeasureText(g, _fullString, Font, New Size(ComputeTextWidth(), 0), TextFormatFlags.ExternalLeading Or TextFormatFlags.NoPrefix Or TextFormatFlags.WordBreak Or TextFormatFlags.WordEllipsis)
+        End Using
 
         Height = CInt(SystemInformation.Border3DSize.Height + Captvty.Functions.ScaleSize(6) + _titleStringSize.Height + SystemInformation.Border3DSize.Height)
 
@@ -137,6 +138,7 @@ Public NotInheritable Class ProgramButton
         Else
             Text = _fromOffset.DateTime.ToShortTimeString() & StringTable.GetString(-352572549) & _titleText
         End If
+        _fullString = Text
     End Sub
 
     Protected Overrides Sub OnMouseDown(mevent As MouseEventArgs)
@@ -185,7 +187,10 @@ Public NotInheritable Class ProgramButton
 
             Select Case _parentPanel.GetChannelButton().GetSource()
                 Case ProgramGuidePanel.GuideSource.Primary
-                    Dim data As JArray = JsonConvert.DeserializeObject(New IO.StreamReader(request.GetResponse().GetResponseStream()).ReadToEnd())
+                    Dim data As JArray
+                    Using response = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream())
+                        data = JsonConvert.DeserializeObject(reader.ReadToEnd())
+                    End Using
 
                     Try
                         AppHost.GetMainForm().GetGuidePage().PreviewPicture.LoadAsync(data(0)(StringTable.GetString(-352572459)).ToString.Replace(StringTable.GetString(-352572477), AppHost.GetMainForm().GetGuidePage().GetImageServer()))
@@ -202,7 +207,10 @@ Public NotInheritable Class ProgramButton
 
                     Exit Select
                 Case ProgramGuidePanel.GuideSource.Secondary
-                    Dim data As JObject = JsonConvert.DeserializeObject(New IO.StreamReader(request.GetResponse().GetResponseStream()).ReadToEnd())
+                    Dim data As JObject
+                    Using response = request.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream())
+                        data = JsonConvert.DeserializeObject(reader.ReadToEnd())
+                    End Using
                     Dim url = CStr(data(StringTable.GetString(-352572908))(StringTable.GetString(-352572927)))
                     If url IsNot Nothing Then
                         If url.StartsWith(StringTable.GetString(-352572814)) Then
@@ -246,12 +254,16 @@ Public NotInheritable Class ProgramButton
             Dim webBtn As New IconButton2
             AddHandler webBtn.Click, Sub(sender, args) TimerExec()
             If AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls.Count > 0 Then
+                Dim oldControl = AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls(0)
                 AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls.RemoveAt(0)
+                oldControl.Dispose()
             End If
             AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls.Add(webBtn)
         Else
             If AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls.Count > 0 Then
+                Dim oldControl = AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls(0)
                 AppHost.GetMainForm().GetGuidePage().PreviewArea.Controls.RemoveAt(0)
+                oldControl.Dispose()
             End If
         End If
     End Sub
