@@ -91,7 +91,9 @@ Partial Public NotInheritable Class ProgramGuidePanel
         Dim html As String
 
         Try
-            html = New IO.StreamReader(req.EndGetResponse(res).GetResponseStream()).ReadToEnd()
+            Using response As WebResponse = req.EndGetResponse(res), reader As New IO.StreamReader(response.GetResponseStream())
+                html = reader.ReadToEnd()
+            End Using
 
             Select Case _channelButton.GetSource()
                 Case GuideSource.Primary
