@@ -214,13 +214,14 @@ Inherits ListViewBase
 
         '   Display a text when no channel is selected
         If AppData.SelectedChannelIndex = -1 Then
-            Dim sf As New StringFormat
+            Using sf As New StringFormat
             sf.Alignment = (StringAlignment.Center)
             e.Graphics.DrawString(TextResources.aug(-352498650),
                 Me.Font,
                 SystemBrushes.GrayText,
                 New Rectangle(ClientRectangle.Left, CInt(ClientRectangle.Top + Font.SizeInPoints * e.Graphics.DpiY / 33), ClientRectangle.Width - 1, ClientRectangle.Height - 40),
                 sf)
+            End Using
         End If
     End Sub
 
