@@ -106,7 +106,7 @@ Public NotInheritable Class ProxySettings
 
 #End Region
 
-    Public Shared Function GetActiveProxy() As Net.WebProxy
+    Public Shared Function GetActiveProxy() As Net.IWebProxy
         Select Case ProxySettings.mode
             Case ProxyMode.Off
                 Return Net.WebRequest.GetSystemWebProxy
