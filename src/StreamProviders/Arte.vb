@@ -170,7 +170,7 @@ Public NotInheritable Class Arte : Inherits StreamProvider
             ' Nothing lets another provider handle the page.
             Return Nothing ' Pass to DM support
         Else
-            Dim ultimatename = Regex.Match(s, "<meta name=""description"" content=""(.+?)""").Groups(0).Value
+            Dim ultimatename = Regex.Match(s, "<meta name=""description"" content=""(.+?)""").Groups(1).Value
 
 
             ultimatename = cgx(ultimatename)
@@ -364,7 +364,7 @@ Public NotInheritable Class Arte : Inherits StreamProvider
                     End If
 
                     If token("VIQ") IsNot Nothing Then 'MyCulture
-                        Dim languageVersion = token("VIQ")(StringTable.GetString(-352507405)).ToString.Substring("FR_")
+                        Dim languageVersion = token("VIQ")(StringTable.GetString(-352507405)).ToString.Replace("FR_", "")
                         Dim showname As String = CStr(token("VIQ")(StringTable.GetString(-352507410)))
                         ' And binds tighter than Or, so mp4 entries are always kept and flv
                         ' entries only when DetectRegion() is true. The sort key is the first
@@ -419,7 +419,7 @@ Public NotInheritable Class Arte : Inherits StreamProvider
                                 ' candidate and blocks until it exits. If standard error lacks the
                                 ' expected text, no rtmp entries are listed in either pass.
                                 If wgetCheck = TriState.UseDefault Then
-                                    Dim check As New Process
+                                    Using check As New Process
                                     check.StartInfo.FileName = AppConfig.StoreFolderPath2
                                     check.StartInfo.Arguments = "--continue """ & EscapeArgument(streamUrl) & StringTable.GetString(-352507762)
                                     check.StartInfo.CreateNoWindow = True
@@ -427,11 +427,13 @@ Public NotInheritable Class Arte : Inherits StreamProvider
                                     check.StartInfo.UseShellExecute = False
                                     check.StartInfo.RedirectStandardError = True
                                     check.Start()
+                                    Dim errorText As String = check.StandardError.ReadToEnd()
                                     check.WaitForExit()
-                                    If Not check.StandardError.ReadToEnd().Contains(StringTable.GetString(-352540028)) Then
+                                    If Not errorText.Contains(StringTable.GetString(-352540028)) Then
                                         wgetCheck = TriState.True
                                         Exit Try
                                     End If
+                                    End Using
                                     wgetCheck = TriState.False
                                 End If
                                 Dim dimensions As String = String.Format(StringTable.GetString(-352507653), streamData.Value(Of String)("width"), streamData.Value(Of String)("slot"))
@@ -461,7 +463,7 @@ Public NotInheritable Class Arte : Inherits StreamProvider
                             Exit For
                         End Try
                     ElseIf token("videoJsonPlayer") IsNot Nothing Then 'New Version
-                        Dim languageVersion = token("videoJsonPlayer")(StringTable.GetString(-352507405)).ToString.Substring("FR_")
+                        Dim languageVersion = token("videoJsonPlayer")(StringTable.GetString(-352507405)).ToString.Replace("FR_", "")
                         Dim showname As String = CStr(token("videoJsonPlayer")(StringTable.GetString(-352507410)))
                         ' Only VSR keys such as "HTTP_MP4_SQ_1" or "R_MP4_EQ_2" are kept. The
                         ' later OrderByDescending is a stable sort, so this ascending order still
