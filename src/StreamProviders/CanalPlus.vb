@@ -246,7 +246,12 @@ Public NotInheritable Class CanalPlus
     ''' the name is missing, the result is Nothing.
     ''' </summary>
     Public Shared Function GetFirstEntry() As JObject
-        Dim entryFile As JToken = DownloadJson(StringTable.aug(-352513864)).SelectToken(StringTable.aug(-352513229))
+        Dim entryDocument As JObject = DownloadJson(StringTable.aug(-352513864))
+        If entryDocument Is Nothing Then
+            Return Nothing
+        End If
+
+        Dim entryFile As JToken = entryDocument.SelectToken(StringTable.aug(-352513229))
         If entryFile Is Nothing Then
             Return Nothing
         End If
@@ -347,6 +352,9 @@ Public NotInheritable Class CanalPlus
         Dim added As Boolean = False
         If url IsNot Nothing Then
             node = DownloadJson(url)
+        End If
+        If node Is Nothing Then
+            Return
         End If
 
         Dim nodeType As String = node.SelectToken(StringTable.aug(-352530470)).Value(Of String)()
