@@ -24,6 +24,7 @@ Namespace StreamProviders
             Dim doc As New HtmlDocument()
             doc.LoadHtml(Source)
             Dim frameURL As String
+            If doc.DocumentNode.SelectSingleNode("//iframe[@id='extern']") Is Nothing Then Return Nothing
             ' data-src is tried first; a missing attribute throws on .Value, which switches to
             ' plain src.
             Try
@@ -31,7 +32,9 @@ Namespace StreamProviders
             Catch ex As Exception
                 frameURL = doc.DocumentNode.SelectSingleNode("//iframe[@id='extern']").Attributes("src").Value
             End Try
-            Dim Frameuri As New Uri(frameURL)
+            Dim Frameuri As Uri = Nothing
+            If Not Uri.TryCreate(URL, frameURL, Frameuri) Then Return Nothing
+            If String.IsNullOrEmpty(Frameuri.Query) Then Return Nothing
             ' Substring(1) drops the leading "?"; HtmlDecode turns "&amp;" into "&" before
             ' splitting. Example: "?rec_number=12&amp;password=ab" gives "rec_number=12" and
             ' "password=ab".
@@ -55,7 +58,8 @@ Namespace StreamProviders
             ' to a single absolute URI ends with Nothing.
             Dim mediaArgument = ToCommandLineUrl(newSrc)
             If mediaArgument Is Nothing Then Return Nothing
-            Dim playbutton1 = doc.DocumentNode.SelectSingleNode("//a[@id='play1']").Attributes("src").Value
+            Dim playNode = doc.DocumentNode.SelectSingleNode("//a[@id='play1']")
+            Dim playbutton1 = If(playNode Is Nothing, String.Empty, playNode.GetAttributeValue("src", String.Empty))
 
             Dim f As New List(Of StreamProviderSelector.FoundFileCommandLine)
             f.Add(New StreamProviderSelector.FoundFileCommandLine(newSrc, playbutton1, "Legacy", New ProcessStartInfo(AppConfig.StoreFolderPath3, TextResources.aug(-352566937) + mediaArgument + TextResources.aug(-352505718) + ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing))
