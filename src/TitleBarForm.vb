@@ -47,6 +47,8 @@ Partial Public NotInheritable Class TitleBarForm
             If Not hbitmap = IntPtr.Zero Then
                 buffer = pq(dc, hbitmap)
             Else
+                pq(dc, New IntPtr(-1))
+                bev(dc)
                 Exit Sub
             End If
             Dim hFont As IntPtr = captionFont.ToHfont()
@@ -73,6 +75,8 @@ Partial Public NotInheritable Class TitleBarForm
             beu(hbitmap)
             beu(hFont)
             pq(dc, New IntPtr(-1))
+            bev(dc)
+        Else
             bev(dc)
         End If
     End Sub
