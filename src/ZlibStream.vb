@@ -58,12 +58,19 @@ Friend NotInheritable Class ZlibStream
         If disposing Then
             If mode = CompressionMode.Compress Then
                 If Me.innerStream IsNot Nothing Then
-                    Me.innerStream.Write(BitConverter.GetBytes(adler32), 0, 4)
+                    Dim trailer As Byte() = BitConverter.GetBytes(adler32)
+                    If BitConverter.IsLittleEndian Then Array.Reverse(trailer)
+                    Me.innerStream.Write(trailer, 0, 4)
                     If Not leaveOpen Then
                         innerStream.Close()
                     End If
                     innerStream = Nothing
                 End If
+            ElseIf Me.innerStream IsNot Nothing Then
+                If Not leaveOpen Then
+                    innerStream.Close()
+                End If
+                innerStream = Nothing
             End If
         End If
     End Sub
@@ -72,8 +79,8 @@ Friend NotInheritable Class ZlibStream
         If buffer Is Nothing Then
             Return 1
         End If
-        Dim s1 As Integer = CInt(adler And 65535)
-        Dim s2 As Integer = CInt((adler >> 16) And 65535)
+        Dim s1 As UInteger = CUInt(adler And 65535)
+        Dim s2 As UInteger = CUInt((adler >> 16) And 65535)
         offset -= 1
         While count > 0
             Dim blockLength As Integer = If(count < 5552, count, 5552)
