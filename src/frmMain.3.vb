@@ -276,8 +276,10 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub bgwSubtitles_File_DoWork(ByVal sender As BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
         sender.subFile = subtitles_file_path
-        subtitles_file_text.Clear()
-        subtitles_file_rating.Clear()
+        Invoke(New MethodInvoker(Sub()
+                                     subtitles_file_text.Clear()
+                                     subtitles_file_rating.Clear()
+                                 End Sub))
 
         Dim subDwn As Integer
         Dim subLang, subText As String
@@ -414,8 +416,8 @@ Partial Public Class frmMain
 
     Private Sub bgwSubtitles_Addic7_RunWorkerCompleted(ByVal sender As BackgroundWorker, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         If idTVshow <> sender.CurrTVshowID Then Exit Sub
-        ' The first text entry is dropped before appending; an empty list makes RemoveAt(0) throw.
-        subtitles_addic7ed_text.RemoveAt(0)
+        ' The first text entry is dropped before appending; an empty list has none to drop.
+        If subtitles_addic7ed_text.Count > 0 Then subtitles_addic7ed_text.RemoveAt(0)
         cmbComponents.Items.AddRange(subtitles_addic7ed_text.ToArray)
         cmbComponents.Enabled = True
     End Sub
@@ -457,7 +459,7 @@ Partial Public Class frmMain
     Private Sub bgwSubtitles_SubPerle_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs)
         Dim txt As Char()
         Dim mat As Match = CType(e.UserState, Match)
-        txt = mat.Groups(2).Value.ToLower().ToCharArray
+        txt = mat.Groups(1).Value.ToLower().ToCharArray
         txt(0) = Char.ToUpper(txt(0))
         subtitles_perle_text.Add(New String(txt))
         subtitles_perle_link.Add(mat.Groups(1).Value)
@@ -465,7 +467,6 @@ Partial Public Class frmMain
 
     Private Sub bgwSubtitles_SubPerle_RunWorkerCompleted(ByVal sender As BackgroundWorker, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         If idTVshow <> sender.CurrTVshowID Then Exit Sub
-        subtitles_perle_text.RemoveAt(0)
         cmbComponents.Items.AddRange(subtitles_perle_text.ToArray)
         cmbComponents.Enabled = True
     End Sub
