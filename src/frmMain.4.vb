@@ -822,14 +822,14 @@ Partial Public Class frmMain
                     End Using
 
                     Dim responseData As Byte() = Nothing
-                    ' Upload failures are ignored here, and responseData keeps whatever it held
-                    ' before.
+                    ' A failed upload skips this ID.
                     Try
                         Using client As New WebClient()
                             client.Headers.Add(HttpRequestHeader.ContentType, StringPool.Get(-339630454))
                             responseData = client.UploadData(StringPool.Get(-339630430), requestData)
                         End Using
                     Catch
+                        Continue For
                     End Try
 
                     Using reader As New AmfReader(New MemoryStream(responseData))
@@ -856,6 +856,7 @@ Partial Public Class frmMain
                             responseData = client.UploadData(StringPool.Get(-339630430), requestData)
                         End Using
                     Catch
+                        Continue For
                     End Try
 
                     Using reader As New AmfReader(New MemoryStream(responseData))
@@ -1014,7 +1015,7 @@ Partial Public Class frmMain
                         .ChannelId = CUInt(Globals.ItemGroup),
                         .Title = CStr(entry(StringPool.Get(-339650895))),
                         .Text = .Title,
-                        .AirDate = New Date(1970, 1, 1, 0, 0, 0).AddSeconds(CDbl(entry(StringPool.Get(-339651589)))),
+                        .AirDate = New Date(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc).AddSeconds(CDbl(entry(StringPool.Get(-339651589)))).ToLocalTime(),
                         .BaseUrl = e.BaseUrl,
                         .Url = String.Concat(entry(StringPool.Get(-339631980)).ToString().Replace(StringPool.Get(-339631996), StringPool.Get(-339631947)), StringPool.Get(-339631967), streamId, StringPool.Get(-339658156)),
                         .Description = CStr(entry(StringPool.Get(-339631274))),
@@ -1134,16 +1135,16 @@ Partial Public Class frmMain
                             ' minutes are added from their own groups.
                             item.AirDate = Date.Parse(String.Concat(detail.Groups(StringPool.Get(-339651589)).Value, StringPool.Get(-339641650), CStr(Now.Year)), WebHelper.Culture).AddHours(CDbl(detail.Groups(StringPool.Get(-339631390)).Value)).AddMinutes(CDbl(detail.Groups(StringPool.Get(-339631466)).Value))
                         Catch ex As Exception
-                            item.AirDate = Date.Parse(String.Concat(detail.Groups(StringPool.Get(-339651589)).Value, StringPool.Get(-339641650), CStr(Now.AddYears(-1))), WebHelper.Culture).AddHours(CDbl(detail.Groups(StringPool.Get(-339631390)).Value)).AddMinutes(CDbl(detail.Groups(StringPool.Get(-339631466)).Value))
+                            item.AirDate = Date.Parse(String.Concat(detail.Groups(StringPool.Get(-339651589)).Value, StringPool.Get(-339641650), CStr(Now.Year - 1)), WebHelper.Culture).AddHours(CDbl(detail.Groups(StringPool.Get(-339631390)).Value)).AddMinutes(CDbl(detail.Groups(StringPool.Get(-339631466)).Value))
                         End Try
                         item.HasTime = True
                         Dim dateChars As Char() = item.AirDate.ToString(LongDateFormat, WebHelper.Culture).ToCharArray()
                         dateChars(0) = Char.ToUpper(dateChars(0))
                         item.SubItems.AddRange({WebUtility.HtmlDecode(String.Concat(match.Groups(StringPool.Get(-339650895)).Value, StringPool.Get(-339651619), match.Groups(StringPool.Get(-339651800)).Value.Trim())), New String(dateChars), item.Description})
                     Catch ex As Exception
+                        item.SubItems.AddRange({WebUtility.HtmlDecode(String.Concat(match.Groups(StringPool.Get(-339650895)).Value, StringPool.Get(-339651619), match.Groups(StringPool.Get(-339651800)).Value.Trim())), String.Empty, item.Description})
                     End Try
 
-                    item.SubItems.AddRange({WebUtility.HtmlDecode(String.Concat(match.Groups(StringPool.Get(-339650895)).Value, StringPool.Get(-339651619), match.Groups(StringPool.Get(-339651800)).Value.Trim())), String.Empty, item.Description})
                     e.ReportProgress(0, item)
                     e.ItemCount += 1
                 Next
@@ -1815,6 +1816,7 @@ Partial Public Class frmMain
                 If Not e.IsBusy Or e.CancellationPending Then Exit Select
 
                 html = WebHelper.Download(String.Concat(StringPool.Get(-339625024), Globals.Task103Paths(CInt(sourceId)), StringPool.Get(-339652327)), Nothing, StringPool.Get(-339652488), {StringPool.Get(-339652586), StringPool.Get(-339652581)}, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, e.UseProxy, Nothing, Nothing)
+                If String.IsNullOrEmpty(html) Then Exit Sub
                 Dim root As JObject = CType(JsonConvert.DeserializeObject(html), JObject)
 
                 For Each video As JObject In root(StringPool.Get(-339652574))
@@ -1843,7 +1845,7 @@ Partial Public Class frmMain
 
                 Dim pageNumber As Integer = 1
                 Do
-                    html = WebHelper.Download(String.Concat(e.BaseUrl, StringPool.Get(-339625378), Globals.Task85Paths(CInt(sourceId)), StringPool.Get(-339625354), CStr(pageNumber)), Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, e.UseProxy, False, Nothing, Nothing)
+                    html = WebHelper.Download(String.Concat(e.BaseUrl, StringPool.Get(-339625378), Globals.Task85Paths(CInt(sourceId)), StringPool.Get(-339625354), CStr(pageNumber)), Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, e.UseProxy, Nothing, Nothing)
                     If String.IsNullOrEmpty(html) Then Exit Do
                     ' Only the text before the first pooled separator is searched for entries.
                     html = html.Split({StringPool.Get(-339625375)}, StringSplitOptions.RemoveEmptyEntries)(0)
