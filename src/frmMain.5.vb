@@ -98,6 +98,7 @@ Partial Public Class frmMain
             optionalFolder = If(optionalFolder Is Nothing, Common.OutputFolder, Path.Combine(Common.OutputFolder, optionalFolder))
             Directory.CreateDirectory(optionalFolder)
             Dim optionalOutputFilename As String = Path.Combine(optionalFolder, Common.FilterFileName(Path.GetFileName(fullOutputFilename)))
+            Dim playDirectFile As Boolean = False
 
             If Not String.IsNullOrEmpty(fileName) Then
 
@@ -505,6 +506,7 @@ Partial Public Class frmMain
                         Return
                     Else
                         directUrl = Path.ChangeExtension(directUrl, StringTable.GetText(-339647310))
+                        playDirectFile = True
                     End If
 
                 Else
@@ -623,6 +625,7 @@ Partial Public Class frmMain
 
                 Dim subDumpError As String = subDump.StandardError.ReadToEnd()
                 subDump.WaitForExit()
+                subDump.Dispose()
 
                 If Not subDumpError.Contains(StringTable.GetText(-339636225)) Then
                     Dim err As New ErrorReport()
@@ -700,7 +703,7 @@ Partial Public Class frmMain
                 Dim videoDump As New ToolProcess
                 Dim selectedPlayer As Integer = DirectCast(sender, DownloadWorker).GetPlayerIndex()
 
-                If item.GetChannel() = 48UL AndAlso directUrl.EndsWith(StringTable.GetText(-339665933)) Then
+                If playDirectFile Then
                     procStartInfo.FileName = StringTable.GetText(-339667184) &
                                              AppSettings.Players.GetPlayer(selectedPlayer).GetExecutablePath() &
                                              StringTable.GetText(-339667184)
@@ -725,7 +728,7 @@ Partial Public Class frmMain
                 End With
 
                 Invoke(downloadListUpdateItemDelegate, item, Nothing)
-                If Not (item.GetChannel() = 48UL AndAlso directUrl.EndsWith(StringTable.GetText(-339665933))) Then
+                If Not playDirectFile Then
                     videoDump.SetLogWindow(Invoke(logAddOrAttachItemDelegate, ChannelData.Names(item.GetChannel() - 1UL),
                                                   title, videoDump))
                 End If
