@@ -344,13 +344,17 @@ Public NotInheritable Class PlayerButton : Inherits Button
     Protected Overrides Sub CreateHandle()
         MyBase.CreateHandle()
         SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
-        _lineHeight = TextRenderer.MeasureText(CreateGraphics(), StringTable.GetString(-352569710), Font).Height
+        Using g As Graphics = CreateGraphics()
+            _lineHeight = TextRenderer.MeasureText(g, StringTable.GetString(-352569710), Font).Height
+        End Using
         _halfFontSize = CInt(Font.SizeInPoints / 2.0F)
         FlatStyle = FlatStyle.Flat
         ' Parent must already be set when the handle is created, or this line throws.
         Width = Parent.Width
         ' At 96 DPI this gives 32 + 10 = 42 pixels, matching the text x offset used in OnPaint.
-        Height = CInt(CreateGraphics().DpiY / 3.0F + 10.0F)
+        Using g As Graphics = CreateGraphics()
+            Height = CInt(g.DpiY / 3.0F + 10.0F)
+        End Using
         Margin = New Padding(0)
     End Sub
 
@@ -360,11 +364,17 @@ Public NotInheritable Class PlayerButton : Inherits Button
         e.Graphics.Clear(SystemColors.Window)
 
         If _isHovered AndAlso Not _isSelected Then
-            e.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(255, 248, 225), Color.FromArgb(255, 232, 166), 90.0F), ClientRectangle)
-        ElseIf _isSelected AndAlso DirectCast(Parent, PlayerButtonPanel).Focus() Then
-            e.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(251, 246, 91), Color.FromArgb(240, 193, 20), 90.0F), ClientRectangle)
+            Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(255, 248, 225), Color.FromArgb(255, 232, 166), 90.0F)
+                e.Graphics.FillRectangle(brush, ClientRectangle)
+            End Using
+        ElseIf _isSelected AndAlso DirectCast(Parent, PlayerButtonPanel).ContainsFocus Then
+            Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.FromArgb(251, 246, 91), Color.FromArgb(240, 193, 20), 90.0F)
+                e.Graphics.FillRectangle(brush, ClientRectangle)
+            End Using
         Else
-            e.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.White, Color.WhiteSmoke, 90.0F), ClientRectangle)
+            Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(ClientRectangle, Color.White, Color.WhiteSmoke, 90.0F)
+                e.Graphics.FillRectangle(brush, ClientRectangle)
+            End Using
         End If
         If Focused Then
             ControlPaint.DrawFocusRectangle(e.Graphics, New Rectangle(1, 1, Width - 2, Height - 2))
@@ -372,16 +382,22 @@ Public NotInheritable Class PlayerButton : Inherits Button
         ' The first button in the panel's order is drawn bold with an extra suffix. Reordering
         ' changes which button that is, and OnLocationChanged repaints.
         Dim isFirst As Boolean = Parent.Controls.GetChildIndex(Me) = 0
-        If _player.IsAvailable() AndAlso _player.GetIcon() IsNot Nothing Then e.Graphics.DrawImage(_player.GetIcon().ToBitmap(), 5, 5)
+        If _player.IsAvailable() AndAlso _player.GetIcon() IsNot Nothing Then
+            Using iconBitmap As Bitmap = _player.GetIcon().ToBitmap()
+                e.Graphics.DrawImage(iconBitmap, 5, 5)
+            End Using
+        End If
 
         If _player.GetKind() = Captvty.Player.SourceKind.Internal OrElse _player.GetKind() = Captvty.Player.SourceKind.SystemDefault Then
             e.Graphics.DrawImage(ImageResources.GetBuiltInBadge(), ClientRectangle.Right - ImageResources.GetBuiltInBadge().Width - 10, 5)
         End If
-        If _player.IsAvailable() Then
-            TextRenderer.DrawText(e.Graphics, _player.GetDisplayName() + If(isFirst, StringTable.GetString(-352496091), String.Empty), If(isFirst, New Font(Font, FontStyle.Bold), Font), New Point(CInt(e.Graphics.DpiX / 3.0F + 10.0F), 5), ForeColor)
-        Else
-            TextRenderer.DrawText(e.Graphics, StringTable.GetString(-352496125), New Font(Font, FontStyle.Bold), New Point(CInt(e.Graphics.DpiX / 3.0F + 10.0F), 5), Color.Firebrick)
-        End If
+        Using boldFont As New Font(Font, FontStyle.Bold)
+            If _player.IsAvailable() Then
+                TextRenderer.DrawText(e.Graphics, _player.GetDisplayName() + If(isFirst, StringTable.GetString(-352496091), String.Empty), If(isFirst, boldFont, Font), New Point(CInt(e.Graphics.DpiX / 3.0F + 10.0F), 5), ForeColor)
+            Else
+                TextRenderer.DrawText(e.Graphics, StringTable.GetString(-352496125), boldFont, New Point(CInt(e.Graphics.DpiX / 3.0F + 10.0F), 5), Color.Firebrick)
+            End If
+        End Using
         TextRenderer.DrawText(e.Graphics, _player.GetKeyName(), Font, New Point(CInt(e.Graphics.DpiX / 3.0F + 10.0F), 5 + _lineHeight), SystemColors.GrayText)
     End Sub
 
@@ -444,7 +460,8 @@ Public NotInheritable Class PlayerButtonPanel : Inherits FlowLayoutPanel
     End Sub
 
     Protected Friend Sub BringSelectedToFront()
-        ' There is no null check here, so a button must have been selected before this is called.
+        ' Nothing is done when no button is selected.
+        If _selectedButton Is Nothing Then Return
         Controls.SetChildIndex(_selectedButton, 0)
         _selectedButton.Focus()
     End Sub
@@ -475,6 +492,8 @@ Public NotInheritable Class PlayerButtonPanel : Inherits FlowLayoutPanel
             ' HasRemovablePlayer uses the same rule.
             If _selectedButton.GetPlayerMode() = Captvty.Player.SourceKind.Custom Then
                 Controls.Remove(_selectedButton)
+                _selectedButton.Dispose()
+                _selectedButton = Nothing
             Else
                 MessageBox.Show(StringTable.GetString(-352496257), Application.ProductName,
                                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
