@@ -244,9 +244,9 @@ Public NotInheritable Class CaptionForm
             ' selected in the DC.
             SelectObject(memHdc, oldBitmap)
             DeleteObject(bitmap)
-            ReleaseDC(memHdc, -1)
-            DeleteDC(memHdc)
+            RestoreMemoryDC(memHdc, -1)
         End If
+        DeleteDC(memHdc)
         ' Pairs with GetHdc and must run even when SaveDC fails.
         g.ReleaseHdc()
     End Sub
