@@ -209,6 +209,7 @@ Partial Public Class Main
                 e.BaseUrl = AppData.ExportFileName
                 ' The subcategory index selects its entry in AppData.ScheduledTitles.
                 Dim jo As JObject = CanalPlus.DownloadJson(AppData.ScheduledTitles(CInt(subIndex)))
+                If jo Is Nothing Then Exit Sub
                 Dim all As New List(Of JArray)
                 If CStr(jo.SelectToken(TextResources.GetText(-352530470))) = TextResources.GetText(-352530888) Then
                     Dim tok As JToken = jo.SelectToken(TextResources.GetText(-352530898))
@@ -221,6 +222,7 @@ Partial Public Class Main
                         Dim link As JToken = item.SelectToken(TextResources.GetText(-352530851))
                         If link IsNot Nothing Then
                             jo = CanalPlus.DownloadJson(link.Value(Of String)())
+                            If jo Is Nothing Then Continue For
                             Dim tok1 As JToken = jo(TextResources.GetText(-352530898))
                             If tok1 IsNot Nothing Then
                                 all.Add(DirectCast(tok1, JArray))
@@ -566,7 +568,9 @@ Partial Public Class Main
                 ' imageUrl is declared outside the loop and set only when the sibling counter
                 ' reads 1. Other shows reuse the last image found, and all parse errors are
                 ' ignored.
-                For Each node As HtmlNode In doc.DocumentNode.SelectNodes(TextResources.GetText(-352533495))
+                Dim nodes As HtmlNodeCollection = doc.DocumentNode.SelectNodes(TextResources.GetText(-352533495))
+                If nodes Is Nothing Then Exit Sub
+                For Each node As HtmlNode In nodes
                     If Not e.IsBusy Or e.CancellationPending Then Return
                     Try
                         If Integer.Parse(node.ParentNode.SelectSingleNode(TextResources.GetText(-352533416)).FirstChild.InnerText) = 1 Then
@@ -1073,7 +1077,9 @@ Partial Public Class Main
                 Dim doc As New HtmlAgilityPack.HtmlDocument
                 doc.LoadHtml(html)
                 Dim urls As New List(Of String)
-                For Each nd As HtmlNode In doc.DocumentNode.SelectNodes(TextResources.GetText(-352535371))
+                Dim nodes As HtmlNodeCollection = doc.DocumentNode.SelectNodes(TextResources.GetText(-352535371))
+                If nodes Is Nothing Then Exit Sub
+                For Each nd As HtmlNode In nodes
                     If Not e.IsBusy Or e.CancellationPending Then Return
                     Dim cat As String = nd.SelectSingleNode(TextResources.GetText(-352535395)).Attributes(TextResources.GetText(-352535334)).Value
                     ' A subIndex of 0 lists every category. Otherwise only nodes whose
@@ -1359,6 +1365,7 @@ Partial Public Class Main
                     For pageIndex As Integer = 0 To CInt(doc.DocumentNode.SelectSingleNode(TextResources.GetText(-352538515)).InnerText)
                         html = Functions.GetSource(String.Concat(TextResources.GetText(-352538460), CStr(pageIndex)), Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, False, Nothing, Nothing)
                         Dim nodes As HtmlNodeCollection = doc.DocumentNode.SelectNodes(TextResources.GetText(-352538382))
+                        If nodes Is Nothing Then Exit Sub
                         For Each node As HtmlNode In nodes
                         Next
                     Next
@@ -1484,7 +1491,6 @@ Partial Public Class Main
                                 End If
                                 c(0) = Char.ToUpper(c(0))
                                 lvi.SubItems.AddRange(New String() {lvi.Source2, New String(c), lvi.Genre2})
-                                lvi.SubItems.AddRange(New String() {lvi.Source2, String.Empty, lvi.Genre2})
                             End Try
                             lvi.Text = lvi.SubItems(1).Text
                             e.ReportProgress(0, lvi)
@@ -1497,11 +1503,12 @@ Partial Public Class Main
             Case 85
                 e.BaseUrl = AppData.RouteName
                 If Not e.IsBusy Or e.CancellationPending Then Exit Sub
-                html = Functions.GetSource(String.Concat(e.BaseUrl, TextResources.GetText(-352538196), AppData.RoutePaths(CInt(subIndex))), Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, e.UseProxy, False, Nothing, Nothing)
+                html = Functions.GetSource(String.Concat(e.BaseUrl, TextResources.GetText(-352538196), AppData.RoutePaths(CInt(subIndex))), Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, False, 0, False, e.UseProxy, Nothing, Nothing)
                 If String.IsNullOrEmpty(html) Then Exit Sub
                 Dim doc As New HtmlAgilityPack.HtmlDocument
                 doc.LoadHtml(html)
                 Dim nodes As HtmlNodeCollection = doc.DocumentNode.SelectNodes(TextResources.GetText(-352538135))
+                If nodes Is Nothing Then Exit Sub
                 For Each node As HtmlNode In nodes
                     If Not e.IsBusy Or e.CancellationPending Then Return
                     Dim lvi As New ChannelListItem
