@@ -682,6 +682,7 @@ Partial Public Class Main
                     checkstdout.Start()
                     Dim checkstdoutoutput As String = checkstdout.StandardError.ReadToEnd()
                     checkstdout.WaitForExit()
+                    checkstdout.Dispose()
                     If Not checkstdoutoutput.Contains("Download complete") Then
                         Dim report As New ErrorReport(Nothing)
                         If downloadadd = Functions.DownloadMode.Download Then
