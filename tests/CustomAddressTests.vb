@@ -42,6 +42,24 @@ Public Class CustomAddressTests
         AppConfig.SetIsClosing(False)
     End Sub
 
+    <Theory>
+    <InlineData(GetType(ApiStreamProvider))>
+    <InlineData(GetType(StreamProviders.TahitiNuiTelevision))>
+    <InlineData(GetType(JsonStreamProvider))>
+    Public Sub APageWithoutWhatTheChosenProviderReadsListsNothing(provider As Type)
+        Using server As New LocalServer(), window As New Main()
+            server.Add("page", "<html><body><p>A page without a player.</p></body></html>")
+            window.Show()
+            window.customUrlButton.PerformClick()
+            window.customProvidersComboBox.SelectedIndex = StreamProviderSelector.Providers.FindIndex(Function(candidate) candidate.GetType() Is provider)
+            window.customUrlComboBox.Text = server.Address & "page"
+            window.customHttpUrlOkButton.PerformClick()
+            Assert.Equal("No stream found at this address.", window.lblCustomUrlStatus.Text)
+            window.Close()
+        End Using
+        AppConfig.SetIsClosing(False)
+    End Sub
+
     ''' <summary>
     ''' Notes each page it receives and passes it on.
     ''' </summary>
@@ -89,6 +107,39 @@ Public Class CustomAddressTests
             window.Close()
         End Using
         AppConfig.SetIsClosing(False)
+    End Sub
+
+    <Fact>
+    Public Sub AnRtmpDownloadGivesTheToolTheWholeOutputName()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        ' The tool the program names (AppConfig.StoreFolderPath2), here a script that writes down
+        ' its arguments.
+        Dim tool As String = Path.Combine(folder, AppConfig.StoreFolderPath2)
+        Directory.CreateDirectory(Path.GetDirectoryName(tool))
+        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "for a in ""$@""; do printf '%s\n' ""$a""; done > args.txt" & vbLf)
+        Process.Start("chmod", "+x " & tool).WaitForExit()
+        Dim previous As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        ' The panel reaches the window through the program's default instance.
+        Dim window As Main = Captvty.My.MyProject.Forms.Main
+        Try
+            window.Show()
+            AppConfig.AppVersion = folder
+            window.customUrlButton.PerformClick()
+            window.customUrlComboBox.Text = "rtmp://127.0.0.1:9/live/channel"
+            window.customHttpUrlOkButton.PerformClick()
+            window.rtmpUrlConfigurator.OutputNameText.Text = "my clip"
+            window.rtmpUrlConfigurator.OkButton.PerformClick()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() window.downloadsListView.Items.Count = 1))
+            Dim row As DownloadListViewItem = window.downloadsListView.Items.Cast(Of DownloadListViewItem)().Single()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() row.GetState() = DownloadListViewItem.DownloadState.Terminated))
+            Dim arguments As String() = IO.File.ReadAllLines(Path.Combine(folder, "args.txt"))
+            Assert.Equal(Path.Combine(folder, "Streams", "my clip.flv"), arguments(Array.IndexOf(arguments, "--flv") + 1))
+        Finally
+            window.Close()
+            AppConfig.SetIsClosing(False)
+            Environment.CurrentDirectory = previous
+        End Try
     End Sub
 
     <Fact>

@@ -164,4 +164,39 @@ Public Class OptionsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ARemovedPlayerLeavesNothingSelectedToMove()
+        Dim failure As Exception = Nothing
+        Dim removed As Boolean
+        Using window As New Main()
+            window.Show()
+            Dim answers As Timer = Answer(Function()
+                       Dim options As Options = OpenForm(Of Options)()
+                       If options Is Nothing Then Return False
+                       ' What the players' Add… link adds for a picked program.
+                       Dim custom As New PlayerButton(Path.GetTempFileName())
+                       options.PlayerList.Controls.Add(custom)
+                       Try
+                           ' The player's group may be folded: the click reaches the button as the user's does.
+                           GetType(PlayerButton).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(custom, New Object() {EventArgs.Empty})
+                           options.PlayerList.RemoveSelected()
+                           options.PlayerList.MoveSelectedUp()
+                           options.PlayerList.MoveSelectedDown()
+                           options.PlayerList.BringSelectedToFront()
+                           removed = Not options.PlayerList.Controls.Contains(custom)
+                       Catch ex As Exception
+                           failure = ex
+                       End Try
+                       options.BeginInvoke(New Action(Sub() options.CancelButton.PerformClick()))
+                       Return True
+                   End Function)
+            window.optionsButton.PerformClick()
+            answers.Stop()
+            window.Close()
+        End Using
+        AppConfig.SetIsClosing(False)
+        Assert.Null(failure)
+        Assert.True(removed)
+    End Sub
+
 End Class

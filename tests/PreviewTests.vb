@@ -56,6 +56,24 @@ Public Class PreviewTests
     End Sub
 
     <Fact>
+    Public Sub ProgrammeWhoseDetailsFailEndsItsLoadAndFreesTheButtons()
+        Dim window As Main = Captvty.My.MyProject.Forms.Main
+        Try
+            window.Show()
+            AppData.SelectedChannelIndex = CInt(AppData.Channel.Noovo)
+            ' This channel's details come from an address that gives nothing here.
+            Dim row As ChannelListItem = NewRow(CInt(AppData.Channel.Noovo), "A programme", "http://127.0.0.1/")
+            window.programsListView.Items.Add(row)
+            ClickRow(window, row)
+            Assert.True(ProgrammeListingTests.WaitFor(Function() Not CBool(Field(window.summaryTab, "isWaiting"))))
+            Assert.True(window.downloadButton.Enabled AndAlso window.watchButton.Enabled AndAlso window.saveProgramInfosButton.Enabled)
+        Finally
+            window.Close()
+            AppConfig.SetIsClosing(False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CatalogueChannelProgrammeFetchesItsPageForDetails()
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
         probe.Start()
