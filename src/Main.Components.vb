@@ -2,7 +2,7 @@ Partial Public Class Main
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub cug()
+    Private Sub InitializeComponent()
         Me._components = New System.ComponentModel.Container()
         Me.verticalSplitter = New System.Windows.Forms.SplitContainer()
         Me.horizontalSplitter = New HorizontalSplitContainer()

@@ -240,9 +240,9 @@ Partial Public Class Main
     Public Sub New()
 
         ' MessageBoxFont follows the user's system message box font rather than the default
-        ' control font, and it is assigned before cug() is called.
+        ' control font, and it is assigned before InitializeComponent() is called.
         Me.Font = System.Drawing.SystemFonts.MessageBoxFont
-        cug()
+        InitializeComponent()
         Dim ResBuf As New StringBuilder(30)
         ' ResBuf starts with room for 30 characters, and that capacity is passed with it together
         ' with the settings file path; the text left in ResBuf is what gets tested below.
