@@ -28,10 +28,6 @@ Friend Module AppHost
         Return Instance
     End Function
 
-    Public Function ecu() As MainFormAccess
-        Return Instance
-    End Function
-
     Public NotInheritable Class MainFormAccess
 
         Public ReadOnly Property MainWindow As Main
@@ -45,10 +41,6 @@ Friend Module AppHost
         End Function
 
         Public Function GetMainForm() As Main
-            Return My.Forms.Main
-        End Function
-
-        Public Function efp() As Main
             Return My.Forms.Main
         End Function
 

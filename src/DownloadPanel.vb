@@ -64,9 +64,9 @@ Public NotInheritable Class DownloadPanel
     End Sub
 
     Private Sub StartDownload(ByVal button As Button)
-        AppHost.ecu().efp().__n5479cc81fd65a5fafe84c2ef().SelectedTab = AppHost.ecu().efp().GetProgramsTab()
+        AppHost.Current().MainForm().tcMain.SelectedTab = AppHost.Current().MainForm().GetProgramsTab()
         ' Refresh repaints the tab now, before the download work below runs on this thread.
-        AppHost.ecu().efp().__n5479cc81fd65a5fafe84c2ef().Refresh()
+        AppHost.Current().MainForm().tcMain.Refresh()
         Dim cell As TableLayoutPanelCellPosition = GetPositionFromControl(button)
         Dim nameBox As TextBox = CType(GetControlFromPosition(cell.Column - 2, cell.Row), TextBox)
         Dim extensionLabel As Label = CType(GetControlFromPosition(cell.Column - 1, cell.Row), Label)
@@ -101,7 +101,7 @@ Public NotInheritable Class DownloadPanel
             dumper.Start()
             ' Id is valid only after Start, and Invoke runs the list update synchronously on the
             ' form's thread.
-            AppHost.ecu().efp().Invoke(AppHost.ecu().efp().DownloadListAddOrAttachItem, New Object() {0UI, dumper.acc(), dumper.Id, dumper.acm(), Captvty.DownloadListViewItem.DownloadState.Downloading, Nothing})
+            AppHost.Current().MainForm().Invoke(AppHost.Current().MainForm().DownloadListAddOrAttachItem, New Object() {0UI, dumper.acc(), dumper.Id, dumper.acm(), Captvty.DownloadListViewItem.DownloadState.Downloading, Nothing})
             Captvty.Functions.cgp.xm()
             ' BeginErrorReadLine needs a started process with redirected error output, so it must
             ' follow Start.
@@ -116,7 +116,7 @@ Public NotInheritable Class DownloadPanel
         item.SetExtension(extensionLabel.Text.Substring(1))
         item.Text = safeName
         item.SubItems.AddRange(New String() {item.GetExtension().ToUpper(), StringTable.aug(-352567225), String.Empty, String.Empty, String.Empty, String.Empty})
-        AppHost.ecu().efp().__ne5c7bd10eb7fecb4cd0ab96d().Items.Add(item)
+        AppHost.Current().MainForm().downloadsListView.Items.Add(item)
         Select Case commandLine.elf()
             Case Captvty.DownloadListViewItem.DownloaderKind.AdobeHTTPDynamicStreaming
                 item.StartAdobeDownload(New Captvty.Downloaders.AdobeHTTPDynamicStreaming(commandLine.dtc(), item.GetFileName(), commandLine.elh(), commandLine.elk(), commandLine.dti()), commandLine.dtf())

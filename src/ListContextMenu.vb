@@ -22,7 +22,7 @@ Public Class ListContextMenu
     ''' Watches the selected programme with the player at this index of the player list.
     ''' </summary>
     Public Sub ang(playerIndex As Integer, userRequested As Boolean)
-        AppHost.ecu().efp().WatchWith(playerIndex, userRequested)
+        AppHost.Current().MainForm().WatchWith(playerIndex, userRequested)
     End Sub
 End Class
 

@@ -100,14 +100,6 @@ Partial Public Class Main
         End Get
     End Property
 
-    Friend Function __n5479cc81fd65a5fafe84c2ef() As MainTabControl
-        Return mainTabControl
-    End Function
-
-    Friend Function __ne5c7bd10eb7fecb4cd0ab96d() As DownloadsListView
-        Return downloadsListView
-    End Function
-
     Friend ReadOnly Property cboUrl As ComboBox
         Get
             Return customUrlComboBox

@@ -50,7 +50,7 @@ Inherits ListViewBase
     ''' Goes back to the home page
     ''' </summary>
     Public Shared Sub NavigateHome()
-        AppHost.ecu().efp().GetInfoProvider().ang(0, True)
+        AppHost.Current().MainForm().GetInfoProvider().ang(0, True)
     End Sub
 
     Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
@@ -63,12 +63,12 @@ Inherits ListViewBase
     ''' </summary>
     Private Sub ProgList_Popup(sender As Object, e As EventArgs) Handles _cm.Popup
         _cm.MenuItems.Clear()
-        _cm.MenuItems.Add(TextResources.aug(-352496972), Sub() AppHost.ecu().efp().Download(False))
+        _cm.MenuItems.Add(TextResources.aug(-352496972), Sub() AppHost.Current().MainForm().Download(False))
         ' Download is the default item when IsAutoUpdate is off and home is the default when it is
         ' on, so exactly one item is shown as default.
         _cm.MenuItems(0).DefaultItem = Not AppConfig.IsAutoUpdate
         If AppConfig.DownloadPreference <> 0 Then
-            _cm.MenuItems.Add(TextResources.aug(-352497005), Sub() AppHost.ecu().efp().Download(True))
+            _cm.MenuItems.Add(TextResources.aug(-352497005), Sub() AppHost.Current().MainForm().Download(True))
         End If
         _cm.MenuItems.Add(TextResources.aug(-352551626))
 
@@ -91,7 +91,7 @@ Inherits ListViewBase
                              ' Skips the next key-up click, so the key that chose this item does
                              ' not also open the row.
                              _cKeyEnabled = False
-                             AppHost.ecu().efp().GetStatusProvider().bmw()
+                             AppHost.Current().MainForm().GetStatusProvider().bmw()
                          End Sub)
 
         '   Copy the link
@@ -175,7 +175,7 @@ Inherits ListViewBase
         End If
         _cKeyEnabled = True
 
-        AppHost.ecu().efp().GetStatusProvider().bmi = False
+        AppHost.Current().MainForm().GetStatusProvider().bmi = False
     End Sub
 
     Protected Overrides Sub Dispose(disposing As Boolean)

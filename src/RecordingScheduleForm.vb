@@ -59,7 +59,7 @@ Friend NotInheritable Class RecordingScheduleForm
 
         InitializeComponent()
 
-        Icon = AppHost.ecu().efp().Icon
+        Icon = AppHost.Current().MainForm().Icon
         Text = StringTable.aug(-352500185) & programName
 
         ' a given begin date means a scheduled record

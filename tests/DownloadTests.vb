@@ -199,7 +199,7 @@ Public Class DownloadTests
             Functions.WriteIniValue(StringTable.GetString(-352486568), CStr(i), players(i), AppConfig.SettingsFilePath)
         Next
         ' The menu reaches the window through its default instance.
-        Using server As New LocalServer(), window As Main = AppHost.ecu().efp()
+        Using server As New LocalServer(), window As Main = AppHost.Current().MainForm()
             server.Add("media.m3u8", "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 3).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf)
             For i As Integer = 0 To 2
                 server.Files("s" & (i + 1) & ".ts") = plain(i)
