@@ -44,14 +44,6 @@ Public Class DownloadWorker
         If _newest Is Me AndAlso _busyStatus IsNot Nothing Then _busyStatus.SetBusy(False)
     End Sub
 
-    Public Function bkr() As UInteger
-        Return ChannelId
-    End Function
-
-    Public Sub bks(value As UInteger)
-        ChannelId = value
-    End Sub
-
     Friend Sub SetChannel(value As AppData.Channel)
         ChannelId = CUInt(value)
     End Sub
@@ -64,10 +56,6 @@ Public Class DownloadWorker
         ChannelId = value
     End Sub
 
-    Public Sub bkw(value As UInteger)
-        SubIndex = value
-    End Sub
-
     Public Function GetStartPage() As UInteger
         Return SubIndex
     End Function
@@ -75,30 +63,6 @@ Public Class DownloadWorker
     Public Sub SetStartPage(value As UInteger)
         SubIndex = value
     End Sub
-
-    Public Function bkt() As String
-        Return BaseUrl
-    End Function
-
-    Public Function blf() As UInteger
-        Return ItemCount
-    End Function
-
-    Public Sub blg(value As UInteger)
-        ItemCount = value
-    End Sub
-
-    Public Function bkz() As UInteger
-        Return CompletedCount
-    End Function
-
-    Public Sub bla(value As UInteger)
-        CompletedCount = value
-    End Sub
-
-    Public Function bkx() As ManualResetEvent
-        Return BatchDone
-    End Function
 
     Public Function ResumeEvent() As ManualResetEvent
         Return BatchDone

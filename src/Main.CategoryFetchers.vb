@@ -18,9 +18,9 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowNamePairs(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        ' Only a worker whose bkr() still equals SelectedChannelIndex may touch the drop-down.
+        ' Only a worker whose GetChannelNumber() still equals SelectedChannelIndex may touch the drop-down.
         ' Otherwise the rows stay in AppData but the current list is left as it is.
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             ' DeviceNotes grows in step with DeviceTags, so its count tells whether there are tags
             ' to show.
@@ -72,7 +72,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowNameValues(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.PortNames.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.HostNames.ToArray())
@@ -131,7 +131,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowTripleEntries(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.RouteTriples.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.RouteTriples.Select(Function(t) t.Item1).ToArray())
@@ -175,7 +175,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowHtmlLinks(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.RoutePaths.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.RouteHosts.ToArray())
@@ -214,7 +214,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowJsonTokens(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.RegionList.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.LanguageList.ToArray())
@@ -250,7 +250,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowDeserializedTokens(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.ProxyCookies.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.ProxyHeaders.ToArray())
@@ -288,7 +288,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowRegexMatches(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.ProxyAllowList.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.ProxyBypassList.ToArray())
@@ -338,7 +338,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowArrayItems(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.ProgramIdList.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.ChannelIdList.ToArray())
@@ -383,7 +383,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowArrayEntries(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.CookieValues.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.CookieNames.ToArray())
@@ -429,7 +429,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowSortedLinkTuples(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.LocalizedPairs.Count > 0 Then
                 ' Sorting reorders AppData.LocalizedPairs itself before the fill, so selector
@@ -468,7 +468,7 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowAbsoluteLinkTuples(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.FallbackPairs.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.FallbackPairs.Select(Function(p) p.Item1).ToArray())

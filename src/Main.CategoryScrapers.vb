@@ -29,10 +29,10 @@ Partial Public Class Main
         AppData.FavoriteIds.Add(CStr(e.UserState))
     End Sub
     Private Sub ShowDatabaseEntries(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        ' The list is refilled only while AppData.SelectedChannelIndex still equals sender.bkr().
+        ' The list is refilled only while AppData.SelectedChannelIndex still equals sender.GetChannelNumber().
         ' Otherwise the results are dropped and the selector is left alone, so a worker that
         ' finishes late cannot overwrite the list of a newer selection.
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.FavoriteIds.Count > 0 Then
                 ' This header is inserted into AppData.FavoriteIds itself, not just into the
@@ -63,7 +63,7 @@ Partial Public Class Main
         AppData.FavoriteIds.Add(CStr(e.UserState))
     End Sub
     Private Sub ShowDatabaseTitles(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.FavoriteIds.Count > 0 Then
                 AppData.FavoriteIds.Insert(0, StringTable.aug(-352526690))
@@ -91,7 +91,7 @@ Partial Public Class Main
         AppData.FavoriteIds.Add(CStr(e.UserState))
     End Sub
     Private Sub ShowDatabaseUrls(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.FavoriteIds.Count > 0 Then
                 AppData.FavoriteIds.Insert(0, StringTable.aug(-352526690))
@@ -123,7 +123,7 @@ Partial Public Class Main
         End If
     End Sub
     Private Sub ShowCanalPlusItems(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             ' Item 0 is the placeholder when nothing was found, which is why SelectedIndex is set
             ' to 0 in both branches.
@@ -173,7 +173,7 @@ Partial Public Class Main
         AppData.StreamPairs.Add(collimg)
     End Sub
     Private Sub ShowTitledLinks(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.StreamPairs.Count > 0 Then
                 ' Tuple sorts by Item1, then by Item2. Sorting StreamPairs itself, rather than a
@@ -234,7 +234,7 @@ Partial Public Class Main
         AppData.CredentialPairs.Add(collimg)
     End Sub
     Private Sub ShowLinkedTitles(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.CredentialPairs.Count > 0 Then
                 AppData.CredentialPairs.Sort()
@@ -280,7 +280,7 @@ Partial Public Class Main
         AppData.QueuedIds.Add(id)
     End Sub
     Private Sub ShowNodeEntries(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.SeenIds.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.SeenIds.ToArray)
@@ -323,7 +323,7 @@ Partial Public Class Main
 
     End Sub
     Private Sub ShowMatchedEntries(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             ' The count is taken from IncludedIds while ExcludedIds is shown. AddMatchedEntry
             ' appends to both for every match, so their counts are equal.
@@ -375,7 +375,7 @@ Partial Public Class Main
 
     End Sub
     Private Sub ShowJsonPairs(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.RetryIds.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.FailedIds.ToArray)
@@ -419,7 +419,7 @@ Partial Public Class Main
         AppData.ExpiredIds.Add(img(1))
     End Sub
     Private Sub ShowJsonPairsAlt(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             If AppData.SkippedIds.Count > 0 Then
                 GetChannelSelector().Items.AddRange(AppData.ExpiredIds.ToArray)
@@ -454,7 +454,7 @@ Partial Public Class Main
 
     End Sub
     Private Sub ShowMatchedTitles(sender As Object, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = DirectCast(sender, DownloadWorker).bkr() Then
+        If AppData.SelectedChannelIndex = DirectCast(sender, DownloadWorker).GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             GetChannelSelector().Items.AddRange(AppData.AcceptHeaders.ToArray)
             GetChannelSelector().Enabled = True
@@ -474,7 +474,7 @@ Partial Public Class Main
         AppData.UnsignedIds.Add(UInteger.Parse(collimg.Groups(1).Value))
     End Sub
     Private Sub ShowSimpleMatches(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
             ' HistoryIds and BookmarkIds are filled together, so checking one count covers the
             ' shown list.

@@ -25,7 +25,7 @@ Partial Public Class Main
         ' A new worker per click, so each run gets its own handlers and nothing is wired
         ' twice.
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         ' Handlers are attached before RunWorkerAsync so no progress or completion event is
         ' raised with no handler attached.
         AddHandler worker.DoWork, AddressOf FetchArrayItems
@@ -55,7 +55,7 @@ Partial Public Class Main
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf LoadDatabaseEntries
         AddHandler worker.ProgressChanged, AddressOf AddDatabaseEntry
         AddHandler worker.RunWorkerCompleted, AddressOf ShowDatabaseEntries
@@ -71,7 +71,7 @@ Partial Public Class Main
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf LoadDatabaseTitles
         AddHandler worker.ProgressChanged, AddressOf AddDatabaseTitle
         AddHandler worker.RunWorkerCompleted, AddressOf ShowDatabaseTitles
@@ -90,7 +90,7 @@ Partial Public Class Main
         GetStatusProvider().bmw(True)
         AppData.StreamPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf ScrapeTitledLinks
         AddHandler worker.ProgressChanged, AddressOf AddTitledLink
         AddHandler worker.RunWorkerCompleted, AddressOf ShowTitledLinks
@@ -102,7 +102,7 @@ Partial Public Class Main
         GetStatusProvider().bmw(True)
         AppData.CredentialPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf ScrapeLinkedTitles
         AddHandler worker.ProgressChanged, AddressOf AddLinkedTitle
         AddHandler worker.RunWorkerCompleted, AddressOf ShowLinkedTitles
@@ -119,7 +119,7 @@ Partial Public Class Main
         ' The partner of the seeded label is String.Empty here, not Nothing.
         AppData.QueuedIds.Add(String.Empty)
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf ScrapeNonZeroNodes
         AddHandler worker.ProgressChanged, AddressOf AddNodeEntry
         AddHandler worker.RunWorkerCompleted, AddressOf ShowNodeEntries
@@ -141,7 +141,7 @@ Partial Public Class Main
         AppData.FailedIds.Clear()
         AppData.RetryIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchJsonPairs
         AddHandler worker.ProgressChanged, AddressOf AddJsonPair
         AddHandler worker.RunWorkerCompleted, AddressOf ShowJsonPairs
@@ -157,7 +157,7 @@ Partial Public Class Main
         AppData.ExpiredIds.Clear()
         AppData.SkippedIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchJsonPairsAlt
         AddHandler worker.ProgressChanged, AddressOf AddJsonPairAlt
         AddHandler worker.RunWorkerCompleted, AddressOf ShowJsonPairsAlt
@@ -185,7 +185,7 @@ Partial Public Class Main
         AppData.CookieNames.Add(StringTable.aug(-352551658))
         AppData.CookieValues.Add(Nothing)
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchArrayEntries
         AddHandler worker.ProgressChanged, AddressOf CollectArrayEntries
         AddHandler worker.RunWorkerCompleted, AddressOf ShowArrayEntries
@@ -215,7 +215,7 @@ Partial Public Class Main
         AppData.FavoriteIds.Clear()
         AppData.HiddenIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf LoadDatabaseUrls
         AddHandler worker.ProgressChanged, AddressOf AddDatabaseUrl
         AddHandler worker.RunWorkerCompleted, AddressOf ShowDatabaseUrls
@@ -231,7 +231,7 @@ Partial Public Class Main
         AppData.LanguageList.Clear()
         AppData.RegionList.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchJsonTokens
         AddHandler worker.ProgressChanged, AddressOf CollectJsonTokens
         AddHandler worker.RunWorkerCompleted, AddressOf ShowJsonTokens
@@ -273,7 +273,7 @@ Partial Public Class Main
         GetStatusProvider().bmw(True)
         AppData.LocalizedPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchLinkTuples
         AddHandler worker.ProgressChanged, AddressOf CollectLinkTuples
         AddHandler worker.RunWorkerCompleted, AddressOf ShowSortedLinkTuples
@@ -285,7 +285,7 @@ Partial Public Class Main
         GetStatusProvider().bmw(True)
         AppData.FallbackPairs.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchAbsoluteLinkTuples
         AddHandler worker.ProgressChanged, AddressOf CollectAbsoluteLinkTuples
         AddHandler worker.RunWorkerCompleted, AddressOf ShowAbsoluteLinkTuples
@@ -303,7 +303,7 @@ Partial Public Class Main
         AppData.IncludedIds.Clear()
         AppData.NumericIds.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf MatchPageEntries
         AddHandler worker.ProgressChanged, AddressOf AddMatchedEntry
         AddHandler worker.RunWorkerCompleted, AddressOf ShowMatchedEntries
@@ -330,7 +330,7 @@ Partial Public Class Main
         AppData.DeviceTags.Clear()
         AppData.DeviceNotes.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchSectionLinks
         AddHandler worker.ProgressChanged, AddressOf CollectNamePairs
         AddHandler worker.RunWorkerCompleted, AddressOf ShowNamePairs
@@ -367,7 +367,7 @@ Partial Public Class Main
         AppData.HostNames.Clear()
         AppData.PortNames.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchNameValuePairs
         AddHandler worker.ProgressChanged, AddressOf CollectNameValues
         AddHandler worker.RunWorkerCompleted, AddressOf ShowNameValues
@@ -382,7 +382,7 @@ Partial Public Class Main
         GetStatusProvider().bmw(True)
         AppData.RouteTriples.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchTripleEntries
         AddHandler worker.ProgressChanged, AddressOf CollectTripleEntries
         AddHandler worker.RunWorkerCompleted, AddressOf ShowTripleEntries
@@ -398,7 +398,7 @@ Partial Public Class Main
         AppData.RouteHosts.Clear()
         AppData.RoutePaths.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchHtmlLinks
         AddHandler worker.ProgressChanged, AddressOf CollectHtmlLinks
         AddHandler worker.RunWorkerCompleted, AddressOf ShowHtmlLinks
@@ -414,7 +414,7 @@ Partial Public Class Main
         AppData.ProxyHeaders.Clear()
         AppData.ProxyCookies.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchDeserializedTokens
         AddHandler worker.ProgressChanged, AddressOf CollectDeserializedTokens
         AddHandler worker.RunWorkerCompleted, AddressOf ShowDeserializedTokens
@@ -430,7 +430,7 @@ Partial Public Class Main
         AppData.ProxyBypassList.Clear()
         AppData.ProxyAllowList.Clear()
         Dim worker As New DownloadWorker With {.WorkerReportsProgress = True}
-        worker.bks(DirectCast(sender, ChannelButton).buq())
+        worker.SetChannelNumber(DirectCast(sender, ChannelButton).buq())
         AddHandler worker.DoWork, AddressOf FetchRegexMatches
         AddHandler worker.ProgressChanged, AddressOf CollectRegexMatches
         AddHandler worker.RunWorkerCompleted, AddressOf ShowRegexMatches
@@ -492,9 +492,9 @@ Partial Public Class Main
     ''' Fills the selector from ChannelPairs once the fetch ends.
     ''' </summary>
     Private Sub ShowSortedChannels(e As DownloadWorker, args As RunWorkerCompletedEventArgs)
-        ' Runs only while AppData.SelectedChannelIndex still equals CLng(e.bkr()); otherwise
+        ' Runs only while AppData.SelectedChannelIndex still equals CLng(e.GetChannelNumber()); otherwise
         ' the selector is left untouched and ChannelPairs keeps what was collected.
-        If AppData.SelectedChannelIndex = CLng(e.bkr()) Then
+        If AppData.SelectedChannelIndex = CLng(e.GetChannelNumber()) Then
             GetChannelSelector().Items.Clear()
             If AppData.ChannelPairs.Count > 0 Then
                 ' Pairs whose id equals the matched string move to the front. OrderBy is
@@ -556,7 +556,7 @@ Partial Public Class Main
     ''' Fills the selector from FavoriteIds under the same index check as the channel list.
     ''' </summary>
     Private Sub ShowCachedItems(e As DownloadWorker, args As RunWorkerCompletedEventArgs)
-        If AppData.SelectedChannelIndex = CLng(e.bkr()) Then
+        If AppData.SelectedChannelIndex = CLng(e.GetChannelNumber()) Then
             GetChannelSelector().Items.Clear()
             If AppData.FavoriteIds.Count > 0 Then
                 ' A leading entry is inserted only when there are real values, so selector

@@ -38,9 +38,9 @@ Partial Public Class Main
     End Sub
 
     Private Sub OnDiscoveryCompleted(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        ' The picker is filled only while SelectedChannelIndex still equals this worker's bkr().
+        ' The picker is filled only while SelectedChannelIndex still equals this worker's GetChannelNumber().
         ' Otherwise the result is dropped.
-        If AppData.SelectedChannelIndex = sender.bkr() Then
+        If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
 
             If AppData.PendingHeaderPairs.Count > 0 Then
@@ -63,7 +63,7 @@ Partial Public Class Main
             ' On the first search _downloadWorker is Nothing, and the exception is swallowed by
             ' the Catch below.
             _downloadWorker.CancelAsync()
-            _downloadWorker.bkx().Set()
+            _downloadWorker.BatchDone.Set()
         Catch generatedExceptionName As Exception
             ' cancel "exceptions"
         End Try
@@ -84,9 +84,9 @@ Partial Public Class Main
         GetProgramsList().Focus()
 
         Dim asme As New DownloadWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
-        asme.bks(CUInt(AppData.SelectedChannelIndex))
+        asme.SetChannelNumber(CUInt(AppData.SelectedChannelIndex))
         ' The sender must be a ComboBox, or DirectCast throws.
-        asme.bkw(CUInt(DirectCast(sender, ComboBox).SelectedIndex))
+        asme.SetStartPage(CUInt(DirectCast(sender, ComboBox).SelectedIndex))
 
         AddHandler asme.DoWork, Sub(s As Object, args As DoWorkEventArgs) ProcessRequest(DirectCast(s, DownloadWorker), args)
         AddHandler asme.ProgressChanged, Sub(s As Object, args As ProgressChangedEventArgs) HandleProgressChanged(DirectCast(s, DownloadWorker), args)
@@ -129,9 +129,9 @@ Partial Public Class Main
                          Nothing)
 
         If Not String.IsNullOrEmpty(results) Then
-            ' Requests whose bkr() is 100 are parsed as HTML, and all others through regex
+            ' Requests whose GetChannelNumber() is 100 are parsed as HTML, and all others through regex
             ' patterns.
-            If sender.GetRequest().bkr() = 100 Then
+            If sender.GetRequest().GetChannelNumber() = 100 Then
                 Dim rtbfDoc = New HtmlAgilityPack.HtmlDocument()
                 rtbfDoc.LoadHtml(results)
 
@@ -167,7 +167,7 @@ Partial Public Class Main
 
                         sender.GetEntries().Add(tbl)
                         With sender.GetRequest()
-                            .blg(.blf() + 1UI)
+                            .ItemCount += 1UI
                         End With
                         mt += 1UI
                     Next
@@ -188,7 +188,7 @@ Partial Public Class Main
 
                     ' Rank orders by day, then by position. For example, day 3 and match 5 give
                     ' 305. Ranks stay distinct only while a page yields fewer than 100 matches.
-                    Dim tbl = New ChannelListItem With {.Rank2 = CUInt((day * 100) + mt), .Length2 = sender.GetRequest().bkr()}
+                    Dim tbl = New ChannelListItem With {.Rank2 = CUInt((day * 100) + mt), .Length2 = sender.GetRequest().GetChannelNumber()}
 
                     If Not String.IsNullOrEmpty(mat.Groups("Info1").Value.Trim()) Then
                         tbl.Source2 = WebUtility.HtmlDecode(mat.Groups("Info1").Value.Trim())
@@ -212,7 +212,7 @@ Partial Public Class Main
                     tbl.Identifier2 = mat.Groups("URL").Value
 
                     If Not mat.Groups("URL").Value.ToLower().StartsWith("http") Then
-                        tbl.Identifier2 = sender.GetRequest().bkt() + tbl.Identifier2
+                        tbl.Identifier2 = sender.GetRequest().BaseUrl + tbl.Identifier2
                     End If
 
                     tbl.Name = tbl.Identifier2
@@ -255,7 +255,7 @@ Partial Public Class Main
 
                     sender.GetEntries().Add(tbl)
                     With sender.GetRequest()
-                        .blg(.blf() + 1UI)
+                        .ItemCount += 1UI
                     End With
                     mt += 1UI
                 Next
@@ -272,11 +272,11 @@ Partial Public Class Main
 
     Private Sub OnSearchCompleted(sender As MessageReader, e As RunWorkerCompletedEventArgs)
         ' Every page counts as finished here, whatever it gave, and one at a time: pages end on
-        ' several threads. Once the count reaches _retryDelay, the bkx() handle is signalled.
+        ' several threads. Once the count reaches _retryDelay, the BatchDone handle is signalled.
         SyncLock sender.GetRequest()
-            sender.GetRequest().bla(sender.GetRequest().bkz() + 1UI)
-            If sender.GetRequest().bkz() = _retryDelay Then
-                sender.GetRequest().bkx().Set()
+            sender.GetRequest().CompletedCount += 1UI
+            If sender.GetRequest().CompletedCount = _retryDelay Then
+                sender.GetRequest().BatchDone.Set()
             End If
         End SyncLock
     End Sub

@@ -17,8 +17,8 @@ Public Class ListingFaultTests
         Using window As New Main()
             Dim process As MethodInfo = GetType(Main).GetMethod("ProcessRequest", BindingFlags.Instance Or BindingFlags.NonPublic)
             Dim worker As New DownloadWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
-            worker.bks(channel)
-            worker.bkw(subIndex)
+            worker.SetChannelNumber(channel)
+            worker.SetStartPage(subIndex)
             Dim ended As Boolean
             AddHandler worker.DoWork, Sub(s, args) process.Invoke(window, New Object() {s, args})
             AddHandler worker.RunWorkerCompleted, Sub(s, args) ended = True
