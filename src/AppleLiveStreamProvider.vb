@@ -59,7 +59,7 @@ Public NotInheritable Class AppleLiveStreamProvider
             End If
 
             Dim stream As New StreamProviderSelector.FoundFileCommandLine(streamUrl, title, StringTable.aug(-352578159), DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming, Address.ToString(), AddressHelper.ResolveAddress(StringTable.aug(-352579862)), False, Nothing, Nothing)
-            stream.dtc(True)
+            stream.SetSelected(True)
             results.Add(stream)
             Return results
         Catch ex As Exception

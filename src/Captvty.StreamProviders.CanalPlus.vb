@@ -329,7 +329,7 @@ Public NotInheritable Class JsonCdnStreamProvider
         streamUrl &= token
 
         Dim item As New Captvty.StreamProviderSelector.FoundFileCommandLine(streamUrl, title, StringTable.aug(-352578159), Captvty.DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming, Nothing, Nothing, False, Nothing, Nothing)
-        item.dtc(True)
+        item.SetSelected(True)
         found.Add(item)
         Return found
     End Function

@@ -16,7 +16,7 @@ Public NotInheritable Class DownloadPanel
     ''' </summary>
     Public Sub AddFoundFileRow(ByVal commandLine As Captvty.StreamProviderSelector.FoundFileCommandLine)
         Dim nameBox As New TextBox With {
-            .Text = commandLine.dtd(),
+            .Text = commandLine.GetName(),
             .Dock = DockStyle.Top,
             .Margin = New Padding(0, 3, 3, 3)
         }
@@ -25,15 +25,15 @@ Public NotInheritable Class DownloadPanel
             .Dock = DockStyle.Left,
             .Margin = New Padding(0, 0, 50, 0),
             .TextAlign = ContentAlignment.MiddleLeft,
-            .Text = StringTable.aug(-352567290) & commandLine.dte()
+            .Text = StringTable.aug(-352567290) & commandLine.GetExtension()
         }
         Dim downloadButton As New Button With {
             .AutoSize = True,
             .Text = StringTable.aug(-352567282)
         }
         downloadButton.Tag = commandLine
-        If commandLine.elf() = Captvty.DownloadListViewItem.DownloaderKind.External AndAlso commandLine.ele() IsNot Nothing Then
-            With DirectCast(downloadButton.Tag, Captvty.StreamProviderSelector.FoundFileCommandLine).ele()
+        If commandLine.GetKind() = Captvty.DownloadListViewItem.DownloaderKind.External AndAlso commandLine.GetStartInfo() IsNot Nothing Then
+            With DirectCast(downloadButton.Tag, Captvty.StreamProviderSelector.FoundFileCommandLine).GetStartInfo()
                 .CreateNoWindow = True
                 .ErrorDialog = False
                 ' Standard error can be redirected only with UseShellExecute off; StartDownload
@@ -78,7 +78,7 @@ Public NotInheritable Class DownloadPanel
         Dim commandLine As Captvty.StreamProviderSelector.FoundFileCommandLine = CType(button.Tag, Captvty.StreamProviderSelector.FoundFileCommandLine)
         Dim dumper As DumpProcess
 
-        If commandLine.elf() = Captvty.DownloadListViewItem.DownloaderKind.External Then
+        If commandLine.GetKind() = Captvty.DownloadListViewItem.DownloaderKind.External Then
             dumper = New DumpProcess()
             AddHandler dumper.ErrorDataReceived, AddressOf CType(FindForm(), Captvty.Main).externalDumpExeErrorOutputHandler
             AddHandler dumper.Exited, AddressOf CType(FindForm(), Captvty.Main).externalDumpExeExitHandler
@@ -86,7 +86,7 @@ Public NotInheritable Class DownloadPanel
                 .acb(0UI)
                 .acd(safeName)
                 .acn(IO.Path.Combine(AppConfig.AppVersion, StringTable.aug(-352566793), Captvty.Functions.cgs(fileName)))
-                .StartInfo = commandLine.ele()
+                .StartInfo = commandLine.GetStartInfo()
                 .StartInfo.WorkingDirectory = IO.Path.Combine(AppConfig.AppVersion, StringTable.aug(-352566793))
                 ' Only the arguments before the separator are kept; without a separator the whole
                 ' string remains.
@@ -117,11 +117,11 @@ Public NotInheritable Class DownloadPanel
         item.Text = safeName
         item.SubItems.AddRange(New String() {item.GetExtension().ToUpper(), StringTable.aug(-352567225), String.Empty, String.Empty, String.Empty, String.Empty})
         AppHost.Current().MainForm().downloadsListView.Items.Add(item)
-        Select Case commandLine.elf()
+        Select Case commandLine.GetKind()
             Case Captvty.DownloadListViewItem.DownloaderKind.AdobeHTTPDynamicStreaming
-                item.StartAdobeDownload(New Captvty.Downloaders.AdobeHTTPDynamicStreaming(commandLine.dtc(), item.GetFileName(), commandLine.elh(), commandLine.elk(), commandLine.dti()), commandLine.dtf())
+                item.StartAdobeDownload(New Captvty.Downloaders.AdobeHTTPDynamicStreaming(commandLine.GetUrl(), item.GetFileName(), commandLine.GetAddress(), commandLine.elk(), commandLine.GetManifestArgument()), commandLine.GetPageUrl())
             Case Captvty.DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming
-                item.StartAppleDownload(New Captvty.Downloaders.AppleHTTPLiveStreaming(commandLine.dtc(), item.GetFileName(), commandLine.elh(), commandLine.eli()), commandLine.dtf())
+                item.StartAppleDownload(New Captvty.Downloaders.AppleHTTPLiveStreaming(commandLine.GetUrl(), item.GetFileName(), commandLine.GetAddress(), commandLine.GetCookies()), commandLine.GetPageUrl())
         End Select
     End Sub
 End Class

@@ -274,8 +274,8 @@ Partial Public Class Main
         If Not Uri.TryCreate(address, UriKind.Absolute, pageUri) Then Return
         Dim sources As New List(Of ImageSource)
         For Each found As StreamProviderSelector.FoundFileCommandLine In StreamProviderSelector.FindStreams(pageUri)
-            Dim tool As String = If(found.elf() = DownloadListViewItem.DownloaderKind.External AndAlso found.ele() IsNot Nothing, found.ele().FileName, AppConfig.StoreFolderPath3)
-            sources.Add(New ImageSource With {.Name = found.dtd(), .Description = found.dte(), .Path = found.dtc(), .Source = tool})
+            Dim tool As String = If(found.GetKind() = DownloadListViewItem.DownloaderKind.External AndAlso found.GetStartInfo() IsNot Nothing, found.GetStartInfo().FileName, AppConfig.StoreFolderPath3)
+            sources.Add(New ImageSource With {.Name = found.GetName(), .Description = found.GetExtension(), .Path = found.GetUrl(), .Source = tool})
         Next
         If sources.Count = 0 Then Return
         Dim chosen As String = sources(0).Path

@@ -12,7 +12,7 @@ Public NotInheritable Class MirrorStreamProvider
 
     ''' <summary>
     ''' Key order matters: GetPlaylist sorts its results by a key's position here. Each value is
-    ''' what dtg receives for that key. The first two keys share one value.
+    ''' what SetQuality receives for that key. The first two keys share one value.
     ''' </summary>
     Private options As New Dictionary(Of String, String) From {
         {StringTable.aug(-352514080), StringTable.aug(-352514094)},
@@ -96,8 +96,8 @@ Public NotInheritable Class MirrorStreamProvider
             ' standard output (-o -) and is piped, with an opening quote left for the appended
             ' text.
             Dim found As New Captvty.StreamProviderSelector.FoundFileCommandLine(entry.Value, studio & "_" & matches(0).Groups(1).Value, "Moeishen", New ProcessStartInfo(AppConfig.StoreFolderPath3, "-q -u """ & entry.Value.Replace("""", "%22") & """ -o - | """ & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
-            found.dtc(True)
-            found.dtg(options(entry.Key))
+            found.SetSelected(True)
+            found.SetQuality(options(entry.Key))
             FoundLinks.Add(found)
         Next
 
@@ -166,18 +166,18 @@ Public NotInheritable Class MirrorStreamProvider
 
                 sflv = New Captvty.StreamProviderSelector.FoundFileCommandLine(linkStr, IO.Path.GetFileNameWithoutExtension(linkURL), "Moeishen", New ProcessStartInfo(AppConfig.StoreFolderPath3, "-q -u """ & linkStr.Replace("""", "%22") & """ -o - | """ & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
                 ' An MP4 property name must be a key of options, or the lookup throws.
-                sflv.dtg(options(jProp.Name))
+                sflv.SetQuality(options(jProp.Name))
             End If
 
-            sflv.dtc(True)
-            ' The property name given to dtj is read back by the sort below.
-            sflv.dtj(jProp.Name)
+            sflv.SetSelected(True)
+            ' The property name given to SetSortKey is read back by the sort below.
+            sflv.SetSortKey(jProp.Name)
             FoundLinks.Add(sflv)
         Next
         If FoundLinks.Count > 1 Then
             ' Names absent from options get IndexOf -1 and sort first. OrderBy is stable, so equal
             ' ranks keep discovery order.
-            FoundLinks = FoundLinks.OrderBy(Function(elt) options.Keys.ToList.IndexOf(elt.dtj)).ToList
+            FoundLinks = FoundLinks.OrderBy(Function(elt) options.Keys.ToList.IndexOf(elt.GetSortKey())).ToList
         End If
         Return FoundLinks
     End Function

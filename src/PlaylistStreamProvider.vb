@@ -105,7 +105,7 @@ Public NotInheritable Class PlaylistStreamProvider
                                                                               StringTable.aug(-352573601),
                                                                               New ProcessStartInfo(AppConfig.StoreFolderPath3, StringTable.aug(-352566937) & streamUrl & StringTable.aug(-352505718) & ProxySettings.GetProxyDescription()),
                                                                               Nothing, Nothing, Nothing)
-                stream.dtc(True)
+                stream.SetSelected(True)
                 results.Add(stream)
             End While
         End If

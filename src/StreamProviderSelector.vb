@@ -105,62 +105,62 @@ Public Class StreamProviderSelector
             _manifestArgument = manifestArgument
         End Sub
 
-        Public Function dtc() As String
+        Public Function GetUrl() As String
             Return _url
         End Function
 
         ''' <summary>
         ''' Marks the stream as the one to pick first.
         ''' </summary>
-        Public Sub dtc(selected As Boolean)
+        Public Sub SetSelected(selected As Boolean)
             _isSelected = selected
         End Sub
 
-        Public Function dtd() As String
+        Public Function GetName() As String
             Return _name
         End Function
 
-        Public Function dte() As String
+        Public Function GetExtension() As String
             Return _extension
         End Function
 
-        Public Function dtf() As String
+        Public Function GetPageUrl() As String
             Return _pageUrl
         End Function
 
-        Public Sub dtg(quality As String)
+        Public Sub SetQuality(quality As String)
             _quality = quality
         End Sub
 
-        Public Sub dth(info As String)
+        Public Sub SetInfo(info As String)
             _info = info
         End Sub
 
-        Public Function dti() As String
+        Public Function GetManifestArgument() As String
             Return _manifestArgument
         End Function
 
-        Public Sub dtj(sortKey As String)
+        Public Sub SetSortKey(sortKey As String)
             _sortKey = sortKey
         End Sub
 
-        Public Function dtj() As String
+        Public Function GetSortKey() As String
             Return _sortKey
         End Function
 
-        Public Function ele() As ProcessStartInfo
+        Public Function GetStartInfo() As ProcessStartInfo
             Return _startInfo
         End Function
 
-        Public Function elf() As DownloadListViewItem.DownloaderKind
+        Public Function GetKind() As DownloadListViewItem.DownloaderKind
             Return _kind
         End Function
 
-        Public Function elh() As IPAddress
+        Public Function GetAddress() As IPAddress
             Return _address
         End Function
 
-        Public Function eli() As CookieContainer
+        Public Function GetCookies() As CookieContainer
             Return _cookies
         End Function
 

@@ -67,7 +67,7 @@ Public NotInheritable Class XmlStreamProvider : Inherits StreamProvider
                                                                              Nothing,
                                                                              Nothing,
                                                                              Nothing)
-            foundFile.dtc(True)
+            foundFile.SetSelected(True)
             Return New List(Of StreamProviderSelector.FoundFileCommandLine)({foundFile})
 
         Catch

@@ -111,7 +111,7 @@ Namespace StreamProviders
                             sfcl = New StreamProviderSelector.FoundFileCommandLine(link, String.Format(TextResources.aug(-352509981), default_content_type, width, Height, bitrate \ 1024), TextResources.aug(-352573601), New ProcessStartInfo(AppConfig.StoreFolderPath3, TextResources.aug(-352566937) & link & TextResources.aug(-352505718) & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
                             Dim length_formated = New Text.StringBuilder(20)
                             Functions.cgs(length, length_formated, length_formated.Capacity)
-                            sfcl.dth(String.Format(TextResources.aug(-352509990), length_formated.ToString()))
+                            sfcl.SetInfo(String.Format(TextResources.aug(-352509990), length_formated.ToString()))
                         Else
                             If link.StartsWith(TextResources.aug(-352510431)) Then Continue For
                             Dim variants = New Downloaders.AppleHTTPLiveStreaming(link, AddressHelper.ResolveAddress(TextResources.aug(-352579885))).GetVariantStreams()
@@ -121,10 +121,10 @@ Namespace StreamProviders
                             width = first.Item2.Width
                             Height = first.Item2.Height
                             sfcl = New StreamProviderSelector.FoundFileCommandLine(link, default_content_type, TextResources.aug(-352578159), DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming, Nothing, AddressHelper.ResolveAddress(TextResources.aug(-352579885)), False, Nothing, Nothing)
-                            sfcl.dth(TextResources.aug(-352510419))
+                            sfcl.SetInfo(TextResources.aug(-352510419))
                         End If
-                        sfcl.dtg(String.Format(TextResources.aug(-352510460), width, Height, Math.Round(bitrate / 1024)))
-                        sfcl.dtc(True)
+                        sfcl.SetQuality(String.Format(TextResources.aug(-352510460), width, Height, Math.Round(bitrate / 1024)))
+                        sfcl.SetSelected(True)
                         suc.Add(sfcl)
                     Next
                     Return suc
@@ -206,15 +206,15 @@ Namespace StreamProviders
                             sfcl = New StreamProviderSelector.FoundFileCommandLine(filename, filename_without_extension, TextResources.aug(-352573615), New ProcessStartInfo(AppConfig.StoreFolderPath2, Regex.Replace(filename, TextResources.aug(-352539660), TextResources.aug(-352539709))), Nothing, Nothing, Nothing)
                             If CBool(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511186))) Then
                                 If AddCookies Is Nothing Then AddCookies = Functions.cgx(TextResources.aug(-352543689))
-                                sfcl.ele().Arguments &= AddCookies
+                                sfcl.GetStartInfo().Arguments &= AddCookies
                             End If
                         End If
 
                         Dim length_formated = New Text.StringBuilder(20)
                         Functions.cgs(CLng(Stream(TextResources.aug(-352551637))), length_formated, length_formated.Capacity)
-                        sfcl.dtg(TextResources.aug(-352511224) & Stream(TextResources.aug(-352511829)) & TextResources.aug(-352565712) & Stream(TextResources.aug(-352511848)) & TextResources.aug(-352511110) & Math.Round(Stream(TextResources.aug(-352511750)) / 1024) & TextResources.aug(-352511128))
-                        sfcl.dth(TextResources.aug(-352511141) & length_formated.ToString)
-                        sfcl.dtc(True)
+                        sfcl.SetQuality(TextResources.aug(-352511224) & Stream(TextResources.aug(-352511829)) & TextResources.aug(-352565712) & Stream(TextResources.aug(-352511848)) & TextResources.aug(-352511110) & Math.Round(Stream(TextResources.aug(-352511750)) / 1024) & TextResources.aug(-352511128))
+                        sfcl.SetInfo(TextResources.aug(-352511141) & length_formated.ToString)
+                        sfcl.SetSelected(True)
                         collection.Add(sfcl)
                     Next
                 Catch

@@ -190,8 +190,8 @@ Public NotInheritable Class CanalPlus
 
                     If firstLiveStream Then
                         fcp = New StreamProviderSelector.FoundFileCommandLine(found, videoTitle, StringTable.aug(-352578159), DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming, Nothing, AddressHelper.ResolveAddress(StringTable.aug(-352579862)), True, Nothing, Nothing)
-                        fcp.dtc(True)
-                        fcp.dtg(StringTable.aug(-352578172))
+                        fcp.SetSelected(True)
+                        fcp.SetQuality(StringTable.aug(-352578172))
                         foundFiles.Add(fcp)
                     End If
                 ElseIf streamType = StringTable.aug(-352512317) Then
@@ -202,20 +202,20 @@ Public NotInheritable Class CanalPlus
 
                     If firstLiveStream Then
                         fcp = New StreamProviderSelector.FoundFileCommandLine(found & StringTable.aug(-352512311), videoTitle, StringTable.aug(-352573615), DownloadListViewItem.DownloaderKind.AdobeHTTPDynamicStreaming, Nothing, AddressHelper.ResolveAddress(StringTable.aug(-352579862)), True, Nothing, Nothing)
-                        fcp.dtc(True)
-                        fcp.dtg(StringTable.aug(-352573506))
+                        fcp.SetSelected(True)
+                        fcp.SetQuality(StringTable.aug(-352573506))
                         foundFiles.Add(fcp)
                     End If
                 ElseIf found.StartsWith(StringTable.aug(-352566594)) Then
                     fcp = New StreamProviderSelector.FoundFileCommandLine(found, Path.GetFileNameWithoutExtension(found), StringTable.aug(-352573615), New ProcessStartInfo(AppConfig.StoreFolderPath3, StringTable.aug(-352566937) & EscapeUrlForArgument(found) & StringTable.aug(-352505718) & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
-                    fcp.dtc(True)
-                    fcp.dtg(MapQualityLabel(streamType))
+                    fcp.SetSelected(True)
+                    fcp.SetQuality(MapQualityLabel(streamType))
                     foundFiles.Add(fcp)
                 ElseIf Regex.IsMatch(found, StringTable.aug(-352513736)) Then
                     Dim replaceFor As String = found.Replace(StringTable.aug(-352513670), StringTable.aug(-352513719)).Replace(StringTable.aug(-352513664), StringTable.aug(-352513581)) & StringTable.aug(-352514012)
                     fcp = New StreamProviderSelector.FoundFileCommandLine(replaceFor, Path.GetFileNameWithoutExtension(replaceFor.Split("?"c)(0)), StringTable.aug(-352573601), New ProcessStartInfo(AppConfig.StoreFolderPath3, StringTable.aug(-352566937) & EscapeUrlForArgument(replaceFor) & StringTable.aug(-352505718) & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
-                    fcp.dtc(True)
-                    fcp.dtg(MapQualityLabel(streamType))
+                    fcp.SetSelected(True)
+                    fcp.SetQuality(MapQualityLabel(streamType))
                     foundFiles.Add(fcp)
                 ElseIf found.StartsWith(StringTable.aug(-352513933)) Then
                     If Not TestStream(found) Then
@@ -231,8 +231,8 @@ Public NotInheritable Class CanalPlus
                     End If
 
                     fcp = New StreamProviderSelector.FoundFileCommandLine(found, Path.GetFileNameWithoutExtension(found), StringTable.aug(-352573615), New ProcessStartInfo(AppConfig.StoreFolderPath2, StringTable.aug(-352540127) & EscapeUrlForArgument(found) & StringTable.aug(-352566937) & extraArgument), Nothing, Nothing, Nothing)
-                    fcp.dtc(True)
-                    fcp.dtg(MapQualityLabel(streamType))
+                    fcp.SetSelected(True)
+                    fcp.SetQuality(MapQualityLabel(streamType))
                     foundFiles.Add(fcp)
                 End If
             End If

@@ -51,17 +51,17 @@ Public NotInheritable Class beINSPORT
                         Dim sBitrate As String = item.SelectSingleNode(TextResources.aug(-352566296)).ToString
 
                         Dim s1 As New StreamProviderSelector.FoundFileCommandLine(sPath, sTitle & TextResources.aug(-352583569) & Math.Floor(CInt(sBitrate) / 1000) & TextResources.aug(-352569686), TextResources.aug(-352573601), New ProcessStartInfo(AppConfig.StoreFolderPath3, TextResources.aug(-352566937) & sPath & TextResources.aug(-352505718) & ProxySettings.GetProxyDescription), Nothing, Nothing, Nothing)
-                        s1.dtc(False)
-                        s1.dtg(TextResources.aug(-352573524))
-                        s1.dth(TextResources.aug(-352509407) & (CDbl(sBitrate) / 1024).ToString(TextResources.aug(-352509423), Functions.cgn) & TextResources.aug(-352509410))
+                        s1.SetSelected(False)
+                        s1.SetQuality(TextResources.aug(-352573524))
+                        s1.SetInfo(TextResources.aug(-352509407) & (CDbl(sBitrate) / 1024).ToString(TextResources.aug(-352509423), Functions.cgn) & TextResources.aug(-352509410))
                         files.Add(s1)
                     Else
                         Dim sBitrate As String = item.SelectSingleNode(TextResources.aug(-352566296)).ToString
 
                         Dim s1 As New StreamProviderSelector.FoundFileCommandLine(sPath, sTitle & TextResources.aug(-352583569) & Math.Floor(CInt(sBitrate) / 1000) & TextResources.aug(-352569686), TextResources.aug(-352573615), New ProcessStartInfo(AppConfig.StoreFolderPath2, TextResources.aug(-352540127) & sPath & TextResources.aug(-352566937)), Nothing, Nothing, Nothing)
-                        s1.dtc(True)
-                        s1.dtg(TextResources.aug(-352573506))
-                        s1.dth(TextResources.aug(-352509407) & (CDbl(sBitrate) / 1024).ToString(TextResources.aug(-352509423), Functions.cgn) & TextResources.aug(-352509410))
+                        s1.SetSelected(True)
+                        s1.SetQuality(TextResources.aug(-352573506))
+                        s1.SetInfo(TextResources.aug(-352509407) & (CDbl(sBitrate) / 1024).ToString(TextResources.aug(-352509423), Functions.cgn) & TextResources.aug(-352509410))
                         files.Add(s1)
                     End If
                 Next
