@@ -45,7 +45,7 @@ Public Class ListViewBase
         ' applied.
         MyBase.CreateHandle()
         If Environment.OSVersion.Platform = PlatformID.Win32NT Then SetWindowTheme(Handle, x.hh(-1155957014), Nothing)
-        k.ch(Me)
+        DoubleBuffering.Enable(Me)
     End Sub
 
 End Class
