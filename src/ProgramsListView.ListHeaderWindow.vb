@@ -7,14 +7,14 @@ Partial Public NotInheritable Class ProgramsListView
         ''' <summary>
         ''' Keeps the header's height as its window reports it.
         ''' </summary>
-        Private Sub dkn(width As Integer, height As Integer)
+        Private Sub SetHeaderSize(width As Integer, height As Integer)
             _headerHeight = height
         End Sub
 
         ''' <summary>
         ''' The height of the header, where the list's own area starts.
         ''' </summary>
-        Public Function dko() As Integer
+        Public Function GetHeaderHeight() As Integer
             Return _headerHeight
         End Function
     End Class

@@ -382,8 +382,8 @@ Inherits ListViewBase
             '   Pre Paint
             Case 1
                 Using g As Graphics = Graphics.FromHdc(item.bgq.bfh)
-                    ' The top of the hint is the value from dko() plus one font height.
-                    Dim rec As Rectangle = Rectangle.FromLTRB(ClientRectangle.Left, _headerWindow.dko() + FontHeight, ClientRectangle.Right, ClientRectangle.Bottom)
+                    ' The top of the hint is the value from GetHeaderHeight() plus one font height.
+                    Dim rec As Rectangle = Rectangle.FromLTRB(ClientRectangle.Left, _headerWindow.GetHeaderHeight() + FontHeight, ClientRectangle.Right, ClientRectangle.Bottom)
 
                     If AppData.SelectedChannelIndex = -1 Then
                         TextRenderer.DrawText(g,
@@ -441,15 +441,15 @@ Inherits ListViewBase
                     Dim width As UShort = CUShort(m.LParam.ToInt32() And &HFFFF)
                     Dim height As UShort = CUShort((m.LParam.ToInt32() >> 16) And &HFFFF)
 
-                    Me.dkn(CInt(width), CInt(height))
+                    Me.SetHeaderSize(CInt(width), CInt(height))
                 '   WM_PAINT
                 Case &HF
                     Dim updateRect As NativeMessages.id = Nothing
-                    ' dkn runs only when there is a non-empty area to update.
+                    ' SetHeaderSize runs only when there is a non-empty area to update.
                     If NativeMessages.awu(m.HWnd, updateRect, False) <> 0 Then
                         Dim r = Rectangle.FromLTRB(updateRect.bef, updateRect.beg, updateRect.beh, updateRect.bei)
 
-                        Me.dkn(r.Width, r.Height)
+                        Me.SetHeaderSize(r.Width, r.Height)
                     End If
             End Select
 
