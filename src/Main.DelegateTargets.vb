@@ -13,14 +13,14 @@ Partial Public Class Main
     ''' <summary>
     ''' Puts a programme in the place of the row at index.
     ''' </summary>
-    Private Sub cug(index As Integer, item As ChannelListItem)
+    Private Sub ReplaceRow(index As Integer, item As ChannelListItem)
         programsListView.Items(index) = item
     End Sub
 
     ''' <summary>
     ''' Ends a request on a programme's row, with a message when there is one.
     ''' </summary>
-    Private Sub cug(item As ChannelListItem, message As String)
+    Private Sub EndRequest(item As ChannelListItem, message As String)
         UseWaitCursor = False
         If item IsNot Nothing Then item.ForeColor = programsListView.ForeColor
         If message IsNot Nothing Then ShowMessage(message, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -31,7 +31,7 @@ Partial Public Class Main
     ''' already has this output file. The process id is kept as the row's total bytes, where the
     ''' list looks for it to stop the program.
     ''' </summary>
-    Private Sub cug(channel As UInt32, title As String, pid As Integer, file As String, state As DownloadListViewItem.DownloadState, item As ChannelListItem)
+    Private Sub AddOrAttachDownload(channel As UInt32, title As String, pid As Integer, file As String, state As DownloadListViewItem.DownloadState, item As ChannelListItem)
         Dim row As DownloadListViewItem = FindDownload(file)
         If row Is Nothing Then
             row = New DownloadListViewItem()
@@ -49,7 +49,7 @@ Partial Public Class Main
         row.SubItems(2).Text = state.ToString()
     End Sub
 
-    Private Sub cug(id As Long, info As DownloadListViewItem.StreamInfo)
+    Private Sub SetDownloadStreamInfo(id As Long, info As DownloadListViewItem.StreamInfo)
         Dim row As DownloadListViewItem = FindProcessDownload(id)
         If row IsNot Nothing Then row.SetStreamInfo(info)
     End Sub
@@ -57,7 +57,7 @@ Partial Public Class Main
     ''' <summary>
     ''' The state of the download of this file, or -1 when the list has none.
     ''' </summary>
-    Private Function cug(file As String) As Short
+    Private Function GetDownloadState(file As String) As Short
         Dim row As DownloadListViewItem = FindDownload(file)
         Return If(row Is Nothing, -1S, CShort(row.GetState()))
     End Function
@@ -65,7 +65,7 @@ Partial Public Class Main
     ''' <summary>
     ''' The program of a download ended.
     ''' </summary>
-    Private Sub cug(id As Long)
+    Private Sub EndProcessDownload(id As Long)
         Dim row As DownloadListViewItem = FindProcessDownload(id)
         If row IsNot Nothing Then
             row.SetState(DownloadListViewItem.DownloadState.Terminated)
@@ -73,20 +73,20 @@ Partial Public Class Main
         End If
     End Sub
 
-    Private Sub cug(item As DownloadListViewItem)
+    Private Sub RemoveDownload(item As DownloadListViewItem)
         downloadsListView.Items.Remove(item)
     End Sub
 
     ''' <summary>
     ''' The selection of the programme list changed: its summary is shown.
     ''' </summary>
-    Private Sub cui()
+    Private Sub ShowSelectedSummary()
         If programsListView.SelectedItems.Count > 0 Then
             summaryTab.LoadItem(DirectCast(programsListView.SelectedItems(0), ChannelListItem), categories.SelectedIndex, False)
         End If
     End Sub
 
-    Private Sub cug(id As Long, value As Integer)
+    Private Sub SetDownloadProgress(id As Long, value As Integer)
         Dim row As DownloadListViewItem = FindProcessDownload(id)
         If row IsNot Nothing Then row.SubItems(2).Text = CStr(value) & "%"
     End Sub
@@ -94,7 +94,7 @@ Partial Public Class Main
     ''' <summary>
     ''' The on-screen caption of a programme being watched.
     ''' </summary>
-    Private Function cug(title As String, text As String, process As DumpProcess) As Form
+    Private Function NewCaption(title As String, text As String, process As DumpProcess) As Form
         Return New CaptionForm(text, title, process)
     End Function
 
@@ -105,7 +105,7 @@ Partial Public Class Main
     ''' <summary>
     ''' Moves the sort marker from one column of the programme list to another.
     ''' </summary>
-    Private Sub cug(oldColumn As Integer, newColumn As Integer)
+    Private Sub MoveSortMarker(oldColumn As Integer, newColumn As Integer)
         If oldColumn >= 0 AndAlso oldColumn < programsListView.Columns.Count Then
             programsListView.Columns(oldColumn).Text = programsListView.Columns(oldColumn).Text.TrimEnd(" "c, ChrW(&H25B2), ChrW(&H25BC))
         End If
@@ -113,10 +113,6 @@ Partial Public Class Main
             programsListView.Columns(newColumn).Text &= " " & If(programsListView.Sorting = SortOrder.Ascending, ChrW(&H25B2), ChrW(&H25BC))
         End If
     End Sub
-
-    Private Function cug(name As String, value As Date, sources As List(Of ImageSource), item As ChannelListItem, flag As Boolean) As String
-        Return SelectImageSource(name, value, sources, item, flag)
-    End Function
 
     Private Function FindDownload(file As String) As DownloadListViewItem
         For Each row As DownloadListViewItem In downloadsListView.Items

@@ -4,7 +4,7 @@
 Partial Public Class Main
 
     Private Sub programsListView_Click(sender As Object, e As EventArgs) Handles programsListView.Click
-        cui()
+        ShowSelectedSummary()
     End Sub
 
     Private Sub saveProgramInfosButton_Click(sender As Object, e As EventArgs) Handles saveProgramInfosButton.Click

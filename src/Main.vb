@@ -219,17 +219,17 @@ Partial Public Class Main
 #Region "Delegates"
 
     Protected Friend ReloadCallback As New MessageBoxFunc(AddressOf ShowMessage)
-    Protected Friend videoSku As New NameBuilder(AddressOf cug)
-    Dim _connectionHandler As New ConnectionHandler(AddressOf cug)
-    Dim _errorHandler As New ErrorHandler(AddressOf cug)
-    Public DownloadListAddOrAttachItem As New downloadListAddOrAttachItemDelegate(AddressOf cug)
-    Dim _itemStatusHandler As New ItemStatusHandler(AddressOf cug)
-    Dim _progressHandler As New ProgressHandler(AddressOf cug)
-    Dim _exitHandler As New ChannelHandler(AddressOf cug)
-    Protected Friend DownloadListItemRemoved As DownloadListItemRemovedHandler = AddressOf cug
-    Dim _itemSelectedHandler As New ItemSelectedHandler(AddressOf cui)
-    Dim _itemActionHandler As New ChannelProgressHandler(AddressOf cug)
-    Dim _closeHandler As New CloseHandler(AddressOf cug)
+    Protected Friend videoSku As New NameBuilder(AddressOf SelectImageSource)
+    Dim _connectionHandler As New ConnectionHandler(AddressOf ReplaceRow)
+    Dim _errorHandler As New ErrorHandler(AddressOf EndRequest)
+    Public DownloadListAddOrAttachItem As New downloadListAddOrAttachItemDelegate(AddressOf AddOrAttachDownload)
+    Dim _itemStatusHandler As New ItemStatusHandler(AddressOf SetDownloadStreamInfo)
+    Dim _progressHandler As New ProgressHandler(AddressOf GetDownloadState)
+    Dim _exitHandler As New ChannelHandler(AddressOf EndProcessDownload)
+    Protected Friend DownloadListItemRemoved As DownloadListItemRemovedHandler = AddressOf RemoveDownload
+    Dim _itemSelectedHandler As New ItemSelectedHandler(AddressOf ShowSelectedSummary)
+    Dim _itemActionHandler As New ChannelProgressHandler(AddressOf SetDownloadProgress)
+    Dim _closeHandler As New CloseHandler(AddressOf NewCaption)
 #End Region
 
     Private _loadWorker As System.ComponentModel.BackgroundWorker

@@ -102,7 +102,7 @@ Partial Public Class Main
         If _columnsSorted = False Then
             _columnSorter.SetSortColumn(2)
             _columnSorter.SetSortOrder(SortOrder.Descending)
-            cug(-1, 2)
+            MoveSortMarker(-1, 2)
             GetProgramsList().Sort()
             _columnsSorted = True
         End If
