@@ -15,7 +15,7 @@ Friend NotInheritable Class AmfBody
     ''' <summary>
     ''' The value the body carries.
     ''' </summary>
-    Public Function eai() As Object
+    Public Function GetContent() As Object
         Return content
     End Function
 End Class

@@ -13,14 +13,14 @@ Friend NotInheritable Class AmfMessage
     ''' <summary>
     ''' Adds a body.
     ''' </summary>
-    Public Sub arp(body As AmfBody)
+    Public Sub AddBody(body As AmfBody)
         Bodies.Add(body)
     End Sub
 
     ''' <summary>
     ''' Gets the body at index.
     ''' </summary>
-    Public Function arp(index As Integer) As AmfBody
+    Public Function GetBody(index As Integer) As AmfBody
         Return Bodies(index)
     End Function
 End Class

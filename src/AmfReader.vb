@@ -64,7 +64,7 @@ Friend Class AmfReader
             Dim response = ReadString()
             ReadInt32()
             ClearReferences()
-            message.arp(New AmfBody(target, response, ReadAmf0Data()))
+            message.AddBody(New AmfBody(target, response, ReadAmf0Data()))
         Next
         Return message
     End Function

@@ -58,9 +58,9 @@ Friend Class AmfWriter
             ase(body.Response)
             WriteBigEndian(BitConverter.GetBytes(-1))
             If message.Version = 3 Then
-                avmPlus.SetValue(Me, body.eai())
+                avmPlus.SetValue(Me, body.GetContent())
             Else
-                WriteData(FluorineFx.ObjectEncoding.AMF0, body.eai())
+                WriteData(FluorineFx.ObjectEncoding.AMF0, body.GetContent())
             End If
         Next
         Flush()

@@ -19,18 +19,18 @@ Public Class AmfSerializerTests
         request.Add("kind", 2)
         request.Add("items", New ArrayList(New ASObject() {item}))
         Dim message As New AmfMessage(CType(3, UInt16))
-        message.arp(New AmfBody("service.call", String.Empty, New ArrayList(New ASObject() {Nothing, request})))
+        message.AddBody(New AmfBody("service.call", String.Empty, New ArrayList(New ASObject() {Nothing, request})))
 
         Dim data As Byte()
         Using stream As New MemoryStream()
-            Using writer As New AmfWriter2(stream)
-                writer.asj(message)
+            Using writer As New AmfWriter(stream)
+                writer.WriteMessage(message)
             End Using
             data = stream.ToArray()
         End Using
         Dim content As Object
-        Using reader As New AmfReader2(New MemoryStream(data))
-            content = reader.arl().arp(0).eai()
+        Using reader As New AmfReader(New MemoryStream(data))
+            content = reader.ReadMessage().GetBody(0).GetContent()
         End Using
 
         Dim values = DirectCast(content, Object())
@@ -52,7 +52,7 @@ Public Class AmfSerializerTests
     Public Sub Amf0MessageReadsBack()
         Dim map As New Dictionary(Of String, Object) From {{"name", "text"}, {"size", 3.5}}
         Dim message As New AmfMessage(0)
-        message.arp(New AmfBody("service.call", "/1", New ArrayList From {"word", 42.0, Nothing, New Double() {1, 2}, map}))
+        message.AddBody(New AmfBody("service.call", "/1", New ArrayList From {"word", 42.0, Nothing, New Double() {1, 2}, map}))
 
         Dim data As Byte()
         Using stream As New MemoryStream()
@@ -63,12 +63,12 @@ Public Class AmfSerializerTests
         End Using
         Dim body As AmfBody
         Using reader As New AmfReader(New MemoryStream(data))
-            body = reader.ReadMessage().arp(0)
+            body = reader.ReadMessage().GetBody(0)
         End Using
 
         Assert.Equal("service.call", body.Target)
         Assert.Equal("/1", body.Response)
-        Dim values = DirectCast(body.eai(), Object())
+        Dim values = DirectCast(body.GetContent(), Object())
         Assert.Equal("word", values(0))
         Assert.Equal(CObj(42.0), values(1))
         Assert.Null(values(2))

@@ -157,25 +157,25 @@ Namespace StreamProviders
 
             Dim data = GetVideoData(u, FirstVideoId, FirstToken, FirstPubId, FirstPlayerId, b, 0)
             If data Is Nothing Then Return Nothing
-            Using objectProxy As New AmfReader2(New IO.MemoryStream(data))
-                Dim amfmsg As AmfBody = objectProxy.arl().arp(0)
+            Using objectProxy As New AmfReader(New IO.MemoryStream(data))
+                Dim amfmsg As AmfBody = objectProxy.ReadMessage().GetBody(0)
                 Try
-                    If amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987)) Is Nothing Then Return Nothing
+                    If amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987)) Is Nothing Then Return Nothing
                 Catch
                     Return Nothing
                 End Try
                 Dim collection As New System.Collections.Generic.List(Of StreamProviderSelector.FoundFileCommandLine)
 
-                Dim programmedContentTitle = Functions.cgy(CStr(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511876))))
+                Dim programmedContentTitle = Functions.cgy(CStr(amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511876))))
                 Try
-                    If TryCast(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511918)), Array).Length = 0 Then
-                        Dim videoURL = CStr(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511933)))
+                    If TryCast(amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511918)), Array).Length = 0 Then
+                        Dim videoURL = CStr(amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511933)))
 
                         Dim sfc As New StreamProviderSelector.FoundFileCommandLine(videoURL, programmedContentTitle, TextResources.aug(-352573601), New ProcessStartInfo(AppConfig.StoreFolderPath3, TextResources.aug(-352566937) & videoURL & TextResources.aug(-352505718) & ProxySettings.GetProxyDescription()), Nothing, Nothing, Nothing)
                         collection.Add(sfc)
                         Return collection
                     End If
-                    Dim streams = CType(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511918)), Array)
+                    Dim streams = CType(amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511918)), Array)
                     Array.Sort(streams, New ArrayItemComparer)
                     Dim AddCookies As String = Nothing
                     Dim third As Boolean
@@ -192,8 +192,8 @@ Namespace StreamProviders
                                 If 200.0 <> Functions.cgs(filename, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, True, 0, False, False, Nothing, Nothing) Then
                                     Dim b5 = GetVideoData(u, FirstVideoId, FirstToken, FirstPubId, FirstPlayerId, b, 2)
                                     If b5 Is Nothing Then Return Nothing
-                                    Using amfmsg_afd5 As New AmfReader2(New IO.MemoryStream(b5))
-                                        filename = CStr(amfmsg_afd5.arl().arp(0).eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511933)))
+                                    Using amfmsg_afd5 As New AmfReader(New IO.MemoryStream(b5))
+                                        filename = CStr(amfmsg_afd5.ReadMessage().GetBody(0).GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511933)))
                                         sfcl = New StreamProviderSelector.FoundFileCommandLine(filename, filename_without_extension, TextResources.aug(-352578159), DownloadListViewItem.DownloaderKind.AppleHTTPLiveStreaming, Nothing, AddressHelper.ResolveAddress(TextResources.aug(-352579885)), False, Nothing, Nothing)
                                     End Using
                                     collection.Add(sfcl)
@@ -204,7 +204,7 @@ Namespace StreamProviders
                             third = True
                         Else
                             sfcl = New StreamProviderSelector.FoundFileCommandLine(filename, filename_without_extension, TextResources.aug(-352573615), New ProcessStartInfo(AppConfig.StoreFolderPath2, Regex.Replace(filename, TextResources.aug(-352539660), TextResources.aug(-352539709))), Nothing, Nothing, Nothing)
-                            If CBool(amfmsg.eai()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511186))) Then
+                            If CBool(amfmsg.GetContent()(TextResources.aug(-352511961))(TextResources.aug(-352511969))(TextResources.aug(-352511987))(TextResources.aug(-352511186))) Then
                                 If AddCookies Is Nothing Then AddCookies = Functions.cgx(TextResources.aug(-352543689))
                                 sfcl.GetStartInfo().Arguments &= AddCookies
                             End If
@@ -245,11 +245,11 @@ Namespace StreamProviders
             End If
             Dim adpu As New AmfMessage(CType(3, UInt16))
             Dim message2 As New AmfBody(TextResources.aug(-352511311), String.Empty, New ArrayList(New Global.Captvty.FluorineFx.ASObject() {Nothing, mybody}))
-            adpu.arp(message2)
+            adpu.AddBody(message2)
             Dim bytes As Byte() = Nothing
             Using memoryStream As New IO.MemoryStream()
-                Using instance8 As New AmfWriter2(memoryStream)
-                    instance8.asj(adpu)
+                Using instance8 As New AmfWriter(memoryStream)
+                    instance8.WriteMessage(adpu)
                 End Using
                 bytes = memoryStream.ToArray()
             End Using
