@@ -451,39 +451,39 @@ Public NotInheritable Class ItemPreviewPage
         End Try
 
         Me.Invoke(New MethodInvoker(Sub()
-        If sender IsNot Me.lastWorker Then Return
-        Me.thumbnailAspect = loadedAspect
-        Me.thumbnail = loadedThumbnail
-        Me.itemTitle = details.Title.Trim()
-        ' The date counts as exact when a page date was parsed; otherwise the list item's own flag
-        ' decides.
-        Me.dateText = Captvty.Functions.FormatDate(details.Date, CBool(IIf(details.HasParsedDate, True, CType(e.Argument(0), ChannelListItem).Visible2())))
-        Me.isDateExact = CType(e.Argument(0), ChannelListItem).Visible2()
-        Me.itemGenre = details.Genre
+            If sender IsNot Me.lastWorker Then Return
+            Me.thumbnailAspect = loadedAspect
+            Me.thumbnail = loadedThumbnail
+            Me.itemTitle = details.Title.Trim()
+            ' The date counts as exact when a page date was parsed; otherwise the list item's own
+            ' flag decides.
+            Me.dateText = Captvty.Functions.FormatDate(details.Date, CBool(IIf(details.HasParsedDate, True, CType(e.Argument(0), ChannelListItem).Visible2())))
+            Me.isDateExact = CType(e.Argument(0), ChannelListItem).Visible2()
+            Me.itemGenre = details.Genre
 
-        If details.Duration > TimeSpan.Zero Then
-            Me.durationText = StringTable.GetString(-352565367) + Captvty.Functions.FormatDuration(details.Duration)
-        End If
+            If details.Duration > TimeSpan.Zero Then
+                Me.durationText = StringTable.GetString(-352565367) + Captvty.Functions.FormatDuration(details.Duration)
+            End If
 
-        ' For pinned items this fixed text replaces any duration found above.
-        If currentItem.Pinned2() Then
-            Me.durationText = StringTable.GetString(-352497740)
-        End If
-        ' If Author is Nothing, Trim throws and the empty Catch keeps the summary set in LoadItem.
-        ' The same holds for Description below.
-        Try
-            Me.summary = details.Author.Trim()
-        Catch
-        End Try
+            ' For pinned items this fixed text replaces any duration found above.
+            If currentItem.Pinned2() Then
+                Me.durationText = StringTable.GetString(-352497740)
+            End If
+            ' If Author is Nothing, Trim throws and the empty Catch keeps the summary set in
+            ' LoadItem. The same holds for Description below.
+            Try
+                Me.summary = details.Author.Trim()
+            Catch
+            End Try
 
-        Try
-            Me.description = details.Description.Trim()
-        Catch
-        End Try
+            Try
+                Me.description = details.Description.Trim()
+            Catch
+            End Try
 
-        If details.Notes IsNot Nothing Then
-            Me.notes = details.Notes
-        End If
+            If details.Notes IsNot Nothing Then
+                Me.notes = details.Notes
+            End If
         End Sub))
 
         ' The result keeps the order item, details, saveWhenDone that LoadDetailsCompleted unpacks

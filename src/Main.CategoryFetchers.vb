@@ -18,7 +18,8 @@ Partial Public Class Main
     End Sub
 
     Private Sub ShowNamePairs(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        ' Only a worker whose GetChannelNumber() still equals SelectedChannelIndex may touch the drop-down.
+        ' Only a worker whose GetChannelNumber() still equals SelectedChannelIndex may touch the
+        ' drop-down.
         ' Otherwise the rows stay in AppData but the current list is left as it is.
         If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()

@@ -38,8 +38,8 @@ Partial Public Class Main
     End Sub
 
     Private Sub OnDiscoveryCompleted(sender As DownloadWorker, e As RunWorkerCompletedEventArgs)
-        ' The picker is filled only while SelectedChannelIndex still equals this worker's GetChannelNumber().
-        ' Otherwise the result is dropped.
+        ' The picker is filled only while SelectedChannelIndex still equals this worker's
+        ' GetChannelNumber(). Otherwise the result is dropped.
         If AppData.SelectedChannelIndex = sender.GetChannelNumber() Then
             GetChannelSelector().Items.Clear()
 
@@ -129,8 +129,8 @@ Partial Public Class Main
                          Nothing)
 
         If Not String.IsNullOrEmpty(results) Then
-            ' Requests whose GetChannelNumber() is 100 are parsed as HTML, and all others through regex
-            ' patterns.
+            ' Requests whose GetChannelNumber() is 100 are parsed as HTML, and all others through
+            ' regex patterns.
             If sender.GetRequest().GetChannelNumber() = 100 Then
                 Dim rtbfDoc = New HtmlAgilityPack.HtmlDocument()
                 rtbfDoc.LoadHtml(results)
