@@ -114,10 +114,7 @@ Public Class CustomAddressTests
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         ' The tool the program names (AppConfig.StoreFolderPath2), here a script that writes down
         ' its arguments.
-        Dim tool As String = Path.Combine(folder, AppConfig.StoreFolderPath2)
-        Directory.CreateDirectory(Path.GetDirectoryName(tool))
-        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "for a in ""$@""; do printf '%s\n' ""$a""; done > args.txt" & vbLf)
-        Process.Start("chmod", "+x " & tool).WaitForExit()
+        DownloadTests.WriteArgumentsTool(folder, AppConfig.StoreFolderPath2)
         Dim previous As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = folder
         ' The panel reaches the window through the program's default instance.

@@ -233,15 +233,23 @@ Public Class DownloadTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Puts a script at the tool's path in the folder that writes its arguments down, one a line,
+    ''' to args.txt in its working folder.
+    ''' </summary>
+    Friend Shared Sub WriteArgumentsTool(folder As String, toolPath As String)
+        Dim tool As String = Path.Combine(folder, toolPath)
+        Directory.CreateDirectory(Path.GetDirectoryName(tool))
+        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "for a in ""$@""; do printf '%s\n' ""$a""; done > args.txt" & vbLf)
+        Process.Start("chmod", "+x " & tool).WaitForExit()
+    End Sub
+
     <Fact>
     Public Sub ProgrammeOfAUserSiteIsDumpedWithItsArgumentsWhole()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         ' The converter the program names (AppConfig.StoreFolderPath3), here a script that writes
         ' down its arguments.
-        Dim tool As String = Path.Combine(folder, AppConfig.StoreFolderPath3)
-        Directory.CreateDirectory(Path.GetDirectoryName(tool))
-        IO.File.WriteAllText(tool, "#!/bin/sh" & vbLf & "for a in ""$@""; do printf '%s\n' ""$a""; done > args.txt" & vbLf)
-        Process.Start("chmod", "+x " & tool).WaitForExit()
+        WriteArgumentsTool(folder, AppConfig.StoreFolderPath3)
         Dim previous As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = folder
         AppConfig.AppVersion = Path.Combine(folder, "downloads")
