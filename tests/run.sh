@@ -7,7 +7,9 @@ dotnet build Tests.vbproj -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 results=$(mktemp)
 status=0
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+# Each run looks for a free display from its own number on: the Xvfb of a run that just ended
+# may still hold the first one.
+MONO_IOMAP=all xvfb-run -n $((100 + $$ % 400)) -a -s "-screen 0 1280x1024x24" mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
     bin/Debug/net48/Tests.dll -noshadow -xml "$results" || status=$?
 python3 - "$results" <<'PY'
 import sys, xml.etree.ElementTree as ET
