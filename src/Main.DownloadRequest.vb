@@ -748,7 +748,10 @@ middleofmesssage:
                         process.Arguments = AppConfig.ApplicationLog.GetPlayer(watchcustominx).GetCommandLine()
                         process.Arguments &= """" & Path.ChangeExtension(drmuri, ".avi") & """"
                     Else
-                        process.Arguments = "& " & process.FileName & Chr(160) & Chr(165) & " " & process.Arguments & Chr(160) & Chr(168) & AppConfig.ApplicationLog.GetPlayer(watchcustominx).GetCommandLine()
+                        ' PowerShell reads this line as a script. In the tool's arguments, which hold the
+                        ' stream's address, each character that PowerShell would act on is escaped with a
+                        ' backtick, so it stays text whether it stands inside quotes or not.
+                        process.Arguments = "& " & process.FileName & Chr(160) & Chr(165) & " " & Regex.Replace(process.Arguments, "[`$;&|(){}@<>,'#\r\n\u2018\u2019\u201A\u201B\u201C\u201D\u201E]", "`$0") & Chr(160) & Chr(168) & AppConfig.ApplicationLog.GetPlayer(watchcustominx).GetCommandLine()
                         watchprocess.SetPlayerTitle(AppConfig.ApplicationLog.GetPlayer(watchcustominx).GetTitle())
                         process.FileName = "powershell"
                     End If
