@@ -41,7 +41,8 @@ Public NotInheritable Class TranscodeListViewItem
     ''' </summary>
     Protected Friend Progress As Integer
     ''' <summary>
-    ''' When not Unspecified, a transcode starts automatically after each media read.
+    ''' When not Unspecified, a transcode starts automatically after each media read, until a
+    ''' transcode has finished.
     ''' </summary>
     Protected Friend TranscodeTarget As ContainerFormatMapper.ContainerFormat
 
@@ -97,7 +98,7 @@ Public NotInheritable Class TranscodeListViewItem
     '/ TranscodeListViewItem.InitializeBackgroundWorkers
     '/ Initialize BackgroundWorker objects.
     Private Sub InitializeBackgroundWorkers()
-        ' A fresh unsignaled event on every call, so a later StartTranscode waits for this read
+        ' A fresh unsignaled event on every call, so a later StartTranscode checks this read
         ' rather than one from before the file changed.
         Me.complete = New ManualResetEvent(False)
 
@@ -128,15 +129,19 @@ Public NotInheritable Class TranscodeListViewItem
                 '/ Target cannot be the same as source.
                 Exit Sub
             End If
-            ' Both format checks run before the wait on complete, so a same-format request returns
-            ' at once without blocking.
+            ' Both format checks run before the check on complete, so a same-format request returns
+            ' at once.
             If at = ContainerFormatMapper.ContainerFormat.Matroska AndAlso Me.selectedExtension = StringTable.aug(-352573627) Then
                 '/ Target cannot be the same as source.
                 Exit Sub
             End If
 
-            '/ Wait for GetMediaInfo to finish.
-            Me.complete.WaitOne()
+            ' While GetMediaInfo runs, the target is kept and this returns: its completed handler,
+            ' which sets complete on this thread, starts the transcode once the read has ended.
+            If Not Me.complete.WaitOne(0) Then
+                Me.TranscodeTarget = at
+                Exit Sub
+            End If
 
             '/ Check if it is possible to continue.
             If Me.selectedExtension = StringTable.aug(-352578159) AndAlso Me.Title = StringTable.aug(-352469310) Then
@@ -146,7 +151,7 @@ Public NotInheritable Class TranscodeListViewItem
                 MessageBox.Show(StringTable.aug(-352566845) & Me.fileToProcessName & StringTable.aug(-352470549) & Functions.ejf(Me.selectedExtension) & StringTable.aug(-352470564), Application.ProductName(), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
-            ' AudioTracks is filled by BwGetMediaInfo_DoWork, which is why the wait on complete
+            ' AudioTracks is filled by BwGetMediaInfo_DoWork, which is why the check on complete
             ' has to come before this check.
             If Me.AudioTracks.Count = 0 Then
                 '/ We can't process a file with no audio.
@@ -331,9 +336,8 @@ Public NotInheritable Class TranscodeListViewItem
 
         '/ Continue with selected operation if one was given.
         If Me.TranscodeTarget <> ContainerFormatMapper.ContainerFormat.Unspecified Then
-            ' After every transcode or fix the media read runs again and reaches this call with
-            ' the same target; it stops there because the extension now equals the target's, which
-            ' the checks at the top of StartTranscode reject before any waiting.
+            ' A finished transcode clears the target, so the media read that follows it does not
+            ' start it again.
             Me.StartTranscode(Me.TranscodeTarget)
         End If
 
@@ -431,6 +435,9 @@ Public NotInheritable Class TranscodeListViewItem
             Call Me.ModifyItemToReflectFileExtension(CStr(e.Result))
         End If
 
+        ' The target was for this transcode: kept, the media read below would start it again,
+        ' and again after each failure.
+        Me.TranscodeTarget = ContainerFormatMapper.ContainerFormat.Unspecified
         '/ Re-initialize the BwGetMediaInfo BackgroundWorker.
         Me.InitializeBackgroundWorkers()
         ' Cleared only after the new media read has started, so StartTranscode waits on the fresh

@@ -106,6 +106,50 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ConversionAskedForWhileTheFileIsReadStartsWhenTheReadEnds()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(folder)
+        Dim oldFolder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        Run("sh", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "link-tools.sh") & """")
+        Dim file As String = MakeMedia(Path.Combine(folder, "first.ts"), 1)
+        Dim window As New Main()
+        Try
+            window.Show()
+            window.mainTabControl.SelectedTab = window.conversionTab
+            window.transcodeListView.AddFiles({file}, True)
+            Dim item As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single()
+            ' A click that waits on this thread for the read's end is freed from outside, and fails.
+            Dim complete As ManualResetEvent = DirectCast(GetType(TranscodeListViewItem).GetField("complete", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), ManualResetEvent)
+            Dim hung As Boolean
+            Using rescue As New Threading.Timer(Sub(state)
+                                                    hung = True
+                                                    complete.Set()
+                                                End Sub, Nothing, 20000, Timeout.Infinite)
+                Click(window.toMp4Link)
+            End Using
+            Assert.False(hung)
+            Dim mp4 As String = Path.ChangeExtension(file, StringTable.aug(-352573601))
+            Assert.True(ProgrammeListingTests.WaitFor(Function() item.FilePath = mp4 AndAlso item.Progress = 100, 60000), item.FilePath & " " & item.Progress)
+        Finally
+            window.Close()
+            AppConfig.SetIsClosing(False)
+            Environment.CurrentDirectory = oldFolder
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DownloadQueuedForAConversionThatGivesNoFileIsNotConvertedAgainAndAgain()
+        Dim file As String = MakeMedia(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts"), 1)
+        Using window As New Main()
+            ' Under the stand-in's texts, no file has an extension that the conversion to MKV takes.
+            window.DownloadCompleted(file, False, ContainerFormatMapper.ContainerFormat.Matroska)
+            Dim item As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() item.TranscodeTarget = ContainerFormatMapper.ContainerFormat.Unspecified))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AudioTracksAreTheAudioStreamsAndSubtitlesTheTextOnes()
         Dim file As String = MakeMedia(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts"), 2)
         Using window As New Main()
