@@ -219,9 +219,10 @@ Partial Public Class Main
 
                     If Not String.IsNullOrEmpty(mat.Groups("Date").Value) Then
                         ' For example, "1er mars 21h" becomes "1mars 21h" here and "1mars 21:00"
-                        ' after the next line.
+                        ' after the next line. "21h30" keeps its minutes: the next line leaves it,
+                        ' and the "h" to ":" replacement after it gives "21:30".
                         Dim value As String = Regex.Replace(mat.Groups("Date").Value, "(?<=\d)er ", "")
-                        value = Regex.Replace(value, "\b(0?\d|1\d|2[0-3])h", "$1:00")
+                        value = Regex.Replace(value, "\b(0?\d|1\d|2[0-3])h(?!\d)", "$1:00")
                         value = value.Replace(TextResources.aug(-352529866), "").Replace(TextResources.aug(-352529860), TextResources.aug(-352529874)).Replace(TextResources.aug(-352529896), TextResources.aug(-352529913)).Replace(TextResources.aug(-352529806), TextResources.aug(-352529795)).Replace(" - ", "").Replace("h"c, ":"c)
                         Try
                             tbl.Created2 = DateTime.Parse(value, Functions.cgn)

@@ -81,4 +81,25 @@ Public Class ListingFaultTests
         Assert.Equal("/" & StringTable.GetText(-352557445) & "films", requested)
     End Sub
 
+    <Fact>
+    Public Sub PagedChannelKeepsTheMinutesOfAListedTime()
+        Using server As New LocalServer(), window As New Main()
+            server.Add("page", "<li date=""12/03/2026 21h30"" href=""/programme"">Programme</li>")
+            Dim request As New DownloadWorker With {.WorkerReportsProgress = True}
+            Dim reader As New MessageReader
+            reader.SetRequest(request)
+            reader.SetInputText(server.Address & "page")
+            reader.SetFooter("<li date=""(?<Date>[^""]*)"" href=""(?<URL>[^""]*)"">(?<Info1>[^<]*)</li>")
+            reader.SetTextEncoding(Text.Encoding.UTF8)
+            reader.SetIsCompressed(True)
+            Dim search As MethodInfo = GetType(Main).GetMethod("RunSearch", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim ended As Boolean
+            AddHandler request.DoWork, Sub(s, args) search.Invoke(window, New Object() {reader, args})
+            AddHandler request.RunWorkerCompleted, Sub(s, args) ended = True
+            request.RunWorkerAsync()
+            Assert.True(ProgrammeListingTests.WaitFor(Function() ended))
+            Assert.Equal(New DateTime(2026, 3, 12, 21, 30, 0), reader.GetEntries().Single().Created2)
+        End Using
+    End Sub
+
 End Class
