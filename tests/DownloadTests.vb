@@ -99,6 +99,42 @@ Public Class DownloadTests
         AppConfig.SetIsClosing(False)
     End Sub
 
+    <Fact>
+    Public Sub HlsStreamWhoseKeyCannotBeFetchedFailsInsteadOfStoringItsSegmentsEncrypted()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts")
+        Dim plain As Byte()() = Segments()
+        Using server As New LocalServer(), window As New Main()
+            server.Add("media.m3u8", "#EXTM3U" & vbLf & "#EXT-X-KEY:METHOD=AES-128,URI=""missing.bin""" & vbLf &
+                       String.Concat(Enumerable.Range(1, 3).Select(Function(n) "#EXTINF:4," & vbLf & "s" & n & ".ts" & vbLf)) & "#EXT-X-ENDLIST" & vbLf)
+            For i As Integer = 0 To 2
+                server.Files("s" & (i + 1) & ".ts") = plain(i)
+            Next
+            window.Show()
+            Dim row As DownloadListViewItem = Download(window, file, Sub(r) r.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "media.m3u8", file, Nothing, Nothing), server.Address & "media.m3u8"))
+            Assert.Equal("Connection failed", row.SubItems(2).Text)
+            window.Close()
+        End Using
+        AppConfig.SetIsClosing(False)
+    End Sub
+
+    <Fact>
+    Public Sub LiveHlsListNumberedFromOneTakesTheNextSegmentsOnce()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".ts")
+        Dim plain As Byte()() = Segments()
+        Using server As New LocalServer(), window As New Main()
+            server.Add("live.m3u8", "#EXTM3U" & vbLf & String.Concat(Enumerable.Range(1, 2).Select(Function(n) "#EXTINF:4," & vbLf & "s_" & n & ".ts" & vbLf)))
+            For i As Integer = 0 To 2
+                server.Files("s_" & (i + 1) & ".ts") = plain(i)
+            Next
+            window.Show()
+            Dim row As DownloadListViewItem = Download(window, file, Sub(r) r.StartAppleDownload(New AppleHTTPLiveStreaming(server.Address & "live.m3u8", file, Nothing, Nothing), server.Address & "live.m3u8"))
+            Assert.Equal(DownloadListViewItem.DownloadState.Terminated, row.GetState())
+            Assert.Equal(plain.SelectMany(Function(segment) segment).ToArray(), IO.File.ReadAllBytes(file))
+            window.Close()
+        End Using
+        AppConfig.SetIsClosing(False)
+    End Sub
+
     Private Shared Function Box(type As String, ParamArray parts As Byte()()) As Byte()
         Dim body As Byte() = parts.SelectMany(Function(part) part).ToArray()
         Return BigEndian(8 + body.Length).Concat(Text.Encoding.ASCII.GetBytes(type)).Concat(body).ToArray()

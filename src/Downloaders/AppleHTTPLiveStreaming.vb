@@ -28,6 +28,7 @@ Namespace Downloaders
         Private _outputPath As String
         Private _hasFinished As Boolean
         Private _clProcess As Process
+        Private _writer As Thread
         Private _watch As Boolean
         Private _outFile As FileStream
         Private _muxes As Boolean
@@ -282,6 +283,8 @@ Namespace Downloaders
                                     _key = wc.DownloadData(keyurl)
                                 End Using
                             Catch
+                                ' Without its key no segment after this tag can be read.
+                                Return DownloadListViewItem.DownloadState.ConnectionFailed
                             End Try
                         ElseIf line.StartsWith("#EXT-X-MEDIA-SEQUENCE:") Then
                             Long.TryParse(line.Substring(22), _mediaSequence)
@@ -332,6 +335,8 @@ Namespace Downloaders
                 Dim i = _files.Count
                 Do
                     Dim segUrl As String = fileMask & i & ".ts"
+                    ' A list numbered from 1 already holds the first name probed.
+                    If _files.Contains(segUrl) Then i += 1 : Continue Do
                     If 200 <> Functions.Download(segUrl, Nothing, Nothing, Nothing, Nothing, Nothing, True, Nothing, Nothing, Nothing, True, 0, False, False, Nothing, "HEAD") Then
                         Exit Do
                     End If
@@ -474,13 +479,17 @@ Namespace Downloaders
                     Else
                         ' Each segment goes to the player's input from its own thread so a full
                         ' pipe does not block this loop. Write errors are ignored; a closed player
-                        ' shows up through HasExited.
+                        ' shows up through HasExited. A thread first waits for the one before it,
+                        ' so the segments reach the player whole and in order.
+                        Dim previous As Thread = _writer
                         Dim t As New Thread(Sub()
+                                                If previous IsNot Nothing Then previous.Join()
                                                 Try
                                                     _clProcess.StandardInput.BaseStream.Write(data, 0, data.Length)
                                                 Catch
                                                 End Try
                                             End Sub)
+                        _writer = t
                         t.Start()
                     End If
                 Catch
