@@ -65,8 +65,19 @@ Public Class ConversionTests
             Dim first As String = MakeMedia(Path.Combine(folder, "first.ts"), 1)
             Dim second As String = MakeMedia(Path.Combine(folder, "second.ts"), 1)
 
-            Dim item As TranscodeListViewItem = Add(window, first)
-            Click(window.toMp4Link)
+            ' The conversion is asked for at once, while the file's media is still read. A click
+            ' that waits on this thread for the read's end is freed from outside, and fails.
+            window.transcodeListView.AddFiles({first}, True)
+            Dim item As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single()
+            Dim complete As ManualResetEvent = DirectCast(GetType(TranscodeListViewItem).GetField("complete", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), ManualResetEvent)
+            Dim hung As Boolean
+            Using rescue As New Threading.Timer(Sub(state)
+                                                    hung = True
+                                                    complete.Set()
+                                                End Sub, Nothing, 20000, Timeout.Infinite)
+                Click(window.toMp4Link)
+            End Using
+            Assert.False(hung)
             Dim mp4 As String = Path.ChangeExtension(first, StringTable.aug(-352573601))
             Assert.True(ProgrammeListingTests.WaitFor(Function() item.FilePath = mp4 AndAlso item.Progress = 100, 60000), item.FilePath & " " & item.Progress & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
             Assert.Equal(1, Streams(mp4, StreamKind.Video))
@@ -98,39 +109,6 @@ Public Class ConversionTests
             item.StartMpeg2TsFix()
             Assert.True(ProgrammeListingTests.WaitFor(Function() item.Progress = 100 AndAlso Not item.IsBusy, 60000), item.Progress & " " & item.IsBusy & " " & String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(x) x.Text)))
             Assert.Equal(1, Streams(broken, StreamKind.Video))
-        Finally
-            window.Close()
-            AppConfig.SetIsClosing(False)
-            Environment.CurrentDirectory = oldFolder
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub ConversionAskedForWhileTheFileIsReadStartsWhenTheReadEnds()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(folder)
-        Dim oldFolder As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = folder
-        Run("sh", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "link-tools.sh") & """")
-        Dim file As String = MakeMedia(Path.Combine(folder, "first.ts"), 1)
-        Dim window As New Main()
-        Try
-            window.Show()
-            window.mainTabControl.SelectedTab = window.conversionTab
-            window.transcodeListView.AddFiles({file}, True)
-            Dim item As TranscodeListViewItem = window.transcodeListView.Items.Cast(Of TranscodeListViewItem)().Single()
-            ' A click that waits on this thread for the read's end is freed from outside, and fails.
-            Dim complete As ManualResetEvent = DirectCast(GetType(TranscodeListViewItem).GetField("complete", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), ManualResetEvent)
-            Dim hung As Boolean
-            Using rescue As New Threading.Timer(Sub(state)
-                                                    hung = True
-                                                    complete.Set()
-                                                End Sub, Nothing, 20000, Timeout.Infinite)
-                Click(window.toMp4Link)
-            End Using
-            Assert.False(hung)
-            Dim mp4 As String = Path.ChangeExtension(file, StringTable.aug(-352573601))
-            Assert.True(ProgrammeListingTests.WaitFor(Function() item.FilePath = mp4 AndAlso item.Progress = 100, 60000), item.FilePath & " " & item.Progress)
         Finally
             window.Close()
             AppConfig.SetIsClosing(False)
