@@ -440,7 +440,7 @@ Public NotInheritable Class TranscodeListViewItem
         Me.TranscodeTarget = ContainerFormatMapper.ContainerFormat.Unspecified
         '/ Re-initialize the BwGetMediaInfo BackgroundWorker.
         Me.InitializeBackgroundWorkers()
-        ' Cleared only after the new media read has started, so StartTranscode waits on the fresh
+        ' Cleared only after the new media read has started, so StartTranscode checks the fresh
         ' event.
         Me.IsBusy = False
     End Sub
